@@ -1,0 +1,5 @@
+''' <summary>
+''' Holds no code; the font list text is set in the designer.
+''' </summary>
+Public Class QFonts
+End Class

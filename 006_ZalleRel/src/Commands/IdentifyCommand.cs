@@ -1,0 +1,56 @@
+namespace ZalleRel.Commands
+{
+  using System;
+
+  using ZalleRel;
+  /// <summary>
+  /// Prints which known schema and version a database file matches.
+  /// </summary>
+  internal class IdentifyCommand : Command, ICommand
+  {
+    public IdentifyCommand()
+    {
+    }
+
+    public IdentifyCommand(DSDBTSettings settings)
+    {
+      m_Settings = settings;
+    }
+
+    public bool Execute(string[] args)
+    {
+      ParseOptions(args);
+      return true;
+    }
+
+    /// <summary>
+    /// Expects the database path at args[1]; with fewer arguments indexing throws.
+    /// </summary>
+    private void ParseOptions(string[] args)
+    {
+      m_Settings.SetServer(args[1]);
+
+      IdentifyDatabase(m_Settings);
+    }
+
+    /// <summary>
+    /// Returns null, after printing an error, when no known schema matches.
+    /// </summary>
+    public static SchemaVersion IdentifyDatabase(DSDBTSettings settings)
+    {
+      SchemaVersion dbSchema = SchemaComparer.CompareSchemas(settings.Server);
+
+      if (dbSchema != null)
+      {
+        Console.WriteLine("File is an {0} database, version {1}", dbSchema.Name, dbSchema.VersionString);
+      }
+      else
+      {
+        Console.WriteLine("ERROR: File is not a recognized DuraSuite database");
+      }
+
+      return dbSchema;
+    } 
+
+  }
+}

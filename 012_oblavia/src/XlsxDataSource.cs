@@ -1,0 +1,169 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using Excel;
+using System.IO;
+
+
+namespace oblavia
+{
+    public class XlsxDataSource : cFileDataSource, IDisposable
+    {
+        private DataSet set;
+        private FileStream fs;
+        private IExcelDataReader workbook;
+        private List<DataTable> tables;
+
+        public XlsxDataSource()
+        {
+            DefaultExtension = "*.xlsx";
+            Filter = "Excel 2007+ Workbook|*.xlsx";
+        }
+
+        /// <summary>
+        /// Returns false when the file is not a valid workbook or holds no sheets; an open failure
+        /// from File.Open is not caught here.
+        /// </summary>
+        public override bool loadData(bool columnHeaders)
+        {
+            fs = File.Open(DataSource, FileMode.Open, FileAccess.Read);
+            workbook = ExcelReaderFactory.CreateOpenXmlReader(fs);
+
+            // This early return leaves fs and workbook open until Dispose runs.
+            if (!workbook.IsValid)
+                return false;
+
+            // A fast path builds the tables with AsDataSet; any exception drops to a manual
+            // sheet-by-sheet read below.
+            try
+            {
+                workbook.IsFirstRowAsColumnNames = columnHeaders;
+                set = workbook.AsDataSet();
+
+                if (set.Tables.Count > 0)
+                {
+                    m_Data = new List<DataTable>();
+
+                    foreach (DataTable table in set.Tables)
+                    {
+                        m_Data.Add(table);
+                    }
+                }
+                else
+                    return false;
+            }
+            catch (Exception)
+            {
+                //Assume the column widths are untrustworthy, so try without the width
+                fs.Dispose();
+                workbook.Dispose();
+
+                // The file is reopened so the manual read starts again from the first sheet.
+                fs = File.Open(DataSource, FileMode.Open, FileAccess.Read);
+                workbook = ExcelReaderFactory.CreateOpenXmlReader(fs);
+
+                m_Data = new List<DataTable>();
+
+                do                  //Each worksheet
+                {
+                    DataTable tbl = new DataTable(workbook.Name);
+
+                    // The first row only defines the columns: with headers it names them,
+                    // otherwise columns are named "0", "1", ...; an empty sheet is skipped.
+                    if (workbook.Read()) 
+                    {
+                        if (columnHeaders)  //First row as column names
+                        { 
+                            for (int j = 0; j < workbook.FieldCount; j++)
+                            {
+                                tbl.Columns.Add(new DataColumn(workbook[j] == null ? string.Empty : workbook[j].ToString()));
+                            }
+                        }
+                        else
+                        {
+                            for (int j = 0; j < workbook.FieldCount; j++)
+                            {
+                                // Columns get their count from the first row, so later cells
+                                // beyond it are dropped.
+                                tbl.Columns.Add(new DataColumn("" + j, typeof(string)));
+                            }
+                        }
+                    }
+                    else
+                        continue;
+
+                    while (workbook.Read())
+                    {
+                        // Every value is read as a string, so cell types are lost on this path.
+                        object[] values = new object[tbl.Columns.Count];
+
+                        for (int z = 0; z < tbl.Columns.Count; z++)
+                            values[z] = workbook.GetString(z);
+
+                        tbl.Rows.Add(values);
+                    }
+
+                    // Sheets with a header row but no data rows are left out, so table positions
+                    // can differ from sheet positions.
+                    if (tbl.Rows.Count > 0)
+                        m_Data.Add(tbl);
+                } while (workbook.NextResult());
+            }
+
+            fs.Dispose();
+            workbook.Dispose();
+
+            // After a successful load the first table is selected.
+            Index = 0;
+            return true;
+        }
+
+        #region IDisposable Members
+        private bool m_IsDisposed;
+
+        #region "Destructors"
+        public void Dispose()
+        {
+            Dispose(true);
+            GC.SuppressFinalize(this);
+        }
+        
+        /// <summary>
+        /// Managed resources are released only from Dispose; the finalizer path just clears the
+        /// references.
+        /// </summary>
+        private void Dispose(bool disposing)
+        {
+            if (!m_IsDisposed)
+            {
+                if (disposing)
+                {
+                    if (fs != null)
+                        fs.Dispose();
+                    if(set != null)
+                        set.Dispose();
+                    if (workbook != null)
+                        workbook.Dispose();
+                    if (tables != null)
+                        tables.Clear();
+
+
+                }
+                fs = null;
+                set = null;
+                workbook = null;
+                tables = null;
+                
+                m_IsDisposed = true;
+            }
+        }
+
+        ~XlsxDataSource()
+        {
+            Dispose(false);
+        }
+        #endregion
+
+        #endregion
+    }
+}
