@@ -7,7 +7,14 @@ namespace DBManager
     /// Kinds of part a cQueryExpression can hold. Members take their values from declaration order,
     /// so Operator is 0; inserting or reordering members changes those values.
     /// </summary>
-    public enum ExpressionType{Operator,String,Integer,Table,Column,Aggregate,Subquery,WildCard,DoubleWildCard};
+    public enum ExpressionType{Operator,String,Integer,Table,Column,Aggregate,Subquery,WildCard,DoubleWildCard,
+        // other names the callers use: quoted like String, or written raw like Integer
+        STRING = String, TEXT = String, CONSTANT_STRING = String,
+        Number = Integer, CONSTANT_NUMERIC = Integer, INT64 = Integer};
+    /// <summary>
+    /// The statement a data manager builds from a record.
+    /// </summary>
+    public enum QueryType{Insert,Update,Delete};
     /// <summary>
     /// Assembles one SQL statement from repeated Add calls; Clear empties the builder so it can be
     /// reused.
