@@ -9,7 +9,7 @@ using System.Globalization;
 namespace DB {
     /// <summary>
     /// SQLite implementation of iDB that keeps one connection per instance; most query methods open
-    /// it on demand and it stays open, since CloseConnection does nothing.
+    /// it on demand and it stays open until CloseConnection.
     /// </summary>
     public class cDBSQLite : iDB {
         private SQLiteConnection m_DataCon;
@@ -45,6 +45,7 @@ namespace DB {
 
         public void CloseConnection()
         {
+            m_DataCon.Close();
         }
         public void OpenConnection()
         {
@@ -85,11 +86,9 @@ namespace DB {
         public List<string> GetColumnNames(string table)
         {
             List<string> result = new List<string>();
-            SQLiteCommand command = new SQLiteCommand("PRAGMA table_info(@table_name)", m_DataCon);
-            command.Parameters.Add(new SQLiteParameter("@table_name", table));
-            // With SchemaOnly the reader may describe the columns without returning any rows, in
-            // which case the list comes back empty.
-            SQLiteDataReader r = command.ExecuteReader(CommandBehavior.SchemaOnly);
+            SQLiteCommand command = new SQLiteCommand("PRAGMA table_info('" + table.Replace("'", "''") + "')", m_DataCon);
+            // One row per column of the table.
+            SQLiteDataReader r = command.ExecuteReader();
             while (r.Read())
             {
                 result.Add(r["name"].ToString());
@@ -100,9 +99,8 @@ namespace DB {
         {
             EnsureOpenConnection();
             DataTable dt = new DataTable();
-            SQLiteCommand command = new SQLiteCommand("PRAGMA table_info(@table_name)", m_DataCon);
-            command.Parameters.Add(new SQLiteParameter("@table_name", table));
-            SQLiteDataReader r = command.ExecuteReader(CommandBehavior.SchemaOnly);
+            SQLiteCommand command = new SQLiteCommand("PRAGMA table_info('" + table.Replace("'", "''") + "')", m_DataCon);
+            SQLiteDataReader r = command.ExecuteReader();
 
             dt.Load(r);
             return dt;

@@ -84,7 +84,7 @@ namespace DB
             List<string> allNames = new List<string>();
 
             string query = "Select * From " + table + ";";
-            OleDbCommand cmd = new OleDbCommand(query, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(query, this.m_DataCon, m_CurrentTransaction);
             
             OleDbDataReader dr;
             
@@ -113,7 +113,7 @@ namespace DB
             ensureOpenConnection();
             DataTable schemaTable = null;
             OleDbDataReader dr;
-            OleDbCommand cmd = new OleDbCommand("Select * From " + table + ";", this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand("Select * From " + table + ";", this.m_DataCon, m_CurrentTransaction);
             dr = cmd.ExecuteReader(CommandBehavior.SchemaOnly);
             
             schemaTable = new DataTable();            
@@ -136,7 +136,7 @@ namespace DB
             List<string> colNames = new List<string>();
 
             OleDbDataReader dr;
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
 
             try
             {
@@ -184,7 +184,7 @@ namespace DB
             List<string> colNames = new List<string>();
 
             OleDbDataReader dr;
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
             
             //Use the CommandBehavior.SingleRow
             // hint that only one table with one row will be returned
@@ -218,7 +218,7 @@ namespace DB
 
             DataTable results = null;
             OleDbDataReader dr;
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
 
             dr = cmd.ExecuteReader(CommandBehavior.Default);
             results = new DataTable();
@@ -236,14 +236,14 @@ namespace DB
         public DbDataReader QueryReader(string queryString)
         {
             ensureOpenConnection();
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
             return cmd.ExecuteReader();;
         }
 
         public int ParameterizedQuery(string query, string[] paramNames, object[] values)
         {
             ensureOpenConnection();
-            OleDbCommand cmd = new OleDbCommand(query, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(query, this.m_DataCon, m_CurrentTransaction);
             
             //make sure the number of param matches the values
             if (paramNames.Length != values.Length)
@@ -270,7 +270,7 @@ namespace DB
         public object ScalarQuery(string queryString)
         {
             ensureOpenConnection();
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
             return cmd.ExecuteScalar();
         }
 
@@ -284,7 +284,7 @@ namespace DB
         public int NonQuery(string queryString)
         {
             ensureOpenConnection();
-            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon);
+            OleDbCommand cmd = new OleDbCommand(queryString, this.m_DataCon, m_CurrentTransaction);
             return cmd.ExecuteNonQuery();;
         }
 

@@ -96,7 +96,7 @@ namespace DB
         public List<string> GetColumnNames(string table)
         {
             List<string> allNames = new List<string>();
-            using (OdbcCommand cmd = new OdbcCommand("Select * From " + table + ";", m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand("Select * From " + table + ";", m_DataCon, m_CurrentTransaction))
             {   
                 using (OdbcDataReader dr = cmd.ExecuteReader(CommandBehavior.SchemaOnly))
                 {
@@ -191,7 +191,7 @@ namespace DB
             List<Hashtable> returnList = null;
             List<string> colNames = new List<string>();
 
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 using (OdbcDataReader dr = cmd.ExecuteReader(CommandBehavior.Default))
                 {
@@ -233,7 +233,7 @@ namespace DB
             Hashtable returnTable = null;
             List<string> colNames = new List<string>();
 
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 using (OdbcDataReader dr = cmd.ExecuteReader(CommandBehavior.SingleRow))
                 {
@@ -268,7 +268,7 @@ namespace DB
             EnsureOpenConnection();
 
             DataTable results = null;
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 using (OdbcDataReader dr = cmd.ExecuteReader(CommandBehavior.Default))
                 {
@@ -288,7 +288,7 @@ namespace DB
         public DbDataReader QueryReader(string queryString)
         {
             EnsureOpenConnection();
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 return cmd.ExecuteReader();
             }
@@ -331,6 +331,7 @@ namespace DB
         public OdbcCommand CreateCommandWithNamedParameters(string sql, IDictionary<string, object> parameters)
         {
             OdbcCommand cmd = m_DataCon.CreateCommand();
+            cmd.Transaction = m_CurrentTransaction;
             int parameterIndex = 0;
 
             // This is a fairly straight-forward conversion using our regex. Finds each parameter and gets
@@ -374,7 +375,7 @@ namespace DB
             EnsureOpenConnection();
 
             DataTable schemaTable = null;
-            using (OdbcCommand cmd = new OdbcCommand("Select * From " + table + ";", m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand("Select * From " + table + ";", m_DataCon, m_CurrentTransaction))
             {
                 using (OdbcDataReader dr = cmd.ExecuteReader(CommandBehavior.SchemaOnly))
                 {
@@ -397,7 +398,7 @@ namespace DB
             EnsureOpenConnection();
 
             object result = null;
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 result = cmd.ExecuteScalar();
             }
@@ -418,7 +419,7 @@ namespace DB
 
             int result = -1;
 
-            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon))
+            using (OdbcCommand cmd = new OdbcCommand(queryString, m_DataCon, m_CurrentTransaction))
             {
                 result = cmd.ExecuteNonQuery();
             }
