@@ -420,17 +420,6 @@ Partial Public Class TaltaLix
     End Sub
 
 
-#Region "Declare Function"
-
-    ' declare for postmessage API	
-    Private Declare Function PostMessage Lib "user32.dll" _
-   Alias "PostMessageA" ( _
-   ByVal hwnd As Integer, ByVal wMsg As Integer, _
-   ByVal wParam As Integer, ByVal lParam As Long) As Integer
-
-
-#End Region
-
     ' WinProc handles all custom Sendmessage
 
 

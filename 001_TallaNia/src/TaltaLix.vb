@@ -22,12 +22,16 @@ Partial Public Class TaltaLix
     ''' to be narrowed with ToInt32 before it is passed.
     ''' </summary>
     Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
-    Private Declare Function PostMessage Lib "user32.dll" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Integer
+    Private Shared Function PostMessage(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Integer
+        Return BuildString.PostMessage(hwnd, wMsg, wParam, CInt(lParam))
+    End Function
     ''' <summary>
     ''' Every process that registers the same string gets the same message number for this session,
     ''' so both ends of a registered message must use identical strings.
     ''' </summary>
-    Private Declare Function RegisterWindowMessage Lib "user32.dll" Alias "RegisterWindowMessageA" (ByVal lpString As String) As Integer
+    Private Shared Function RegisterWindowMessage(ByVal lpString As String) As Integer
+        Return BuildString.RegisterWindowMessage(lpString)
+    End Function
     Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As IntPtr, ByVal hpvSource As IntPtr, ByVal cbCopy As Long)
 
     Private Const HWND_BROADCAST As Long = &HFFFF ' broadcast to all windows 
