@@ -390,7 +390,7 @@ namespace oblavia
 
             if (dlg.ShowDialog() == System.Windows.Forms.DialogResult.OK)
             {
-                if (dlg.Method == frmArrowWrapSign.PrintMethod.AllArrowsOnOneLetterSizePage)
+                if (dlg.Method == frmArrowWrapSign.SignPrintMethod.Letter)
                 {
                     // Per-arrow pages print one row per Print call. As with the other split modes,
                     // the loop repeats until all copies are done.

@@ -91,7 +91,7 @@ namespace oblavia
             return false;
         }
 
-        private static string GetPrinterDriverName(string printerName)
+        internal static string GetPrinterDriverName(string printerName)
         {
             string driverName = string.Empty;
             //Found on http://msdn.microsoft.com/en-us/library/ms898079.aspx

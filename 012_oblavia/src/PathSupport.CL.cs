@@ -1,15 +1,12 @@
 using System;
 using System.Windows.Forms;
 using System.Windows;
-using Excel;
 using System.IO;
 using System.Windows.Forms.Design;
 using System.Xml.Serialization;
 using System.Drawing.Drawing2D;
 using System.Diagnostics.CodeAnalysis;
 using oblavia;
-using oblavia.Datalink;
-using oblavia.XMLImport;
 using TECIT.TBarCode;
 using System.ServiceProcess;
 

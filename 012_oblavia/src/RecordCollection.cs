@@ -1,4 +1,7 @@
+using System;
+using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq;
 
 namespace oblavia
 {
@@ -6,6 +9,20 @@ namespace oblavia
     {
         public RecordCollection()
         {
+        }
+
+        /// <summary>
+        /// Puts the records in the order of the comparison; records that compare equal keep their
+        /// order. An exception thrown by the comparison reaches the caller as it is. Bound lists
+        /// are told to refresh.
+        /// </summary>
+        public void Sort(Comparison<object> comparison)
+        {
+            List<object> sorted = Items.OrderBy(record => record, Comparer<object>.Create(comparison)).ToList();
+            Items.Clear();
+            foreach (object record in sorted)
+                Items.Add(record);
+            ResetBindings();
         }
     }
 

@@ -282,7 +282,13 @@ namespace oblavia {
 			TemperatureIndicating2Hole,
 			TemperatureIndicating3Hole,
 			TemperatureIndicating4Hole,
-			TemperatureIndicating5Hole
+			TemperatureIndicating5Hole,
+			// Names the shell's module auto-selection uses for these formats: no supply in the
+			// printer, and the RFID-tagged NFPA and RTK colour-bar supplies.
+			NoSupply = Undefined,
+			RFIDNFPA = NfpaDiamond,
+			RFIDRTK = RtkColorBar,
+			RFIDLNX = RtkColorBarBilingual
 		}
 		
 		/// <summary>

@@ -203,7 +203,7 @@ namespace oblavia
 
         private SvgImage(SvgDocument svgDoc)
         {
-            m_Svg = (SvgDocument)svgDoc.Clone();
+            m_Svg = (SvgDocument)svgDoc.DeepCopy<SvgDocument>();
         }
 
         ~SvgImage()
@@ -220,7 +220,7 @@ namespace oblavia
             // Stream and byte-array instances always sniff.
             if (!String.IsNullOrEmpty(m_Filename) && Path.GetExtension(m_Filename) == ".svg")
             {
-                m_Svg = SvgDocument.Open(stream);
+                m_Svg = SvgDocument.Open<SvgDocument>(stream);
                 return;
             }
 
@@ -239,7 +239,7 @@ namespace oblavia
                 case "<!DOC":
                 case "<SVG ":
                 case "<SVG>":
-                    m_Svg = SvgDocument.Open(stream);
+                    m_Svg = SvgDocument.Open<SvgDocument>(stream);
                     break;
                 default:
                     // Image.FromStream throws ArgumentException for data GDI+ cannot read. That
@@ -265,7 +265,8 @@ namespace oblavia
                     }
                     catch (ArgumentException)
                     {
-                        m_Svg = SvgDocument.Open(stream);
+                        stream.Seek(0, SeekOrigin.Begin);
+                        m_Svg = SvgDocument.Open<SvgDocument>(stream);
                     }
                     break;
             }
@@ -325,7 +326,7 @@ namespace oblavia
                     // Disposing the XmlTextWriter closes the underlying stream, so the caller's
                     // stream is closed after an SVG save.
                     using (System.Xml.XmlTextWriter xtw = new System.Xml.XmlTextWriter(stream, System.Text.Encoding.UTF8))
-                        (m_Svg as SvgElement).WriteElement(xtw);
+                        m_Svg.Write(xtw);
                     break;
                 case SvgImageFormat.Tiff:
                     m_CachedImage.Save(stream, ImageFormat.Tiff);

@@ -1,7 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using Excel;
+using ExcelDataReader;
+using ExcelDataReader.Exceptions;
 using System.IO;
 
 
@@ -21,94 +22,65 @@ namespace oblavia
         }
 
         /// <summary>
-        /// Returns false when the file is not a valid workbook or holds no sheets; an open failure
-        /// from File.Open is not caught here.
+        /// Returns false when the file is not a valid workbook; an open failure from File.Open is
+        /// not caught here. Each sheet with data becomes one table of strings.
         /// </summary>
         public override bool loadData(bool columnHeaders)
         {
             fs = File.Open(DataSource, FileMode.Open, FileAccess.Read);
-            workbook = ExcelReaderFactory.CreateOpenXmlReader(fs);
 
-            // This early return leaves fs and workbook open until Dispose runs.
-            if (!workbook.IsValid)
-                return false;
-
-            // A fast path builds the tables with AsDataSet; any exception drops to a manual
-            // sheet-by-sheet read below.
+            // The reader throws while it opens a file that is not a workbook. This early return
+            // leaves fs open until Dispose runs.
             try
             {
-                workbook.IsFirstRowAsColumnNames = columnHeaders;
-                set = workbook.AsDataSet();
-
-                if (set.Tables.Count > 0)
-                {
-                    m_Data = new List<DataTable>();
-
-                    foreach (DataTable table in set.Tables)
-                    {
-                        m_Data.Add(table);
-                    }
-                }
-                else
-                    return false;
-            }
-            catch (Exception)
-            {
-                //Assume the column widths are untrustworthy, so try without the width
-                fs.Dispose();
-                workbook.Dispose();
-
-                // The file is reopened so the manual read starts again from the first sheet.
-                fs = File.Open(DataSource, FileMode.Open, FileAccess.Read);
                 workbook = ExcelReaderFactory.CreateOpenXmlReader(fs);
+            }
+            catch (Exception e) when (e is ExcelReaderException || e is InvalidDataException)
+            {
+                return false;
+            }
 
-                m_Data = new List<DataTable>();
+            m_Data = new List<DataTable>();
 
-                do                  //Each worksheet
+            do                  //Each worksheet
+            {
+                DataTable tbl = new DataTable(workbook.Name);
+
+                // The first row defines the columns: with headers it names them, otherwise
+                // columns are named "0", "1", ... and the row is data; an empty sheet is skipped.
+                if (workbook.Read()) 
                 {
-                    DataTable tbl = new DataTable(workbook.Name);
-
-                    // The first row only defines the columns: with headers it names them,
-                    // otherwise columns are named "0", "1", ...; an empty sheet is skipped.
-                    if (workbook.Read()) 
-                    {
-                        if (columnHeaders)  //First row as column names
-                        { 
-                            for (int j = 0; j < workbook.FieldCount; j++)
-                            {
-                                tbl.Columns.Add(new DataColumn(workbook[j] == null ? string.Empty : workbook[j].ToString()));
-                            }
-                        }
-                        else
+                    if (columnHeaders)  //First row as column names
+                    { 
+                        for (int j = 0; j < workbook.FieldCount; j++)
                         {
-                            for (int j = 0; j < workbook.FieldCount; j++)
-                            {
-                                // Columns get their count from the first row, so later cells
-                                // beyond it are dropped.
-                                tbl.Columns.Add(new DataColumn("" + j, typeof(string)));
-                            }
+                            tbl.Columns.Add(new DataColumn(workbook[j] == null ? string.Empty : workbook[j].ToString()));
                         }
                     }
                     else
-                        continue;
-
-                    while (workbook.Read())
                     {
-                        // Every value is read as a string, so cell types are lost on this path.
-                        object[] values = new object[tbl.Columns.Count];
-
-                        for (int z = 0; z < tbl.Columns.Count; z++)
-                            values[z] = workbook.GetString(z);
-
-                        tbl.Rows.Add(values);
+                        for (int j = 0; j < workbook.FieldCount; j++)
+                        {
+                            // Columns get their count from the first row, so later cells
+                            // beyond it are dropped.
+                            tbl.Columns.Add(new DataColumn("" + j, typeof(string)));
+                        }
+                        tbl.Rows.Add(ReadRow(tbl));
                     }
+                }
+                else
+                    continue;
 
-                    // Sheets with a header row but no data rows are left out, so table positions
-                    // can differ from sheet positions.
-                    if (tbl.Rows.Count > 0)
-                        m_Data.Add(tbl);
-                } while (workbook.NextResult());
-            }
+                while (workbook.Read())
+                {
+                    tbl.Rows.Add(ReadRow(tbl));
+                }
+
+                // Sheets with a header row but no data rows are left out, so table positions
+                // can differ from sheet positions.
+                if (tbl.Rows.Count > 0)
+                    m_Data.Add(tbl);
+            } while (workbook.NextResult());
 
             fs.Dispose();
             workbook.Dispose();
@@ -116,6 +88,20 @@ namespace oblavia
             // After a successful load the first table is selected.
             Index = 0;
             return true;
+        }
+
+        /// <summary>
+        /// Every value is read as a string, so cell types are lost; an empty cell is null.
+        /// </summary>
+        private object[] ReadRow(DataTable tbl)
+        {
+            object[] values = new object[tbl.Columns.Count];
+            for (int z = 0; z < tbl.Columns.Count; z++)
+            {
+                object value = workbook.GetValue(z);
+                values[z] = value == null ? null : value.ToString();
+            }
+            return values;
         }
 
         #region IDisposable Members

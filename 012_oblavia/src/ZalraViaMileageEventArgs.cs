@@ -3,6 +3,8 @@ using System;
 
 namespace oblavia
 {
+    public delegate void ZalraViaMileageEventHandler(object sender, ZalraViaMileageEventArgs e);
+
     /// <summary>
     /// Mileage Event args for when the mileage of the ZalraVia/Printer changes
     /// </summary>

@@ -3,6 +3,8 @@ using System;
 
 namespace oblavia
 {
+    public delegate void ZalraViaSupplyEventHandler(object sender, ZalraViaSupplyEventArgs e);
+
     /// <summary>
     /// Supply Event args for when the supply of the ZalraVia/Printer changes
     /// </summary>

@@ -6,7 +6,6 @@ using System.Drawing.Printing;
 using System.Collections;
 using System.Threading;
 using System.Reflection;
-using cDBManager;
 using System.Drawing.Drawing2D;
 using System.Collections.Generic;
 using System.Globalization;

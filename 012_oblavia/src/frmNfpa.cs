@@ -14,9 +14,6 @@ namespace oblavia
 	using System.Threading;
 	using System.Globalization;
 	using System.Reflection;
-	using ixdetia;
-	using alrenor;
-	using Excel;
 	
 	public class frmNfpa : System.Windows.Forms.Form
 	{
@@ -1613,21 +1610,21 @@ namespace oblavia
             this.btnEditImages = new System.Windows.Forms.Button();
             this.btnEditOrganHazards = new System.Windows.Forms.Button();
             this.btnEditHealthHazards = new System.Windows.Forms.Button();
-            this.imgSpecificRating = new ixdetia.PictureBoxEx();
+            this.imgSpecificRating = new PictureBoxEx();
             this.lblSpecific = new System.Windows.Forms.Label();
             this.lblReactivity = new System.Windows.Forms.Label();
             this.lblFire = new System.Windows.Forms.Label();
             this.txtComments = new System.Windows.Forms.TextBox();
             this.lblHealth = new System.Windows.Forms.Label();
             this.pnlSymbols = new System.Windows.Forms.Panel();
-            this.sym8 = new ixdetia.PictureBoxEx();
-            this.sym7 = new ixdetia.PictureBoxEx();
-            this.sym6 = new ixdetia.PictureBoxEx();
-            this.sym5 = new ixdetia.PictureBoxEx();
-            this.sym4 = new ixdetia.PictureBoxEx();
-            this.sym3 = new ixdetia.PictureBoxEx();
-            this.sym2 = new ixdetia.PictureBoxEx();
-            this.sym1 = new ixdetia.PictureBoxEx();
+            this.sym8 = new PictureBoxEx();
+            this.sym7 = new PictureBoxEx();
+            this.sym6 = new PictureBoxEx();
+            this.sym5 = new PictureBoxEx();
+            this.sym4 = new PictureBoxEx();
+            this.sym3 = new PictureBoxEx();
+            this.sym2 = new PictureBoxEx();
+            this.sym1 = new PictureBoxEx();
             this.lblMSDS = new System.Windows.Forms.Label();
             this.lblOrganHazards = new System.Windows.Forms.Label();
             this.lblHealthHazards = new System.Windows.Forms.Label();

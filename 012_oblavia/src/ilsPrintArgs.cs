@@ -1,3 +1,5 @@
+using printlib;
+
 namespace oblavia
 {
     /// <summary>

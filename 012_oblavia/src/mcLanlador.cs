@@ -22,7 +22,7 @@ namespace oblavia
     /// This is the Main Control class for an Arc Flash Label style
     /// printing module
     /// </summary>
-    public partial class mcLanlador : MainControlBase, ImcLanlador, IMainControl, IPrintDieCutSheets
+    public abstract partial class mcLanlador : MainControlBase, ImcLanlador, IMainControl, IPrintDieCutSheets
     {
         // GUI Form reference
         public static frmLanlador m_Form;
@@ -97,6 +97,21 @@ namespace oblavia
         {
             m_LanladorDataManager.InsertPPE( lanladorRecord );
         }
+
+        /// <summary>
+        /// The label size in hundredths of an inch; die-cut sheets are matched against it.
+        /// </summary>
+        public abstract Size DieSize { get; }
+
+        /// <summary>
+        /// The databases opened before, most recent first, as the module's settings keep them.
+        /// </summary>
+        protected abstract DatabasePathCollection DatabaseHistoryInternal { get; set; }
+
+        /// <summary>
+        /// The module's settings, saved whenever the database history changes.
+        /// </summary>
+        protected abstract System.Configuration.ApplicationSettingsBase ModuleSettings { get; }
 
         /// <summary>
         /// DatabaseHistory Interface method
@@ -648,7 +663,7 @@ namespace oblavia
                 // When no path has been set, the default is lanlador.db in the application data folder,
                 // which the extension switch opens with Sqlite.
                 return String.IsNullOrEmpty(path)
-                           ? Path.Combine(PathSupport.DraleZoDataPath, "lanlador.db")
+                           ? Path.Combine(PathSupport.DuraSuiteDataPath, "lanlador.db")
                            : path;
             }
             set { setDbPath(value); }

@@ -88,8 +88,8 @@ namespace oblavia
 				if (!string.IsNullOrEmpty(path))
 					return path;
 				if (!m_UseChemicalDatabase)
-					return Path.Combine(PathSupport.DraleZoDataPath, "nfpa.db");
-				return Path.Combine(PathSupport.DraleZoDataPath, "chemicals.db");
+					return Path.Combine(PathSupport.DuraSuiteDataPath, "nfpa.db");
+				return Path.Combine(PathSupport.DuraSuiteDataPath, "chemicals.db");
 			}
 			set { setDbPath(value); }
 		}
@@ -638,6 +638,16 @@ namespace oblavia
 			m_DataSource.PerformNonQuery(m_QueryBuilder.ToString());
 			m_QueryBuilder.Clear();
 		}
+
+		/// <summary>
+		/// The databases opened before, most recent first, as the module's settings keep them.
+		/// </summary>
+		protected abstract DatabasePathCollection DatabaseHistoryInternal { get; set; }
+
+		/// <summary>
+		/// The module's settings, saved whenever the database history changes.
+		/// </summary>
+		protected abstract System.Configuration.ApplicationSettingsBase ModuleSettings { get; }
 
 		public virtual string[] DatabaseHistory
 		{

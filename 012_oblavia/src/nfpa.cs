@@ -1,4 +1,5 @@
 using System;
+using printlib;
 using System.Collections.Generic;
 using System.Drawing;
 

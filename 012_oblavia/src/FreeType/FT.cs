@@ -102,4 +102,88 @@ namespace FreeType
 		}
 
 	}
+
+	// The FreeType records MeasureText reads through Marshal.PtrToStructure, laid out as
+	// freetype.h declares them up to the last field read. FT_Long, FT_Pos and FT_Fixed are C longs,
+	// 64 bits on the 64-bit Linux hosts that take this path.
+
+	/// <summary>FT_Generic: client data and its finalizer.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_Generic
+	{
+		public IntPtr data;
+		public IntPtr finalizer;
+	}
+
+	/// <summary>FT_FaceRec up to size: glyph is the slot of the last loaded glyph.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_FaceRec
+	{
+		public long num_faces;
+		public long face_index;
+		public long face_flags;
+		public long style_flags;
+		public long num_glyphs;
+		public IntPtr family_name;
+		public IntPtr style_name;
+		public int num_fixed_sizes;
+		public IntPtr available_sizes;
+		public int num_charmaps;
+		public IntPtr charmaps;
+		public FT_Generic generic;
+		public long bbox_xMin, bbox_yMin, bbox_xMax, bbox_yMax;
+		public ushort units_per_EM;
+		public short ascender;
+		public short descender;
+		public short height;
+		public short max_advance_width;
+		public short max_advance_height;
+		public short underline_position;
+		public short underline_thickness;
+		public IntPtr glyph;
+		public IntPtr size;
+	}
+
+	/// <summary>FT_Glyph_Metrics up to horiBearingY, in 26.6 fixed point.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_Glyph_Metrics
+	{
+		public long width;
+		public long height;
+		public long horiBearingX;
+		public long horiBearingY;
+	}
+
+	/// <summary>FT_GlyphSlotRec up to metrics.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_GlyphSlotRec
+	{
+		public IntPtr library;
+		public IntPtr face;
+		public IntPtr next;
+		public uint glyph_index;
+		public FT_Generic generic;
+		public FT_Glyph_Metrics metrics;
+	}
+
+	/// <summary>FT_Size_Metrics up to descender; ascender and descender in 26.6 fixed point.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_Size_Metrics
+	{
+		public ushort x_ppem;
+		public ushort y_ppem;
+		public long x_scale;
+		public long y_scale;
+		public long ascender;
+		public long descender;
+	}
+
+	/// <summary>FT_SizeRec up to metrics.</summary>
+	[StructLayout(LayoutKind.Sequential)]
+	public struct FT_SizeRec
+	{
+		public IntPtr face;
+		public FT_Generic generic;
+		public FT_Size_Metrics metrics;
+	}
 }
