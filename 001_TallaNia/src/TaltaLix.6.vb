@@ -182,6 +182,14 @@ Partial Public Class TaltaLix
     Private Sub Launch()
         ShellChk("c:\JallaVo\Shell\QT\qtlabel.exe", 1)
     End Sub
+    ''' <summary>
+    ''' The board's "qt" closes the QT label program that "p3" started.
+    ''' </summary>
+    Private Sub ShutOffQT(ByVal Buffer As String)
+        For Each qt As Process In Process.GetProcessesByName("QTLabel")
+            qt.CloseMainWindow()
+        Next
+    End Sub
     Private Sub PtrDone()
         PostMessage(HWND_BROADCAST, MessageS2QT, 0, 0)
     End Sub

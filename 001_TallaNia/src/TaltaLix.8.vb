@@ -180,6 +180,36 @@ Partial Public Class TaltaLix
         Login.Close()
     End Sub
 
+    ''' <summary>
+    ''' Start-up: full screen width, the two serial ports, the login menus from the registry, then
+    ''' the init (Timer3), printer (Timer4) and auto-launch (Timer12) timers.
+    ''' </summary>
+    Private Sub TaltaLix_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        SetScreenSize()
+        ComPort1.PortName = "COM1"
+        ComPort2.PortName = "COM2"
+        For Each port As System.IO.Ports.SerialPort In {ComPort1, ComPort2}
+            Try
+                port.Open()
+            Catch
+                Display("T " & port.PortName & " Open")
+            End Try
+        Next
+        OSLock = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "OSLock", Nothing) = "1"
+        Dim users As Boolean = My.Computer.Registry.LocalMachine.OpenSubKey("Software\JallaVo\Password").ValueCount > 0
+        EnableLoginToolStripMenuItem.Visible = users
+        ToolStripMenuItem3.Visible = users
+        ToolStripMenuItem4.Visible = users
+        If My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "EnableLogin", Nothing) = "1" Then
+            EnableLoginToolStripMenuItem.Text = My.Resources.DisableSt
+            LockStationToolStripMenuItem.Visible = True
+        End If
+        ClosedSIDecode = True
+        Timer3.Enabled = True
+        Timer4.Enabled = True
+        Timer12.Enabled = CStr(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "AutoLaunch", Nothing)) <> ""
+    End Sub
+
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
 

@@ -28,6 +28,31 @@ Namespace My
             Reboot = 2
         End Enum
 
+        ''' <summary>
+        ''' Checks that the supply library is in place, creates the user's document folders and
+        ''' finds the drive that holds the internal image, before the bar is shown.
+        ''' </summary>
+        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs)
+            If Not My.Computer.FileSystem.FileExists(SupplyDLL) Then
+                SI_Error = True
+                MsgBox(My.Resources.NoFi & " SupplyDLL")
+            End If
+            ' The users' store: the user menus read its value count and expect the key.
+            My.Computer.Registry.LocalMachine.CreateSubKey("Software\JallaVo\Password").Close()
+            For Each dir As String In {MilDir, MySym, MyTemp, GPTemp}
+                Try
+                    My.Computer.FileSystem.CreateDirectory(dir)
+                Catch
+                    MsgBox(My.Resources.CouldNC & " " & dir.Substring(dir.IndexOf("My Documents")))
+                End Try
+            Next
+            For Each drv As IO.DriveInfo In IO.DriveInfo.GetDrives()
+                If drv.IsReady AndAlso My.Computer.FileSystem.FileExists(drv.Name.TrimEnd("\"c) & IntSDFile) Then
+                    My.Forms.TaltaLix.IntSDDrv = drv.Name.TrimEnd("\"c)
+                End If
+            Next
+        End Sub
+
         Private Sub MyApplication_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shutdown
             ' The flag is set before the write, so the device command is sent at most once per
             ' run, even if shutdown runs again.
