@@ -252,7 +252,7 @@ namespace oblavia.DraleZo {
         {
             // The file lives in the per-user data folder. When it is missing, a default copy is
             // written, but the controls keep their designer values for this run.
-            string configPath = Path.Combine(PathSupport.DraleZoDataPath, "uiConfig.xml");
+            string configPath = Path.Combine(PathSupport.DuraSuiteDataPath, "uiConfig.xml");
             if (File.Exists(configPath))
             {
                 //  Create an XML reader for this file.
@@ -517,7 +517,7 @@ namespace oblavia.DraleZo {
 
                     setStatusText(statusLabel, message);
                     // RecordNumber is zero-based, so record 0 is shown as 1.
-                    setStatusText(lblRecordNumber, string.Format(CultureInfo.CurrentCulture, Localizable.DisplayResultsNumberFormatted, (ma.RecordNumber + 1).ToString(CultureInfo.CurrentCulture)));
+                    setStatusText(lblRecordNumber, string.Format(CultureInfo.CurrentCulture, Localizable.DisplayResultsNumberFormatted, (ma.RecordNumber + 1).ToString(CultureInfo.CurrentCulture), ma.Total.ToString(CultureInfo.CurrentCulture)));
 
                 }
             } catch (Exception ex) {
@@ -920,6 +920,8 @@ namespace oblavia.DraleZo {
 
         #region GUI Controls
 
+        delegate void SetText(ToolStripStatusLabel c, String str);
+
         /// <summary>
         /// Settext delegate that sets the Main Form's statuslabel text to a new message.
         /// </summary>
@@ -1034,7 +1036,7 @@ namespace oblavia.DraleZo {
                                     if (activeModule.RecordTotal > 1)  //Make plural if bigger than 1
                                         message += "s";
                                     setStatusText(statusLabel, message);
-                                    setStatusText(lblRecordNumber, string.Format(CultureInfo.CurrentCulture, Localizable.DisplayResultsNumberFormatted, activeModule.RecordNumber.ToString(CultureInfo.CurrentCulture)));
+                                    setStatusText(lblRecordNumber, string.Format(CultureInfo.CurrentCulture, Localizable.DisplayResultsNumberFormatted, activeModule.RecordNumber.ToString(CultureInfo.CurrentCulture), activeModule.RecordTotal.ToString(CultureInfo.CurrentCulture)));
                                 } else if (calibrationToolStripMenuItem.Enabled) {
                                     setStatusText(statusLabel, String.Empty);
                                     setStatusText(lblRecordNumber, String.Empty);
@@ -1945,7 +1947,7 @@ namespace oblavia.DraleZo {
 
             #region Auto selection processing
             else {
-                SupplyC.Format supplyFormat = SupplyC.getFormat();
+                SupplyC.Format supplyFormat = (SupplyC.Format)SupplyC.getFormat();
                 // Auto selection needs supply data from SupplyC. With NoSupply nothing is chosen
                 // here, and the fallback below applies.
                 if (supplyFormat != SupplyC.Format.NoSupply) {
