@@ -13,8 +13,7 @@ namespace oblavia
 
         /// <summary>
         /// Puts the records in the order of the comparison; records that compare equal keep their
-        /// order. An exception thrown by the comparison reaches the caller as it is. Bound lists
-        /// are told to refresh.
+        /// order. Bound lists are told to refresh.
         /// </summary>
         public void Sort(Comparison<object> comparison)
         {
