@@ -1,0 +1,5 @@
+''' <summary>
+''' No Ethernet notice. Only Init's walk-through of the dialogs (Language Dialogs) shows it.
+''' </summary>
+Public Class NoEther
+End Class

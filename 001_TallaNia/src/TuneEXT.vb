@@ -1,0 +1,5 @@
+''' <summary>
+''' External tune notice. Only Init's walk-through of the dialogs (Language Dialogs) shows it.
+''' </summary>
+Public Class TuneEXT
+End Class
