@@ -51,6 +51,7 @@ namespace oblavia
             Controls.Add(lblPrompt);
             Controls.Add(txtValue);
             Controls.Add(buttons);
+            ActiveControl = txtValue;
         }
 
         private static Button NewButton(string text, DialogResult result)
