@@ -70,7 +70,8 @@ namespace oblavia
             m_DBPath = DatabaseFile;
         
             string thisAssemblyName = Assembly.GetCallingAssembly().GetName().FullName;
-            var rm =            new ResourceManager(typeof (mcLanlador).Namespace + "." + Assembly.GetCallingAssembly().GetName().Name + ".Properties.Resources", thisAssembly);
+            // The name is in the module's own resources, under the module's namespace.
+            var rm = new ResourceManager(GetType().Namespace + ".Properties.Resources", GetType().Assembly);
             try
             {
                 m_ModName = rm.GetString("modulename");
