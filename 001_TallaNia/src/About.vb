@@ -78,7 +78,9 @@ Public Class About
     End Sub
 
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' A disposed form cannot be shown again.
+        ' A disposed form cannot be shown again. Closed first, so the modal loop ends and the
+        ' bar is enabled again (under Mono a bare Dispose leaves it disabled).
+        Close()
         Dispose(True)
     End Sub
 
