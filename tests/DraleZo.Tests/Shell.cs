@@ -35,7 +35,7 @@ namespace DraleZo.Tests
             }
             // As Program.Main sets them before the window opens.
             GoogleAnalytics.AbstractHit.DefaultTrackingId = "UA-XXXXXXXX-X";
-            GoogleAnalytics.AbstractHit.DefaultApplicationName = "DuraSuite";
+            GoogleAnalytics.AbstractHit.DefaultApplicationName = "DraleZo";
             GoogleAnalytics.AbstractHit.DefaultApplicationVersion = typeof(frmPrinting).Assembly.GetName().Version;
             // A stored client id means the analytics opt-in question has been answered.
             oblavia.Properties.Settings.Default.AnalyticsClientId = Guid.NewGuid();

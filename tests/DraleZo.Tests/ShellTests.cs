@@ -25,7 +25,7 @@ namespace DraleZo.Tests
                 Assert.Contains("Test Module", shell.Get<ToolStripComboBox>("cboModules").Items.Cast<string>());
                 Assert.Equal("Load:/tmp/order.testlabel", shell.Calls[0]);
                 Assert.Equal(new[] { "GoToFirstRecord", "SetMode:Normal" }, shell.Calls.Skip(1).Take(2));
-                Assert.Equal("DuraSuite - Test Module", shell.Form.Text);
+                Assert.Equal(Application.ProductName + " - Test Module", shell.Form.Text);
                 Assert.Equal("Test label", shell.Form.MdiChildren.Single().Text);
                 Assert.Equal("X: 3 Y: 4", shell.Item("lblOffset").Text);
                 Assert.Equal("Found 3 records", shell.Status);
