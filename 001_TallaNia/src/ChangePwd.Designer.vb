@@ -48,6 +48,7 @@ Partial Class ChangePwd
         Me.TextBox2.ReadOnly = True
         Me.TextBox2.Size = New System.Drawing.Size(178, 20)
         Me.TextBox2.TabIndex = 1
+        Me.TextBox2.TabStop = False
         '
         'Label2
         '

@@ -28,11 +28,11 @@ Partial Class CustomMsgBox
         '
         'lbMessageBox
         '
-        Me.lbMessageBox.AutoSize = True
         Me.lbMessageBox.Location = New System.Drawing.Point(20, 20)
-        Me.lbMessageBox.MaximumSize = New System.Drawing.Size(360, 0)
         Me.lbMessageBox.Name = "lbMessageBox"
+        Me.lbMessageBox.Size = New System.Drawing.Size(360, 60)
         Me.lbMessageBox.TabIndex = 0
+        Me.lbMessageBox.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'btnOK
         '

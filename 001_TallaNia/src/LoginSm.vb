@@ -22,13 +22,14 @@ Public Class LoginSm
 
     ''' <summary>
     ''' Checks the boxes of a login form (this one or Login), shows the message and keeps the name
-    ''' of the user who logs in.
+    ''' of the user who logs in; the form then starts empty for the next one.
     ''' </summary>
     Friend Shared Function LogOn(ByVal UserBox As TextBox, ByVal PwdBox As TextBox, ByVal Msg As Label) As Boolean
         Msg.Text = Check(UserBox.Text, PwdBox.Text)
         PwdBox.Text = ""
         If Msg.Text <> "" Then Return False
         TaltaLix.UserLoginName = UserBox.Text
+        UserBox.Text = ""
         Return True
     End Function
 
