@@ -39,7 +39,7 @@ Partial Class ChangePwd
         Me.Label1.Location = New System.Drawing.Point(12, 16)
         Me.Label1.Name = "Label1"
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = "User name"
+        Me.Label1.Text = My.Resources.UserN
         '
         'TextBox2
         '
@@ -56,7 +56,7 @@ Partial Class ChangePwd
         Me.Label2.Location = New System.Drawing.Point(12, 46)
         Me.Label2.Name = "Label2"
         Me.Label2.TabIndex = 2
-        Me.Label2.Text = "New password"
+        Me.Label2.Text = My.Resources.NewP
         '
         'TextBox1
         '
@@ -72,7 +72,7 @@ Partial Class ChangePwd
         Me.Label3.Location = New System.Drawing.Point(12, 76)
         Me.Label3.Name = "Label3"
         Me.Label3.TabIndex = 4
-        Me.Label3.Text = "Retype password"
+        Me.Label3.Text = My.Resources.RetypeP
         '
         'TextBox3
         '

@@ -5,7 +5,7 @@ Public Class ChangePwd
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If TextBox1.Text <> TextBox3.Text Then
-            Label4.Text = My.Resources.RetypePM
+            Label4.Text = My.Resources.NewPM
         Else
             My.Computer.Registry.SetValue(LoginSm.PasswordKey, TextBox2.Text, TaltaLix.GetHash(TextBox1.Text))
             Label4.Text = ""

@@ -54,7 +54,7 @@ Partial Class Login
         Me.UsernameLabel.Location = New System.Drawing.Point(16, 18)
         Me.UsernameLabel.Name = "UsernameLabel"
         Me.UsernameLabel.TabIndex = 0
-        Me.UsernameLabel.Text = "User name"
+        Me.UsernameLabel.Text = My.Resources.UserN
         '
         'UsernameTextBox
         '
@@ -69,7 +69,7 @@ Partial Class Login
         Me.PasswordLabel.Location = New System.Drawing.Point(16, 48)
         Me.PasswordLabel.Name = "PasswordLabel"
         Me.PasswordLabel.TabIndex = 2
-        Me.PasswordLabel.Text = "Password"
+        Me.PasswordLabel.Text = My.Resources.Password
         '
         'PasswordTextBox
         '

@@ -37,7 +37,7 @@ Partial Class LoginCtl
         Me.UsernameLabel.Location = New System.Drawing.Point(12, 16)
         Me.UsernameLabel.Name = "UsernameLabel"
         Me.UsernameLabel.TabIndex = 0
-        Me.UsernameLabel.Text = "User name"
+        Me.UsernameLabel.Text = My.Resources.UserN
         '
         'UsernameTextBox
         '
@@ -52,7 +52,7 @@ Partial Class LoginCtl
         Me.PasswordLabel.Location = New System.Drawing.Point(12, 46)
         Me.PasswordLabel.Name = "PasswordLabel"
         Me.PasswordLabel.TabIndex = 2
-        Me.PasswordLabel.Text = "Password"
+        Me.PasswordLabel.Text = My.Resources.Password
         '
         'PasswordTextBox
         '

@@ -39,7 +39,7 @@ Partial Class LoginForm2
         Me.Label1.Location = New System.Drawing.Point(12, 16)
         Me.Label1.Name = "Label1"
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = "User name"
+        Me.Label1.Text = My.Resources.UserN
         '
         'TextBox1
         '
@@ -54,7 +54,7 @@ Partial Class LoginForm2
         Me.Label2.Location = New System.Drawing.Point(12, 46)
         Me.Label2.Name = "Label2"
         Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Password"
+        Me.Label2.Text = My.Resources.Password
         '
         'TextBox2
         '
@@ -70,7 +70,7 @@ Partial Class LoginForm2
         Me.Label3.Location = New System.Drawing.Point(12, 76)
         Me.Label3.Name = "Label3"
         Me.Label3.TabIndex = 4
-        Me.Label3.Text = "Retype password"
+        Me.Label3.Text = My.Resources.RetypeP
         '
         'TextBox3
         '
