@@ -1,7 +1,8 @@
 // STAND-IN, not the real library: SQL Server Compact (System.Data.SqlServerCe) has no Linux build
 // and no package here. This small replacement hands every call on to System.Data.SQLite, so a
 // ".sdf" file is an SQLite database. Only the members the suite calls (cDBSQLCE, ZalleRel, the GHS
-// core) exist; two SQL CE spellings that cDBSQLCE sends are rewritten to SQLite's.
+// core) exist; two SQL CE spellings that cDBSQLCE sends are rewritten to SQLite's. As with SQL CE,
+// opening a file that does not exist fails (SqlCeEngine.CreateDatabase makes one).
 using System.Collections;
 using System.Data.Common;
 using System.Data.SQLite;
@@ -11,12 +12,22 @@ namespace System.Data.SqlServerCe
 {
     public class SqlCeException : DbException
     {
-        public SqlCeException(string message, Exception inner) : base(message, inner) { }
+        internal const int FileNotFound = 25046, DatabaseCorrupted = 25017;
+
+        public SqlCeException(string message, Exception inner, int nativeError) : base(message, inner) { NativeError = nativeError; }
+
+        /// <summary>SQL CE's number for the two errors its callers tell apart, else SQLite's result code.</summary>
+        public int NativeError { get; private set; }
 
         internal static T Run<T>(Func<T> call)
         {
             try { return call(); }
-            catch (SQLiteException e) { throw new SqlCeException(e.Message, e); }
+            catch (SQLiteException e)
+            {
+                int code = e.ResultCode == SQLiteErrorCode.NotADb || e.ResultCode == SQLiteErrorCode.Corrupt ? DatabaseCorrupted
+                    : e.ResultCode == SQLiteErrorCode.CantOpen ? FileNotFound : (int)e.ResultCode;
+                throw new SqlCeException(e.Message, e, code);
+            }
         }
     }
 
@@ -29,7 +40,7 @@ namespace System.Data.SqlServerCe
         {
             string path = new SQLiteConnectionStringBuilder(LocalConnectionString).DataSource;
             if (File.Exists(path))
-                throw new SqlCeException("The database file already exists: " + path, null);
+                throw new SqlCeException("The database file already exists: " + path, null, 0);
             SQLiteConnection.CreateFile(path);
         }
 
@@ -49,7 +60,13 @@ namespace System.Data.SqlServerCe
         public override ConnectionState State { get { return Inner.State; } }
         public override void ChangeDatabase(string databaseName) { Inner.ChangeDatabase(databaseName); }
         public override void Close() { Inner.Close(); }
-        public override void Open() { SqlCeException.Run(() => { Inner.Open(); return 0; }); }
+        public override void Open()
+        {
+            string path = new SQLiteConnectionStringBuilder(ConnectionString).DataSource;
+            if (!File.Exists(path))
+                throw new SqlCeException("The database file cannot be found: " + path, null, SqlCeException.FileNotFound);
+            SqlCeException.Run(() => { Inner.Open(); return 0; });
+        }
         public new SqlCeTransaction BeginTransaction() { return BeginTransaction(IsolationLevel.Serializable); }
         public new SqlCeTransaction BeginTransaction(IsolationLevel level) { return new SqlCeTransaction(this, Inner.BeginTransaction(level)); }
         protected override DbTransaction BeginDbTransaction(IsolationLevel level) { return BeginTransaction(level); }

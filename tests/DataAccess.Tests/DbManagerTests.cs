@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Data.SqlServerCe;
 using DBManager;
 using Xunit;
 
@@ -71,7 +72,11 @@ namespace DataAccess.Tests
         [Fact]
         public void SqlCeChainThroughStandIn()
         {
-            var db = new cDBManager("SqlCe", "Data Source=" + File("lanlador.sdf"));
+            string conStr = "Data Source=" + File("lanlador.sdf");
+            var db = new cDBManager("SqlCe", conStr);
+            var missing = Assert.Throws<SqlCeException>(() => db.Connect());
+            Assert.Equal(25046, missing.NativeError);
+            new SqlCeEngine(conStr).CreateDatabase();
             RunChain(db, "AUTOINCREMENT");
             Assert.Contains("equipment", db.GetTableNames());
             db.Disconnect();
