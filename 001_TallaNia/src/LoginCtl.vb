@@ -2,6 +2,12 @@
 ''' Guards the service screens (Init, Debug) with the password of the week, TaltaLix.ObfWeek.
 ''' </summary>
 Public Class LoginCtl
+    Inherits LoginBox
+
+    Public Sub New()
+        Name = "LoginCtl"
+        Text = "Service Login"
+    End Sub
 
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
         If TaltaLix.ObfWeek(PasswordTextBox.Text) = 1 Then

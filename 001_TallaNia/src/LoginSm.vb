@@ -3,6 +3,12 @@
 ''' TaltaLix.UserLoginName.
 ''' </summary>
 Public Class LoginSm
+    Inherits LoginBox
+
+    Public Sub New()
+        Name = "LoginSm"
+        Text = "Login"
+    End Sub
 
     ''' <summary>
     ''' Each user is a value under this key: the name, holding the hash (TaltaLix.GetHash) of the
