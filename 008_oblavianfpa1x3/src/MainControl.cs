@@ -10,7 +10,7 @@ using oblavia.nfpa1x3.Properties;
 
 namespace oblavia.nfpa1x3
 {
-    public class MainControl : oblavia.nfpanoimages.mcNfpa
+    public class MainControl : oblavia.mcNfpa
     {
         /// <summary>
         /// The primary instantiator for MainControl.

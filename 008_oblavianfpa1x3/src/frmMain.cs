@@ -11,7 +11,7 @@ namespace oblavia.nfpa1x3
 	/// <summary>
 	/// Summary description for frmMain.
 	/// </summary>
-	public class frmMain : oblavia.nfpanoimages.frmNfpa
+	public class frmMain : oblavia.frmNfpa
 	{
 		private SvgImage m_BackgroundSvg;
 		private System.ComponentModel.IContainer components;
