@@ -383,6 +383,7 @@ namespace oblavia
 					// setLabelData writes the record values into lblName, lblCAS and
 					// lblSignalWord. The captions below replace them for edit mode.
 					setLabelData();
+					setValues();
 					
 					lblName.Text = "Chemical Name:";
 					lblCAS.Text = "CAS #";

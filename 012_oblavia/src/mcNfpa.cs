@@ -937,9 +937,9 @@ namespace oblavia
 		{
 			DialogResult result = DialogResult.Yes;
 			bool success = true;
-			// The prompt appears only for unsaved edits outside New mode. Because the dialog is
+			// The prompt appears only for unsaved work in Edit or New mode. Because the dialog is
 			// YesNo, result never becomes Cancel, and declining still switches mode.
-			if (!m_Saved && (m_Form.CurrentMode != DisplayMode.New))
+			if (!m_Saved && (m_Form.CurrentMode != DisplayMode.Display))
 			{
 				result = MessageBox.Show(Localizable.SaveChangesPrompt,
 					ModuleName, MessageBoxButtons.YesNo);
