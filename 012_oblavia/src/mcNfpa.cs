@@ -887,10 +887,6 @@ namespace oblavia
 			bool sus = false;
 			string startName = m_Form.ChemicalName;
 			string newName = m_Form.txtName.Text;
-			DataRow[] dr = m_ChemicalIds.Select(
-				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",
-				MonoSupport.IsRunningOnMono ? MonoSupport.EscapeCharsForRowFilter(newName) : newName.Replace("'", "''")));
-
 			//added frmSaveRecordAs for new chemical name
 			frmSaveRecordAs frm = new frmSaveRecordAs();
 			frm.RecordName = newName;
@@ -906,6 +902,10 @@ namespace oblavia
 			}
 			// Disposed only on the OK path. A cancel returns before this line.
 			frm.Dispose();
+			// The name is looked up once the user has given it.
+			DataRow[] dr = m_ChemicalIds.Select(
+				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",
+				MonoSupport.IsRunningOnMono ? MonoSupport.EscapeCharsForRowFilter(newName) : newName.Replace("'", "''")));
 			nfpa tlbl = m_Form.getLabel();
 			if (m_Form.CurrentMode == DisplayMode.New)
 			{
