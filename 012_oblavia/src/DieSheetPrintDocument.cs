@@ -81,8 +81,11 @@ namespace oblavia
             {
                 if (MonoSupport.IsRunningOnMono && !PrintController.IsPreview)
                 {
-                    // Under Mono, non-preview output uses a factor of 0.72.
-                    e.Graphics.SetTranslateFactor(0.72f);
+                    // Mono's print surface draws coordinates in points whatever the page unit and
+                    // scales translations by the unit; in points both agree, and the scale turns
+                    // 1/100 inch into points.
+                    e.Graphics.PageUnit = GraphicsUnit.Point;
+                    e.Graphics.ScaleTransform(0.72f, 0.72f);
                 }
 
                 int cellIndex = m_CurrentPage * DieSheet.Dies.Count;

@@ -704,13 +704,13 @@ namespace oblavia
 				Graphics g = e.Graphics;
 				if (MonoSupport.IsRunningOnMono && !m_IsPreview)
 				{
-					g.SetTranslateFactor(0.72f);
-					g.TranslateTransform(0, e.PageBounds.Height*MonoSupport.TranslateCorrection, MatrixOrder.Prepend);
+					// Mono's print surface draws coordinates in points whatever the page unit, and
+					// scales translations by the unit; in points both agree, and the scale turns
+					// the label's 1/100 inch into points.
+					g.PageUnit = GraphicsUnit.Point;
+					g.ScaleTransform(0.72f, 0.72f);
 				}
-                else
-                {
-                    g.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
-                }
+                g.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
 				// Mono gets no automatic landscape, because SetupPrintDocument sets Landscape only
 				// off Mono, so the page is turned here. With Prepend, points are rotated first and
 				// translated second. A point rotated by -90 degrees lands above the page and is
