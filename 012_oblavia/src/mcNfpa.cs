@@ -24,7 +24,7 @@ namespace oblavia
 		[DllImportAttribute("user32.dll", EntryPoint="GetKeyState")]
 		private static extern short GetKeyState(int keyCode);
 
-		static Dictionary<string, SearchDelegate> SearchMethods = null;
+		Dictionary<string, SearchDelegate> SearchMethods = null;
 
 		[FlagsAttribute]
 		private enum KeyStates
