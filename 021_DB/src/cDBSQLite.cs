@@ -286,7 +286,16 @@ namespace DB {
         {
             get
             {
-                return (m_DataCon.State == ConnectionState.Open);
+                // The finalizers of the data sources and modules ask this at exit, when the
+                // connection may have been finalized already; it is then closed.
+                try
+                {
+                    return (m_DataCon.State == ConnectionState.Open);
+                }
+                catch (ObjectDisposedException)
+                {
+                    return false;
+                }
             }
         }
         /// <summary>
