@@ -259,7 +259,9 @@ namespace oblavia.nfpa6x9
             this.lblSignalWord.AutoSize = false;
             this.lblSignalWord.Font = new System.Drawing.Font("Arial", 21F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.lblSignalWord.Location = new System.Drawing.Point(3, 130);
-            this.lblSignalWord.Size = new System.Drawing.Size(386, 31);
+            // Mono draws no line of a label's text that is taller than the label; a 21 pt line
+            // needs 33.
+            this.lblSignalWord.Size = new System.Drawing.Size(386, 33);
             // 
             // lblCAS
             // 
