@@ -81,11 +81,7 @@ namespace oblavia
             {
                 if (MonoSupport.IsRunningOnMono && !PrintController.IsPreview)
                 {
-                    // Mono's print surface draws coordinates in points whatever the page unit and
-                    // scales translations by the unit; in points both agree, and the scale turns
-                    // 1/100 inch into points.
-                    e.Graphics.PageUnit = GraphicsUnit.Point;
-                    e.Graphics.ScaleTransform(0.72f, 0.72f);
+                    MonoSupport.PrintInPoints(e.Graphics);
                 }
 
                 int cellIndex = m_CurrentPage * DieSheet.Dies.Count;

@@ -49,6 +49,17 @@ namespace oblavia
             g.TranslateTransform( dx * TranslateCorrection, dy * TranslateCorrection, order );
         }
 
+        /// <summary>
+        /// Mono's print surface draws coordinates in points whatever the page unit, and scales
+        /// only translations by the unit. In points both agree, and the scale turns the labels'
+        /// 1/100 inch into points.
+        /// </summary>
+        public static void PrintInPoints( System.Drawing.Graphics g )
+        {
+            g.PageUnit = System.Drawing.GraphicsUnit.Point;
+            g.ScaleTransform( 0.72f, 0.72f );
+        }
+
 		/// <summary>
 		/// Returns true if we're running on Mono.
 		/// </summary>

@@ -704,11 +704,7 @@ namespace oblavia
 				Graphics g = e.Graphics;
 				if (MonoSupport.IsRunningOnMono && !m_IsPreview)
 				{
-					// Mono's print surface draws coordinates in points whatever the page unit, and
-					// scales translations by the unit; in points both agree, and the scale turns
-					// the label's 1/100 inch into points.
-					g.PageUnit = GraphicsUnit.Point;
-					g.ScaleTransform(0.72f, 0.72f);
+					MonoSupport.PrintInPoints(g);
 				}
                 g.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
 				// Mono gets no automatic landscape, because SetupPrintDocument sets Landscape only
