@@ -58,7 +58,13 @@ namespace DraleZo.Tests
 
         private string Sqlite(string input, string query = "")
         {
-            ProcessStartInfo start = new ProcessStartInfo("sqlite3", "\"" + m_Db + "\"" + (query == "" ? "" : " \"" + query + "\""))
+            return Run("sqlite3", "\"" + m_Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
+        }
+
+        /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
+        private static string Run(string program, string arguments, string input = "")
+        {
+            ProcessStartInfo start = new ProcessStartInfo(program, arguments)
             { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
             using (Process p = Process.Start(start))
             {
@@ -84,11 +90,6 @@ namespace DraleZo.Tests
             Assert.Equal(name, ((mcNfpa)Module).RecordName);
         }
 
-        private static T Control<T>(object form, string field)
-        {
-            return (T)typeof(frmNfpa).GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
-        }
-
         [Fact]
         public void ModuleOpensItsDatabaseBrowsesAndAsksToSaveOnlyUnsavedEdits()
         {
@@ -109,7 +110,7 @@ namespace DraleZo.Tests
         {
             Find("Sulfuric Acid");
             Click("btnEdit_Click");
-            Control<NumericUpDown>(Module.MainForm, "nudFire").UpButton();
+            ((NumericUpDown)Shell.Field(Module.MainForm, "nudFire")).UpButton();
             Click("btnSave_Click");
             Assert.Equal("Saved!", m_Shell.Status);
             Assert.Equal("1|1", Sqlite("", "SELECT c.fire_rating, r.specific_rating_id FROM chemicals c JOIN chemicals_specific_ratings r USING (chemical_id) WHERE chem_name = 'Sulfuric Acid'"));
@@ -142,9 +143,7 @@ namespace DraleZo.Tests
             Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1))) != null, 30000);
             Assert.NotNull(pdf);
             Shell.Pump(() => false, 1000);
-            ProcessStartInfo start2 = new ProcessStartInfo("pdftotext", "-bbox \"" + pdf + "\" -") { UseShellExecute = false, RedirectStandardOutput = true };
-            string html;
-            using (Process p = Process.Start(start2)) { html = p.StandardOutput.ReadToEnd(); p.WaitForExit(); }
+            string html = Run("pdftotext", "-bbox \"" + pdf + "\" -");
             Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
             // The page is 6 x 9 inches, turned so that the 9 x 6 label reads across it.
             Assert.Equal(new[] { "432.000000", "648.000000" }, new[] { page.Groups[1].Value, page.Groups[2].Value });
