@@ -171,7 +171,7 @@ namespace oblavia.lanlador6x9 {
         return true;
       }
       else {
-        MessageBox.Show(oblavia.lanlador6x9.Localizable.EquipmentNameError, mc.ModuleName, MessageBoxButtons.OK);
+        MessageBox.Show(oblavia.Localizable.EquipmentNameError, mc.ModuleName, MessageBoxButtons.OK);
       }
       return false;
     }

@@ -156,7 +156,7 @@ namespace oblavia.lanlador4x6b
             PrintFlashProtectionGroup(label, g);
 
             //Single row CATEGORY RATING (on the right)
-            if (label.ShowCategory != ShowCategory.None)
+            if (label.ShowCategory != 0)
             {
                 SizeF gTagTwoPPE1 = g.MeasureString(lblPPEChecks.Text, lblPPEChecks.Font);
                 SizeF gTagTwoPPE2 = g.MeasureString(label.MinArcRatingPPE, lblPPECategory.Font);
