@@ -1452,9 +1452,9 @@ namespace oblavia
             txtVac.Visible = true;
             txtCondition.Visible = true;
             cmbVacShock.Visible = true;
-            // Index 0 is the DC entry, so each switch into edit mode starts the AC/DC choice at
-            // DC.
-            cmbVacShock.SelectedIndex = 0;
+            // Index 0 is the DC entry and 1 the AC entry: an edited label keeps its own choice,
+            // a new one starts at DC.
+            cmbVacShock.SelectedIndex = currentMode == DisplayMode.Edit ? currentLabel.IsAC : 0;
             toolStripButtonIncidentEnergy.Enabled = true;
             toolStripButtonShowCategory.Enabled = true;
             if (toolStripButtonShowCategory.Checked == true)
@@ -2392,7 +2392,7 @@ namespace oblavia
 
             printControl(g, lblShockProtection, lblShockProtection.Text);
             string strLabel = string.Empty;
-            if (Convert.ToBoolean(currentLabel.IsAC))
+            if (Convert.ToBoolean(label.IsAC))
             {
                 strLabel = mc.StringTable["vacshockhazardwhen"].ToString();
                 if (strLabel.Contains("[value]"))

@@ -242,9 +242,9 @@ namespace oblavia
             //save the current work
             if (m_Form.currentMode == DisplayMode.Edit)
             {
-                //The user wants to change the equipment ID
-                //of the label, so check for that
-                if (m_Form.EquipmentID == String.Empty || m_Form.getLabel().EquipmentID != m_Form.EquipmentID)
+                //A changed equipment ID renames the record being edited,
+                //which is found by its old ID
+                if (m_Form.EquipmentID == String.Empty)
                 {
                     success = saveRecord(null, m_Form.getLabel());
                 }
@@ -1311,8 +1311,8 @@ namespace oblavia
                     }
                     if (m_EquipmentIds.DefaultView.Count > 0)
                     {
-                        Hashtable record_ht = m_LanladorDataManager.SingleRowQueryHT(m_LanladorDataManager.equipment, m_LanladorDataManager.equipmentid, "like",
-                                                                         m_EquipmentIds.DefaultView[i][m_LanladorDataManager.equipment_id]);
+                        Hashtable record_ht = m_LanladorDataManager.SingleRowQueryHT(m_LanladorDataManager.equipment, m_LanladorDataManager.equipment_id, "equals",
+                                                                         m_EquipmentIds.DefaultView[0][m_LanladorDataManager.equipment_id]);
                         if (record_ht != null)
                         {
                             fillLabelData(record, record_ht);
@@ -1380,6 +1380,8 @@ namespace oblavia
         public void LoadLanguage(string languageName)
         {
             m_LanladorDataManager.LoadLanguage(languageName, m_HTStringTable);
+            // The module keeps the default language in its own settings, where DefaultLanguage reads it.
+            setDefaultLanguage = languageName;
         }
 
         private void getRecord(string str)

@@ -75,7 +75,7 @@ namespace oblavia.lanlador4x6b
         {
             get
             {
-                return "English";
+                return Settings.Default.defaultLanguage;
             }
         }
 

@@ -179,7 +179,7 @@ namespace oblavia.lanlador4x6b
             // Each template has "[value]" replaced by the voltage, or the voltage is put in front
             // of it. For example "shock hazard when" with VAC "480" gives "480 shock hazard when"
             // followed by the condition.
-            if (System.Convert.ToBoolean(currentLabel.IsAC))
+            if (System.Convert.ToBoolean(label.IsAC))
             {
                 tempstring = mc.StringTable["vacshockhazardwhen"].ToString();
                 if (tempstring.Contains("[value]"))
