@@ -96,12 +96,9 @@ namespace oblavia.lanlador6x9 {
         // Only real Mono printing takes the scaled path. Mono preview uses the same transform as
         // Windows.
         if (MonoSupport.IsRunningOnMono && !m_IsPreview) {
-          //https://github.com/mono/mono/blob/master/mcs/class/System.Drawing/System.Drawing/Graphics.cs#L1290
-          e.Graphics.SetTranslateFactor(0.72f);
-          e.Graphics.TranslateTransform(0,e.PageBounds.Height * MonoSupport.TranslateCorrection,MatrixOrder.Prepend);
-        } else {
-          e.Graphics.TranslateTransform(0f,e.PageBounds.Height, MatrixOrder.Prepend);
+          MonoSupport.PrintInPoints(e.Graphics);
         }
+        e.Graphics.TranslateTransform(0f,e.PageBounds.Height, MatrixOrder.Prepend);
         e.Graphics.RotateTransform(-90f, MatrixOrder.Prepend);
       }
       // Prepended after the rotation, so the offsets move the drawing along the label's own axes.

@@ -1311,8 +1311,12 @@ namespace oblavia
                 }
             }
 
+            // The preview swaps in its own print controller (Mono keeps it), so the one that prints
+            // is put back for the labels printed after the preview.
+            PrintController printController = pDoc.PrintController;
             pPDlg.Document = pDoc;
             pPDlg.ShowDialog();
+            pDoc.PrintController = printController;
         }
         #endregion
 

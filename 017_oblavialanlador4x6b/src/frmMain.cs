@@ -105,15 +105,12 @@ namespace oblavia.lanlador4x6b
             // = 600, the label corner (600, 0) maps to the page origin.
             if (!e.PageSettings.Landscape)
             {
-                // Only Mono, when not previewing, scales the shift with its own factor and
-                // MonoSupport.TranslateCorrection. Preview and .NET use the plain page height.
+                // Only Mono, when not previewing, draws in points, as its print surface needs.
                 if (MonoSupport.IsRunningOnMono && !m_IsPreview)
                 {
-                    e.Graphics.SetTranslateFactor(0.72f);
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height * System.Convert.ToSingle(MonoSupport.TranslateCorrection), System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                    MonoSupport.PrintInPoints(e.Graphics);
                 }
-                else
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 e.Graphics.RotateTransform(-90, System.Drawing.Drawing2D.MatrixOrder.Prepend);
             }
             // This uses the default Prepend order, so the calibration offsets move along the

@@ -116,13 +116,9 @@ namespace oblavia.lanlador7x10
             {
                 if (MonoSupport.IsRunningOnMono && !m_IsPreview)
                 {
-                    e.Graphics.SetTranslateFactor(0.72f);
-                    e.Graphics.TranslateTransform(0, (e.PageBounds.Height * MonoSupport.TranslateCorrection), System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                    MonoSupport.PrintInPoints(e.Graphics);
                 }
-                else
-                {
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
-                }
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 
                 e.Graphics.RotateTransform(-90, System.Drawing.Drawing2D.MatrixOrder.Prepend);
             }
