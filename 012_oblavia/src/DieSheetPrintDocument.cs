@@ -79,6 +79,8 @@ namespace oblavia
         {
             if (DieSheet != null)
             {
+                // Mono hands every page the same graphics, so each page undoes its own setup.
+                GraphicsState pageState = e.Graphics.Save();
                 if (MonoSupport.IsRunningOnMono && !PrintController.IsPreview)
                 {
                     MonoSupport.PrintInPoints(e.Graphics);
@@ -120,6 +122,7 @@ namespace oblavia
                     cellIndex++;
 
                 } while (cellIndex % DieSheet.Dies.Count != 0);
+                e.Graphics.Restore(pageState);
 
                 // Printing stops at ToPage even if the handler asks for more pages.
                 e.HasMorePages = e.HasMorePages && m_CurrentPage < PrinterSettings.ToPage - 1;

@@ -587,7 +587,8 @@ namespace oblavia
 			lbl.AutoEllipsis = true;
 			lbl.Text = cmbCustomName.Text;
 			nudCount.Anchor = AnchorStyles.Left;
-			nudCount.AutoSize = true;
+			// A set width, as Mono sizes an auto-sized counter down to nothing in the table.
+			nudCount.Width = 60;
 			btnDelete.AutoSizeMode = AutoSizeMode.GrowAndShrink;
 			// With DataSourceUpdateMode.Never, Copies changes only through the explicit WriteValue
 			// in nudCustomEntry_ValueChanged.
