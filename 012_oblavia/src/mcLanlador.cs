@@ -1495,15 +1495,10 @@ namespace oblavia
         /// <returns>The name of the new language</returns>
         public string NewLanguage()
         {
-            var ppe = GetPPEItems();
-            for (var i = 0; i < ppe.Count; i++)
-            {
-                // PPE items are passed through the current string table so the language editor
-                // shows their translated text. An item with no entry in the table makes this line
-                // throw.
-                ppe[i] = m_HTStringTable[ppe[i]].ToString();
-            }
-            var lf = new frmLanladorLanguage(ppe);
+            // The editor gets the PPE names as keys and a copy of the loaded table, so a new
+            // language starts as a copy of it.
+            var lf = new frmLanladorLanguage(GetPPEItems());
+            lf.LangTable = (Hashtable) m_HTStringTable.Clone();
             if (lf.ShowDialog() == DialogResult.OK)
             {
                 // A save result of -1 (cancelled, read-only or a default language) reopens the
