@@ -12,6 +12,12 @@ namespace oblavia
             Filter				=   ".mdb Access Database|*.mdb";
 		}
 
+        // The wizard asks with the header flag; a database's tables always name their columns.
+        public override bool loadData(bool columnHeaders)
+        {
+            return loadData();
+        }
+
         public override bool loadData()
         {
             try

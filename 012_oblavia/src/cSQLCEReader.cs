@@ -15,5 +15,11 @@ namespace oblavia
         {
             return false;
         }
+
+        // The wizard asks with the header flag; a database's tables always name their columns.
+        public override bool loadData(bool columnHeaders)
+        {
+            return loadData();
+        }
 	}
 }
