@@ -1007,9 +1007,10 @@ namespace oblavia
                             m_LanladorDataManager.InsertPPE( lbl );
 
                             //Update the grid view in memory (generates less database queries)
-
-                            m_EquipmentIds.DefaultView[m_RecordNumber][m_LanladorDataManager.equipmentid] = lbl.EquipmentID;
-                            m_EquipmentIds.DefaultView[m_RecordNumber][m_LanladorDataManager.project] = (lbl.Project);
+                            //The row is held first: a new ID can take it out of a searched view.
+                            DataRow row = m_EquipmentIds.DefaultView[m_RecordNumber].Row;
+                            row[m_LanladorDataManager.equipmentid] = lbl.EquipmentID;
+                            row[m_LanladorDataManager.project] = (lbl.Project);
                         }
                     }
                     else

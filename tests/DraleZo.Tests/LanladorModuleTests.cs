@@ -1,0 +1,297 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Diagnostics;
+using System.IO;
+using System.IO.Compression;
+using System.Linq;
+using System.Reflection;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using oblavia;
+using oblavia.DraleZo;
+using Xunit;
+
+namespace DraleZo.Tests
+{
+    /// <summary>
+    /// The shell's jobs on the real arc-flash 6x9 module, built into bin/modules, on a database
+    /// made from the lanlador.sql that the suite ships. Message boxes that come up are noted and
+    /// answered with m_Answer (No unless a test says otherwise).
+    /// </summary>
+    public class LanladorModuleTests : IDisposable
+    {
+        private static readonly string Repo = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", ".."));
+        private readonly string m_Db = Path.Combine(Path.GetTempPath(), "lanlador-" + Guid.NewGuid().ToString("N") + ".db");
+        private readonly string m_Module = Path.Combine(Shell.ModulesDir, "oblavia.lanlador6x9.dll");
+        private readonly List<string> m_Boxes = new List<string>();
+        private readonly Timer m_BoxWatch = new Timer { Interval = 100 };
+        private readonly Shell m_Shell;
+        private readonly object m_Settings;
+        private DialogResult m_Answer = DialogResult.No;
+
+        public LanladorModuleTests()
+        {
+            Sqlite(File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "lanlador.sql")));
+            Directory.CreateDirectory(Shell.ModulesDir);
+            File.Copy(Path.Combine(Repo, "bin", "modules", "oblavia.lanlador6x9.dll"), m_Module, true);
+            // The module opens the database its settings name; the shell loads the same file.
+            Type settings = Assembly.LoadFile(m_Module).GetType("oblavia.lanlador6x9.Properties.Settings");
+            m_Settings = settings.GetProperty("Default").GetValue(null);
+            settings.GetProperty("dbPath").SetValue(m_Settings, m_Db);
+            settings.GetProperty("UpgradeRequired").SetValue(m_Settings, false);
+            settings.GetProperty("defaultLanguage").SetValue(m_Settings, "English");
+
+            m_BoxWatch.Tick += delegate
+            {
+                foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f.Visible && f.GetType().Name == "MessageBoxForm").ToList())
+                {
+                    m_Boxes.Add(string.Join(" ", box.Controls.Cast<Control>().Select(c => c.Text)) + box.Text);
+                    box.DialogResult = m_Answer;
+                }
+            };
+            m_BoxWatch.Start();
+            Shell.Answer<frmSplash>(picker =>
+            {
+                ((ListView)Shell.Field(picker, "lvModules")).Items.Cast<ListViewItem>().Single(i => i.Text == "Arc Flash 6x9").Selected = true;
+                picker.DialogResult = DialogResult.OK;
+            });
+            m_Shell = new Shell(new string[0]);
+        }
+
+        private mcLanlador Module { get { return m_Shell.Get<mcLanlador>("activeModule"); } }
+        private frmLanlador Form { get { return (frmLanlador)Module.MainForm; } }
+        private string Shown { get { return Form.CurrentLabel.EquipmentID; } }
+
+        private T Control<T>(string field) where T : class
+        {
+            return typeof(frmLanlador).GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Form) as T;
+        }
+
+        private string Sqlite(string input, string query = "")
+        {
+            return Run("sqlite3", "\"" + m_Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
+        }
+
+        /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
+        private static string Run(string program, string arguments, string input = "")
+        {
+            ProcessStartInfo start = new ProcessStartInfo(program, arguments)
+            { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
+            using (Process p = Process.Start(start))
+            {
+                p.StandardInput.Write(input);
+                p.StandardInput.Close();
+                string output = p.StandardOutput.ReadToEnd().Trim();
+                p.WaitForExit();
+                return output;
+            }
+        }
+
+        private void Click(string handler)
+        {
+            m_Shell.Call(handler, null, EventArgs.Empty);
+            Shell.Pump(() => false, 300);
+        }
+
+        private void Find(string name)
+        {
+            SearchBox searchBox = m_Shell.Get<SearchBox>("searchBox");
+            searchBox.Text = name;
+            m_Shell.Call("searchBox_SearchTextChanged", searchBox, EventArgs.Empty);
+            Assert.Equal(name, Shown);
+        }
+
+        [Fact]
+        public void ModuleBrowsesAndSearchesByEquipmentIdAndProject()
+        {
+            Assert.Equal("Found 5 records", m_Shell.Status);
+            Assert.Equal("MCC-101", Shown);
+            Click("btnNextRecord_Click");
+            Assert.Equal("PNL-2A", Shown);
+            // "*" searches inside the ID, not only at its start.
+            Assert.Equal(new[] { "UPS-DC1" }, Module.SearchDatabase("*DC", Localizable.LanladorSearchEquipmentId));
+            Module.ClearSearchResults();
+            ToolStripComboBox projects = Control<ToolStripComboBox>("cboProjects");
+            projects.SelectedItem = "Substation East";
+            Shell.Pump(() => false, 300);
+            Assert.Equal("Results: 1 / 2", m_Shell.RecordText);
+            Click("btnNextRecord_Click");
+            Assert.Equal("UPS-DC1", Shown);
+            // Back to all projects, the search view holds every record again.
+            projects.SelectedIndex = 0;
+            Shell.Pump(() => false, 300);
+            Assert.Equal("Results: 1 / 5", m_Shell.RecordText);
+        }
+
+        [Fact]
+        public void EditingTheEquipmentIdRenamesTheRecordAndKeepsItsVoltageKind()
+        {
+            Find("PNL-2A");
+            Click("btnEdit_Click");
+            Control<TextBox>("txtEquipmentid").Text = "PNL-2B";
+            Control<TextBox>("txtCategory").Text = "2";
+            Click("btnSave_Click");
+            Assert.True("Saved!" == m_Shell.Status, string.Join(";", m_Boxes));
+            Assert.Equal("5|PNL-2B|2|1", Sqlite("", "SELECT (SELECT count(*) FROM equipment), equipmentid, hazard_risk_category, is_ac FROM equipment WHERE equipment_id = 2"));
+            Assert.Empty(m_Boxes);
+        }
+
+        [Fact]
+        public void NewLabelIsSavedWithItsPpeAndDeleted()
+        {
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "GEN-7";
+            Control<TextBox>("txtCategory").Text = "1";
+            ListView ppe = Control<ListView>("listViewPPE");
+            ppe.Items.Cast<ListViewItem>().Single(i => i.Text == "Hard hat").Checked = true;
+            Click("btnSave_Click");
+            Assert.Equal("Saved!", m_Shell.Status);
+            Assert.Equal("hard_hat", Sqlite("", "SELECT p.ppe_name FROM equipment e JOIN equipment_ppe USING (equipment_id) JOIN ppe p USING (ppe_id) WHERE e.equipmentid = 'GEN-7'"));
+            Find("GEN-7");
+            m_Answer = DialogResult.Yes;
+            Click("btnDelete_Click");
+            Assert.Equal("0", Sqlite("", "SELECT count(*) FROM equipment WHERE equipmentid = 'GEN-7'"));
+        }
+
+        [Fact]
+        public void ANewLanguageStartsAsACopyIsSavedWithItsPpeTextsAndDeleted()
+        {
+            Shell.Answer<frmLanladorLanguage>(editor =>
+            {
+                ((TextBox)Shell.Field(editor, "txtLanguageName")).Text = "German";
+                ((TextBox)Shell.Field(editor, "lblDanger")).Text = "GEFAHR";
+                ((Button)Shell.Field(editor, "btnOK")).PerformClick();
+            });
+            typeof(frmLanlador).GetMethod("newToolStripMenuItem_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
+            Shell.Pump(() => false, 300);
+            Assert.Equal("37|GEFAHR|Hard hat", Sqlite("", "SELECT count(*), max(CASE string_name WHEN 'danger' THEN language_text END), max(CASE string_name WHEN 'hard_hat' THEN language_text END) FROM strings JOIN string_names USING (string_id) JOIN languages USING (language_id) WHERE language_name = 'German'"));
+            // The language shown is the module's default from now on.
+            Assert.Equal("German", m_Settings.GetType().GetProperty("defaultLanguage").GetValue(m_Settings));
+            Assert.Equal("GEFAHR", Control<Label>("lblDanger").Text);
+            m_Answer = DialogResult.Yes;
+            Assert.True(Module.DeleteLanguage("German"));
+            Assert.Equal("0|0", Sqlite("", "SELECT (SELECT count(*) FROM languages WHERE language_name = 'German'), (SELECT count(*) FROM strings WHERE language_id = 4)"));
+            // The three default languages cannot be deleted.
+            Assert.False(Module.DeleteLanguage("English"));
+        }
+
+        [Fact]
+        public void APpeItemIsAddedWithATextInEachLanguage()
+        {
+            Shell.Answer<frmAddPPE>(dialog =>
+            {
+                TabControl pages = (TabControl)Shell.Field(dialog, "tcPPE");
+                pages.SelectedTab = (TabPage)Shell.Field(dialog, "tpAdd");
+                ((TextBox)Shell.Field(dialog, "txtPPEName")).Text = "insulated tools";
+                Panel translations = (Panel)Shell.Field(dialog, "pTranslations");
+                translations.Controls.Find("English", false)[0].Text = "Insulated tools";
+                translations.Controls.Find("Spanish (Mexico)", false)[0].Text = "Herramientas aisladas";
+                ((Button)Shell.Field(dialog, "btnAdd")).PerformClick();
+                ((Button)Shell.Field(dialog, "btnOK")).PerformClick();
+            });
+            typeof(frmLanlador).GetMethod("tsbPPE_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
+            Shell.Pump(() => false, 300);
+            // Spaces are dropped from the name; a language left empty gets a marked default.
+            Assert.Equal("1\nEnglish|Insulated tools\nSpanish (Mexico)|Herramientas aisladas\nFrench (Canada)|insulatedtoolsNo French (Canada) Translation Specified",
+                Sqlite("", "SELECT (SELECT count(*) FROM ppe WHERE ppe_name = 'insulatedtools'); SELECT language_name, language_text FROM strings JOIN string_names USING (string_id) JOIN languages USING (language_id) WHERE string_name = 'insulatedtools' ORDER BY language_id"));
+            Assert.Contains("Insulated tools", Control<ListView>("listViewPPE").Items.Cast<ListViewItem>().Select(i => i.Text));
+        }
+
+        [Fact]
+        public void TheImportReadsACsvAndAnXlsxFileRowByRow()
+        {
+            string csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
+            File.WriteAllText(csv, "Equipment,Volts\nMCC-201,480\nPNL-9,208\n");
+            string xlsx = Path.ChangeExtension(csv, ".xlsx");
+            WriteXlsx(xlsx, new[] { new[] { "Equipment", "Volts" }, new[] { "MCC-201", "480" }, new[] { "PNL-9", "208" } });
+            try
+            {
+                foreach (cDataSource source in new cDataSource[] { new cCSVReader(), new XlsxDataSource() })
+                {
+                    typeof(cDataSource).GetProperty("DataSource").SetValue(source, source is cCSVReader ? csv : xlsx);
+                    Assert.True(source.loadData(true));
+                    DataTable data = source.Data;
+                    Assert.Equal(new[] { "Equipment", "Volts" }, data.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
+                    Assert.Equal("MCC-201 480|PNL-9 208", string.Join("|", data.Rows.Cast<DataRow>().Select(r => r[0] + " " + r[1])));
+                }
+            }
+            finally
+            {
+                File.Delete(csv);
+                File.Delete(xlsx);
+            }
+        }
+
+        /// <summary>The smallest workbook a reader opens: one sheet of inline strings.</summary>
+        private static void WriteXlsx(string path, string[][] rows)
+        {
+            StringBuilder sheet = new StringBuilder("<worksheet xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"><sheetData>");
+            for (int r = 0; r < rows.Length; r++)
+            {
+                sheet.Append("<row r=\"" + (r + 1) + "\">");
+                for (int c = 0; c < rows[r].Length; c++)
+                {
+                    sheet.Append("<c r=\"" + (char)('A' + c) + (r + 1) + "\" t=\"inlineStr\"><is><t>" + rows[r][c] + "</t></is></c>");
+                }
+                sheet.Append("</row>");
+            }
+            sheet.Append("</sheetData></worksheet>");
+            const string rel = "http://schemas.openxmlformats.org/officeDocument/2006/relationships";
+            Dictionary<string, string> parts = new Dictionary<string, string>
+            {
+                { "[Content_Types].xml", "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/><Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>" },
+                { "_rels/.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + rel + "/officeDocument\" Target=\"xl/workbook.xml\"/></Relationships>" },
+                { "xl/workbook.xml", "<workbook xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\" xmlns:r=\"" + rel + "\"><sheets><sheet name=\"Labels\" sheetId=\"1\" r:id=\"rId1\"/></sheets></workbook>" },
+                { "xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + rel + "/worksheet\" Target=\"worksheets/sheet1.xml\"/></Relationships>" },
+                { "xl/worksheets/sheet1.xml", sheet.ToString() },
+            };
+            using (ZipArchive zip = ZipFile.Open(path, ZipArchiveMode.Create))
+            {
+                foreach (KeyValuePair<string, string> part in parts)
+                {
+                    using (StreamWriter w = new StreamWriter(zip.CreateEntry(part.Key).Open()))
+                    {
+                        w.Write(part.Value);
+                    }
+                }
+            }
+        }
+
+        [Fact]
+        public void QuickPrintPutsTheLabelInsideItsPage()
+        {
+            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
+            Directory.CreateDirectory(pdfs);
+            Find("SWGR-1");
+            DateTime start = DateTime.Now;
+            Click("btnPrint_Click");
+            string pdf = null;
+            Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1) && Run("pdftotext", "\"" + f + "\" -").Contains("SWGR-1"))) != null, 30000);
+            Assert.NotNull(pdf);
+            string html = Run("pdftotext", "-bbox \"" + pdf + "\" -");
+            Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
+            // The page is 6 x 9 inches, turned so that the 9 x 6 label reads across it.
+            Assert.Equal(new[] { "432.000000", "648.000000" }, new[] { page.Groups[1].Value, page.Groups[2].Value });
+            List<string> words = new List<string>();
+            foreach (Match w in Regex.Matches(html, "xMax=\"([0-9.]+)\" yMax=\"([0-9.]+)\">([^<]*)<"))
+            {
+                words.Add(w.Groups[3].Value);
+                Assert.True(float.Parse(w.Groups[1].Value) <= 648 && float.Parse(w.Groups[2].Value) <= 432, w.Value);
+            }
+            Assert.Contains("SWGR-1", words);
+            Assert.Contains("4160", words);
+        }
+
+        public void Dispose()
+        {
+            // A test that fails in Edit mode leaves a save question for the closing shell.
+            m_Answer = DialogResult.No;
+            m_Shell.Dispose();
+            m_BoxWatch.Dispose();
+            File.Delete(m_Module);
+            File.Delete(m_Db);
+        }
+    }
+}
