@@ -20,27 +20,7 @@ namespace oblavia
 
 		private static FreeType.FT s_FreeType = null;
 		private static bool s_FreeTypeSupport = true;
-	
-		
-		[DllImport("cairo")]
-		private static extern void cairo_matrix_init(out cairo_matrix_t matrix, double xx, double yx, double xy, double yy, double x0, double y0);
-		
-		[DllImport("cairo")]
-		private static extern IntPtr cairo_scaled_font_create(IntPtr font_face, 
-			ref cairo_matrix_t font_matrix, 
-			ref cairo_matrix_t ctm, 
-			IntPtr options);
-		
-		[DllImport("cairo")]
-		private static extern IntPtr cairo_font_options_create();
-		
-		[DllImport("cairo")]
-		private static extern IntPtr cairo_ft_scaled_font_lock_face(IntPtr scaled_font);
-        
-		[DllImport("cairo")]
-		private static extern void cairo_ft_scaled_font_unlock_face(IntPtr scaled_font);
 
-		
 		/// <summary>
 		/// FreeType is only loaded on Mono. A failure to create it is caught here and only clears
 		/// s_FreeTypeSupport, so type initialization never fails because of it.
@@ -58,6 +38,47 @@ namespace oblavia
 					s_FreeTypeSupport = false;
 				}
 			}
+		}
+
+		[DllImport("fontconfig")]
+		private static extern IntPtr FcNameParse(string name);
+		[DllImport("fontconfig")]
+		private static extern bool FcConfigSubstitute(IntPtr config, IntPtr pattern, int kind);
+		[DllImport("fontconfig")]
+		private static extern void FcDefaultSubstitute(IntPtr pattern);
+		[DllImport("fontconfig")]
+		private static extern IntPtr FcFontMatch(IntPtr config, IntPtr pattern, out int result);
+		[DllImport("fontconfig")]
+		private static extern int FcPatternGetString(IntPtr pattern, string name, int n, out IntPtr value);
+		[DllImport("fontconfig")]
+		private static extern void FcPatternDestroy(IntPtr pattern);
+
+		private static readonly System.Collections.Generic.Dictionary<string, IntPtr> s_Faces = new System.Collections.Generic.Dictionary<string, IntPtr>();
+
+		/// <summary>
+		/// The FreeType face of a font on Mono. libgdiplus built with Pango (Debian's) keeps no cairo
+		/// font face, so the face is opened from the font file that fontconfig matches to the
+		/// family and style, as libgdiplus itself finds it. Faces stay open for reuse.
+		/// </summary>
+		private static IntPtr FontFace(Font font)
+		{
+			string name = font.FontFamily.Name + (font.Bold ? ":bold" : "") + (font.Italic ? ":italic" : "");
+			IntPtr face;
+			if (!s_Faces.TryGetValue(name, out face))
+			{
+				IntPtr pattern = FcNameParse(name);
+				FcConfigSubstitute(IntPtr.Zero, pattern, 0);
+				FcDefaultSubstitute(pattern);
+				int result;
+				IntPtr match = FcFontMatch(IntPtr.Zero, pattern, out result);
+				IntPtr file;
+				FcPatternGetString(match, "file", 0, out file);
+				FreeType.FT.New_Face(s_FreeType.Handle, Marshal.PtrToStringAnsi(file), 0, out face);
+				FcPatternDestroy(match);
+				FcPatternDestroy(pattern);
+				s_Faces[name] = face;
+			}
+			return face;
 		}
 
 		public static SizeF MeasureVerticalText(Graphics g, string text, Font font, MeasureTextMethod method)
@@ -84,28 +105,7 @@ namespace oblavia
 				case MeasureTextMethod.FreeType:
 					if (MonoSupport.IsRunningOnMono)
 					{
-						#region Portable font extraction
-						// Reads Mono's private "fontObject" pointer and copies the native struct
-						// into GpFont. GpFont must match that struct field for field, or cairofnt
-						// comes from the wrong offset.
-						FieldInfo info = typeof(Font).GetField("fontObject", BindingFlags.NonPublic | BindingFlags.Instance);
-						System.IntPtr fontObject = (System.IntPtr)info.GetValue(font);
-						GpFont gpFont = (GpFont)Marshal.PtrToStructure(fontObject, typeof(GpFont));
-
-						System.IntPtr options = cairo_font_options_create();
-						cairo_matrix_t fontmatrix;
-						cairo_matrix_t ctm;
-						// Both matrices are identity, so cairo adds no scale or transform. The
-						// size comes only from Set_Char_Size.
-						cairo_matrix_init(out fontmatrix, 1, 0, 0, 1, 0, 0);
-						cairo_matrix_init(out ctm, 1, 0, 0, 1, 0, 0);
-						IntPtr scaled_font = cairo_scaled_font_create(gpFont.cairofnt, ref fontmatrix, ref ctm, options);
-						// The FT_Face pointer may only be used between the lock and the matching
-						// unlock.
-						IntPtr face = cairo_ft_scaled_font_lock_face(scaled_font);
-						res = MeasureVerticalTextFreeType(g, text, face, font.SizeInPoints, spacing);
-						cairo_ft_scaled_font_unlock_face(scaled_font);
-						#endregion
+						res = MeasureVerticalTextFreeType(g, text, FontFace(font), font.SizeInPoints, spacing);
 					}
 					else
 					{
@@ -200,7 +200,7 @@ namespace oblavia
 					FreeType.FT_GlyphSlotRec glyphSlotRec = (FreeType.FT_GlyphSlotRec)Marshal.PtrToStructure(ftFaceRec.glyph, typeof(FreeType.FT_GlyphSlotRec));
 					float vertAdvance = glyphSlotRec.metrics.height / 64f;
 					res.Height += vertAdvance + spacing;
-					res.Width = Math.Max(res.Width, glyphSlotRec.metrics.width);
+					res.Width = Math.Max(res.Width, glyphSlotRec.metrics.width / 64f);
 				}
 			}
 			// Same rule as the GDI path: the trailing spacing is removed, and empty text gives
@@ -210,8 +210,8 @@ namespace oblavia
 		}
 
 		/// <summary>
-		/// NetMono returns all-zero metrics. The FreeType branch does not check for Mono before
-		/// reading Mono's private font field.
+		/// NetMono returns all-zero metrics. The FreeType branch measures through FontFace, which
+		/// needs FreeType's Mono-only initialization.
 		/// </summary>
 		public static GlyphMetrics MeasureCharacter(Graphics g, char c, Font font, MeasureTextMethod method)
 		{
@@ -229,17 +229,7 @@ namespace oblavia
 					gm.HorizontalBearingY = gmGDI.gmptGlyphOrigin.y;
 					break;
 				case MeasureTextMethod.FreeType:
-					FieldInfo info = typeof(Font).GetField("fontObject", BindingFlags.NonPublic | BindingFlags.Instance);
-					System.IntPtr fontObject = (System.IntPtr)info.GetValue(font);
-					GpFont gpFont = (GpFont)Marshal.PtrToStructure(fontObject, typeof(GpFont));
-	
-					System.IntPtr options = cairo_font_options_create();
-					cairo_matrix_t fontmatrix;
-					cairo_matrix_t ctm;
-					cairo_matrix_init(out fontmatrix, 1, 0, 0, 1, 0, 0);
-					cairo_matrix_init(out ctm, 1, 0, 0, 1, 0, 0);
-					IntPtr scaled_font = cairo_scaled_font_create(gpFont.cairofnt, ref fontmatrix, ref ctm, options);
-					IntPtr face = cairo_ft_scaled_font_lock_face(scaled_font);
+					IntPtr face = FontFace(font);
 					// This is the same 26.6 sizing as the vertical FreeType path. It must happen
 					// before the size record is read, so the ascender and descender match this
 					// size.
@@ -250,9 +240,6 @@ namespace oblavia
 					uint idx = FreeType.FT.Get_Char_Index(face, bytes[0]);
 					FreeType.FT.Load_Glyph(face, idx, 0 /* Glyph loading options */);
 					FreeType.FT_GlyphSlotRec ftGlyphSlotRec = (FreeType.FT_GlyphSlotRec)Marshal.PtrToStructure(ftFaceRec.glyph, typeof(FreeType.FT_GlyphSlotRec));
-					// PtrToStructure made copies, so the values stay usable after unlocking. The
-					// face pointers do not.
-					cairo_ft_scaled_font_unlock_face(scaled_font);
 
 					gm.Width = Convert.ToInt32(ftGlyphSlotRec.metrics.width / 64f);
 					gm.Height = Convert.ToInt32(ftGlyphSlotRec.metrics.height / 64f);
@@ -347,22 +334,6 @@ namespace oblavia
 			public short fract;
 			public short value;
 		}
-
-		/// <summary>
-		/// Copy of Mono's native font struct. The field order and types must not change.
-		/// </summary>
-		private struct GpFont
-		{
-			public float sizeInPixels;
-			public int style;
-			[MarshalAs(UnmanagedType.LPStr)]
-			public string face;
-			public IntPtr family;
-			public float emSize;
-			public int unit;
-			public IntPtr cairofnt;
-			public IntPtr cairo;
-		};
 
 		private struct MAT2
 		{
@@ -478,19 +449,6 @@ namespace oblavia
 			public byte tmStruckOut;
 			public byte tmPitchAndFamily;
 			public byte tmCharSet;
-		}
-
-		/// <summary>
-		/// Six doubles in cairo's order. They are set only through cairo_matrix_init.
-		/// </summary>
-		private struct cairo_matrix_t
-		{
-			private double xx;
-			private double yx;
-			private double xy;
-			private double yy;
-			private double x0;
-			private double y0;
 		}
 	}
 }
