@@ -77,7 +77,7 @@ namespace oblavia.cb2x2
                 lblHealthHazards.Visible = false;
                 lblOrganHazards.Visible = false;
 
-                if (currentMode != mcNfpa.DisplayMode.READ)
+                if (currentMode != DisplayMode.READ)
                 {
                     btnEditHealthHazards.Visible = false;
                     btnEditOrganHazards.Visible = false;
@@ -97,7 +97,7 @@ namespace oblavia.cb2x2
                 lblOH.Visible = true;
                 lblHealthHazards.Visible = true;
                 lblOrganHazards.Visible = true;
-                if (currentMode != mcNfpa.DisplayMode.READ)
+                if (currentMode != DisplayMode.READ)
                 {
                     btnEditImages.Visible = false;
                     btnEditOrganHazards.Visible = true;
@@ -114,11 +114,11 @@ namespace oblavia.cb2x2
         /// showComments true means text mode, so the symbol panel is hidden. In READ mode every
         /// edit button is hidden. Otherwise only the edit buttons for the content on show appear.
         /// </summary>
-        protected override void setModeLocal(mcNfpa.DisplayMode dm)
+        protected override void setModeLocal(DisplayMode dm)
         {
             pnlSymbols.Visible = !showComments;
 
-            if (currentMode != mcNfpa.DisplayMode.READ)
+            if (currentMode != DisplayMode.READ)
             {
                 if (showComments)
                 {
@@ -197,7 +197,7 @@ namespace oblavia.cb2x2
             this.lblOrganHazards.BringToFront();
             this.showHazardInfo = true;
 
-            if (currentMode != mcNfpa.DisplayMode.READ)
+            if (currentMode != DisplayMode.READ)
             {
                 this.btnEditHealthHazards.Visible = true;
                 this.btnEditOrganHazards.Visible = true;
@@ -221,7 +221,7 @@ namespace oblavia.cb2x2
 
             this.showHazardInfo = false;
 
-            if (currentMode != mcNfpa.DisplayMode.READ)
+            if (currentMode != DisplayMode.READ)
             {
                 this.btnEditImages.Visible = true;
                 this.btnEditHealthHazards.Visible = false;

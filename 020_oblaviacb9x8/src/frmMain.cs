@@ -261,8 +261,8 @@ namespace oblavia.cb9x8
         private void InitializeComponent()
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(frmMain));
-            this.sym9 = new oblavia.cb9x8.PictureBoxEx();
-            this.sym10 = new oblavia.cb9x8.PictureBoxEx();
+            this.sym9 = new oblavia.PictureBoxEx();
+            this.sym10 = new oblavia.PictureBoxEx();
             this.panel1.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.imgSpecificRating)).BeginInit();
             this.pnlSymbols.SuspendLayout();
