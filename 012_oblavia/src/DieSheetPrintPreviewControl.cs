@@ -77,11 +77,15 @@ namespace oblavia
             set { m_AutoZoom = value; Invalidate(); }
         }
 
-        /// <summary>1.0 shows the sheet at its real size; setting it turns AutoZoom off.</summary>
+        /// <summary>
+        /// 1.0 shows the sheet at its real size; setting it on the shown control turns AutoZoom
+        /// off. A form's designer code sets it before the control is created, after AutoZoom, and
+        /// that keeps AutoZoom as the designer set it.
+        /// </summary>
         public double Zoom
         {
             get { return m_Zoom; }
-            set { m_Zoom = value; m_AutoZoom = false; Invalidate(); }
+            set { m_Zoom = value; m_AutoZoom = m_AutoZoom && !Created; Invalidate(); }
         }
 
         public int Columns
@@ -194,10 +198,16 @@ namespace oblavia
                     RectangleF area = new RectangleF(0, 0, die.Width, die.Height);
                     if (enabled && moreRecords && PaintDie != null)
                     {
-                        GraphicsState dieState = g.Save();
-                        g.SetClip(area);
-                        moreRecords = PaintDie(this, new DieSheetPaintDieEventArgs { RecordIndex = RecordIndex(cell), Graphics = g });
-                        g.Restore(dieState);
+                        // The die is drawn on a bitmap of its own, which clips it: under Mono an
+                        // SVG symbol drawn inside a clip on a scaled-down Graphics is lost.
+                        using (Bitmap bitmap = new Bitmap(Math.Max(1, (int)Math.Ceiling(die.Width * scale)), Math.Max(1, (int)Math.Ceiling(die.Height * scale))))
+                        using (Graphics dieGraphics = Graphics.FromImage(bitmap))
+                        {
+                            dieGraphics.SmoothingMode = g.SmoothingMode;
+                            dieGraphics.ScaleTransform(bitmap.Width / die.Width, bitmap.Height / die.Height);
+                            moreRecords = PaintDie(this, new DieSheetPaintDieEventArgs { RecordIndex = RecordIndex(cell), Graphics = dieGraphics });
+                            g.DrawImage(bitmap, area);
+                        }
                     }
                     using (Pen pen = new Pen(Color.Gray, 0))
                     {
