@@ -921,6 +921,7 @@ namespace oblavia
 		
 		public void setSpecificItems(nfpa.SpecificHazard[] hazards)
 		{
+			clbSpecific.Items.Clear();
 			clbSpecific.Items.AddRange(hazards);
 			clbSpecific.DisplayMember = "Ext";
 		}

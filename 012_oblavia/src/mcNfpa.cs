@@ -58,6 +58,7 @@ namespace oblavia
 		protected Hashtable m_HTLabelSelection = new Hashtable();
 		private bool m_UseIndexingThreads = true;
 		protected bool m_DisplaySymbols;
+		private bool m_HasImages;
 		protected bool m_Saved;
 		protected string m_ModName;
 		protected Image m_ModuleIcon;
@@ -121,7 +122,7 @@ namespace oblavia
 
 		public bool DisplaySymbols
 		{
-			get { return m_DisplaySymbols; }
+			get { return m_HasImages && m_DisplaySymbols; }
 		}
 
 		public Form MainForm
@@ -208,10 +209,11 @@ namespace oblavia
 			get { return m_ModuleIcon; }
 		}
 
+		// Whether the module has symbols at all; DisplaySymbols is whether they are shown.
 		public bool HasImages
 		{
-			get { return m_DisplaySymbols; }
-			set { m_DisplaySymbols = value; }
+			get { return m_HasImages; }
+			set { m_HasImages = value; }
 		}
 
 		public int RecordTotal
@@ -834,6 +836,9 @@ namespace oblavia
 			// SetMode clears m_Saved.
 			if (m_Saved)
 				return true;
+			// The module's own check of the label (name length, signal word) comes first.
+			if (m_Form.CurrentLabel == null)
+				return false;
 
 			string startName = m_Form.ChemicalName;
 			string newName = m_Form.txtName.Text;
@@ -902,6 +907,8 @@ namespace oblavia
 			}
 			// Disposed only on the OK path. A cancel returns before this line.
 			frm.Dispose();
+			if (m_Form.CurrentLabel == null)
+				return false;
 			// The name is looked up once the user has given it.
 			DataRow[] dr = m_ChemicalIds.Select(
 				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",
@@ -953,8 +960,9 @@ namespace oblavia
 				// which discards unsaved form edits.
 				if (dm != DisplayMode.New && m_Form.CurrentMode != DisplayMode.New)
 					this.getRecord(m_RecordNumber);
-				if (dm != DisplayMode.New)
-					m_Saved = false;
+				// Every mode starts with nothing saved, New too: a Save As just before must not
+				// make the new label's Save a no-op.
+				m_Saved = false;
 				m_Form.setMode(dm);
 				return true;
 			}
@@ -1077,16 +1085,20 @@ namespace oblavia
 		public void ShowImages()
 		{
 			Properties.Settings.Default.nfpaShowSymbols = true;
+			m_DisplaySymbols = true;
 			if (MonoSupport.IsRunningOnMono)
 				Properties.Settings.Default.SaveMono();
 			else
 				Properties.Settings.Default.Save();
 			m_Form.showSymbols();
+			// Symbols are not loaded into the form while hidden, so the shown label's come now.
+			m_Form.setSymbols(m_Form.currentLabel.Symbols);
 		}
 
 		public void HideImages()
 		{
 			Properties.Settings.Default.nfpaShowSymbols = false;
+			m_DisplaySymbols = false;
 			if (MonoSupport.IsRunningOnMono)
 				Properties.Settings.Default.SaveMono();
 			else
@@ -1689,15 +1701,13 @@ namespace oblavia
 						// row changed.
 						if (UpdateStatus == 1)
 						{
-							// The id is taken from the view row at m_RecordNumber. The update
-							// therefore assumes the record being saved is the one currently shown.
-							int Relation_Chem_Id = Convert.ToInt32(m_ChemicalIds.DefaultView[m_RecordNumber][
-								m_DataSource.RetrieveString("ChemicalId")]);
+							// The relations and the cached row are those of the chemical the
+							// update wrote, which need not be the one currently shown.
+							int Relation_Chem_Id = FirstChemIdOf(name);
 							this.InsertUpdateRelations(Relation_Chem_Id, lbl);
-							m_ChemicalIds.DefaultView[m_RecordNumber][
-								m_DataSource.RetrieveString("ChemName")] = lbl.ChemicalName;
-							m_ChemicalIds.DefaultView[m_RecordNumber][
-								m_DataSource.RetrieveString("CASNumber")] = lbl.CASNumber;
+							DataRow saved = m_ChemicalIds.Select(m_DataSource.RetrieveString("ChemicalId") + " = " + Relation_Chem_Id)[0];
+							saved[m_DataSource.RetrieveString("ChemName")] = lbl.ChemicalName;
+							saved[m_DataSource.RetrieveString("CASNumber")] = lbl.CASNumber;
 						}
 					}
 					else
@@ -1731,13 +1741,11 @@ namespace oblavia
 							int UpdateStatus = m_DataSource.PerformNonQuery(makeQuery(QueryType.Update, lbl.ChemicalName, lbl));
 							if (UpdateStatus == 1)
 							{
-								int Relation_Chem_Id = Convert.ToInt32(m_ChemicalIds.DefaultView[m_RecordNumber][
-									m_DataSource.RetrieveString("ChemicalId")]);
+								int Relation_Chem_Id = FirstChemIdOf(lbl.ChemicalName);
 								this.InsertUpdateRelations(Relation_Chem_Id, lbl);
-								m_ChemicalIds.DefaultView[m_RecordNumber][
-									m_DataSource.RetrieveString("ChemName")] = lbl.ChemicalName;
-								m_ChemicalIds.DefaultView[m_RecordNumber][
-									m_DataSource.RetrieveString("CASNumber")] = lbl.CASNumber;
+								DataRow saved = m_ChemicalIds.Select(m_DataSource.RetrieveString("ChemicalId") + " = " + Relation_Chem_Id)[0];
+								saved[m_DataSource.RetrieveString("ChemName")] = lbl.ChemicalName;
+								saved[m_DataSource.RetrieveString("CASNumber")] = lbl.CASNumber;
 								//Chemical_t only overwrites a product with a second Suppler Id, meaning there is a dup product saved
 								//in product_t already.
 								if (!m_DataSource.IsNfpaDatabase)
@@ -2148,11 +2156,12 @@ namespace oblavia
 						}
 						
 						// j advances only when a symbol was created, so found symbols are packed
-						// to the front. Every missing symbol leaves a null slot at the end.
-						// Example: 3 rows with the middle one missing gives [s1, s3, null].
-						// getSymbolRect(j) therefore uses the packed position.
+						// to the front. getSymbolRect(j) therefore uses the packed position.
 						if (symbols[j] != null) j++;
 					}
+					// A symbol whose file is missing is left out: 3 rows with the middle one
+					// missing give [s1, s3].
+					Array.Resize(ref symbols, j);
 					return symbols;
 				}
 			}
