@@ -70,7 +70,7 @@ namespace oblavia
                             // Read back so that retVal is the instance the dictionary now holds.
                             s_Symbols.TryGetValue(filename, out retVal);
                         }
-                        else if (bounds != RectangleF.Empty)  // At this point we have the symbol and only change the bounds so they aren't at 0, 0
+                        else if (bounds != RectangleF.Empty && retVal != null)  // At this point we have the symbol (null for a file that did not load) and only change the bounds so they aren't at 0, 0
                         {
                             // The existing shared instance is moved rather than replaced.
                             retVal.SetBounds(bounds);
