@@ -105,15 +105,12 @@ namespace oblavia.lanlador4x6b
             // = 600, the label corner (600, 0) maps to the page origin.
             if (!e.PageSettings.Landscape)
             {
-                // Only Mono, when not previewing, scales the shift with its own factor and
-                // MonoSupport.TranslateCorrection. Preview and .NET use the plain page height.
+                // Only Mono, when not previewing, draws in points, as its print surface needs.
                 if (MonoSupport.IsRunningOnMono && !m_IsPreview)
                 {
-                    e.Graphics.SetTranslateFactor(0.72f);
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height * System.Convert.ToSingle(MonoSupport.TranslateCorrection), System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                    MonoSupport.PrintInPoints(e.Graphics);
                 }
-                else
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 e.Graphics.RotateTransform(-90, System.Drawing.Drawing2D.MatrixOrder.Prepend);
             }
             // This uses the default Prepend order, so the calibration offsets move along the
@@ -156,7 +153,7 @@ namespace oblavia.lanlador4x6b
             PrintFlashProtectionGroup(label, g);
 
             //Single row CATEGORY RATING (on the right)
-            if (label.ShowCategory != ShowCategory.None)
+            if (label.ShowCategory != 0)
             {
                 SizeF gTagTwoPPE1 = g.MeasureString(lblPPEChecks.Text, lblPPEChecks.Font);
                 SizeF gTagTwoPPE2 = g.MeasureString(label.MinArcRatingPPE, lblPPECategory.Font);
@@ -179,7 +176,7 @@ namespace oblavia.lanlador4x6b
             // Each template has "[value]" replaced by the voltage, or the voltage is put in front
             // of it. For example "shock hazard when" with VAC "480" gives "480 shock hazard when"
             // followed by the condition.
-            if (System.Convert.ToBoolean(currentLabel.IsAC))
+            if (System.Convert.ToBoolean(label.IsAC))
             {
                 tempstring = mc.StringTable["vacshockhazardwhen"].ToString();
                 if (tempstring.Contains("[value]"))
