@@ -388,6 +388,10 @@ namespace oblavia.DraleZo {
                 count++;
 
                 Assembly asm = Assembly.LoadFile(file);
+                // Label Designer holds the label controls that modules such as GHS OSHA load by
+                // name: it is loaded with the modules, so that they find it, but not offered.
+                if (asm.GetName().Name == "Label Designer")
+                    continue;
 
                 var moduleName = asm.GetName().Name;
                 var moduleExtensions = string.Empty;

@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.Drawing.Printing;
 using System.Drawing;
 using oblavia.Ghs.Core;
-using DataObjectModule;
 using EditModule;
 using System.Threading;
 

@@ -264,8 +264,8 @@ namespace oblavia.Ghs.Osha {
 
 			if (MessageBox.Show(text, caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
 				frmProgressBar dlgProgress = new frmProgressBar();
-				dlgProgress.Text = Localizable.CreatingDatabaseTitle;
-				dlgProgress.Caption = Localizable.CreatingDatabaseMessage;
+				dlgProgress.Text = Core.Localizable.CreatingDatabaseTitle;
+				dlgProgress.Caption = Core.Localizable.CreatingDatabaseMessage;
 				dlgProgress.WorkerThread += (sender, e) => SqliteGhsDatabase.CreateGhsDatabase(file);
 				dlgProgress.ProgressStyle = ProgressBarStyle.Marquee;
 				dlgProgress.ShowCancel = false;
@@ -304,7 +304,7 @@ namespace oblavia.Ghs.Osha {
 
 			if (newDb == null) {
 				//File doesn't exist
-				PromptCreateDatabase(string.Format(CultureInfo.CurrentCulture, ErrorMessages.FmtCreateDb, file), Localizable.DatabaseNotFoundError, file);
+				PromptCreateDatabase(string.Format(CultureInfo.CurrentCulture, ErrorMessages.FmtCreateDb, file), Core.Localizable.DatabaseNotFoundError, file);
 				//File will not be created until there is a database call, so assume creation was OK
 				newDb = SetupIGhsDatabase(file);
 			}
@@ -437,6 +437,10 @@ namespace oblavia.Ghs.Osha {
 
 		public virtual string[] DatabaseHistory {
 			get {
+				// No history until the first database opens.
+				if (Settings.Default.databaseHistory == null) {
+					return new string[0];
+				}
 				string[] retVal = new string[Settings.Default.databaseHistory.Count];
 				Settings.Default.databaseHistory.CopyTo(retVal, 0);
 				return retVal;
@@ -481,10 +485,10 @@ namespace oblavia.Ghs.Osha {
 			get {
 				if (ColumnNameMap == null) {
 					ColumnNameMap = new Dictionary<string, string>();
-					ColumnNameMap[Localizable.ProductName] = "Product Name";
-					ColumnNameMap[Localizable.UnNumber] = "UN Number";
-					ColumnNameMap[Localizable.CasNumber] = "CAS Number";
-					ColumnNameMap[Localizable.EcNumber] = "EC Number";
+					ColumnNameMap[Core.Localizable.ProductName] = "Product Name";
+					ColumnNameMap[Core.Localizable.UnNumber] = "UN Number";
+					ColumnNameMap[Core.Localizable.CasNumber] = "CAS Number";
+					ColumnNameMap[Core.Localizable.EcNumber] = "EC Number";
 				}
 				string[] ret = new string[ColumnNameMap.Count];
 				ColumnNameMap.Keys.CopyTo(ret, 0);

@@ -9,7 +9,6 @@ using System.IO;
 using System.Xml.Serialization;
 using System.Xml;
 using System.Collections;
-using SelectableControl;
 using System.Reflection;
 using System.Diagnostics.CodeAnalysis;
 using System.Collections.Generic;
@@ -2767,7 +2766,7 @@ namespace oblavia.Ghs.Osha
                 {
                     // Adds the new row to the local table without another query. Because the view
                     // is sorted by name, the loop below looks up where the row landed.
-                    m_ProductIds.LoadDataRow(new object[] { newProductId, m_GhsLabel.ProductName, m_GhsLabel.UNNumber, m_GhsLabel.CASNumber }, true);
+                    m_ProductIds.LoadDataRow(new object[] { newProductId, m_GhsLabel.ProductName, m_GhsLabel.UNNumber, m_GhsLabel.CASNumber, m_GhsLabel.ECNumber }, true);
 
                     for (int index = 0; index < m_ProductIds.DefaultView.Count; index++)
                     {
@@ -3209,7 +3208,7 @@ namespace oblavia.Ghs.Osha
             else
             {
                 frmGhsHazardCategories ghsFrm = new frmGhsHazardCategories(m_GhsLabel, m_GhsDatabase);
-                ghsFrm.MaximumSymbols = m_SelectedTemplate.Family.MaxSymbols;
+                ghsFrm.MaximumSymbols = m_SelectedTemplate.Family != null ? m_SelectedTemplate.Family.MaxSymbols : HazardSymbols.Length;
 
                 if (ghsFrm.ShowDialog() == DialogResult.OK)
                 {

@@ -18,7 +18,12 @@ namespace oblavia.Ghs.Core {
         /// <summary>
         /// Microsoft Access 97 (MDB) or Access 2007 (ACCDB)
         /// </summary>
-        Odbc
+        Odbc,
+        /// <summary>
+        /// PostgreSQL server, reached through ODBC (Debian's odbc-postgresql driver); the
+        /// database path is the ODBC connection string
+        /// </summary>
+        PostgreSql
     }
 
     /// <summary>
@@ -45,6 +50,7 @@ namespace oblavia.Ghs.Core {
                     newDb = new SqliteGhsDatabase();
                     break;
                 case GhsDatabaseType.Odbc:
+                case GhsDatabaseType.PostgreSql:
                     if (Odbc.Odbc.IsAvailable)
                         newDb = new OdbcGhsDatabase();
                     break;

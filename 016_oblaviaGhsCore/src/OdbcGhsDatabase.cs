@@ -9,6 +9,7 @@ using System.Text;
 using System.Text.RegularExpressions;
 using System.Drawing;
 using System.Runtime.InteropServices;
+using oblavia.Ghs.Core.Properties;
 
 namespace oblavia.Ghs.Core
 {

@@ -7,6 +7,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.Globalization;
 using System.IO;
+using System.Linq;
 using System.Resources;
 using System.Runtime.InteropServices;
 using System.Text.RegularExpressions;
@@ -1173,6 +1174,9 @@ namespace oblavia.Ghs.Core
 						while (reader.Read())
 						{
 							GhsHazardCategory category = GetHazardCategory(Convert.ToInt32(reader["HazardCategoryId"], CultureInfo.InvariantCulture), label.Language);
+							// The filler text saved with the category, set before Add builds the label's text.
+							if (category.HazardStatement != null && !(reader["StatementData"] is DBNull))
+								category.HazardStatement.StatementData = reader["StatementData"].ToString();
 							label.HazardCategories.Add(category);
 						}
 					}

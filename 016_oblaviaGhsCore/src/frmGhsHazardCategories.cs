@@ -145,7 +145,7 @@ namespace oblavia.Ghs.Core
         {
             // Only additions build UI here. Rows for removed categories are taken out by
             // RemoveStatements from lvHazards_ItemCheck, before Remove is called.
-            if (e.GhsCollectionChangedType == GhsCollectionChangedType.Add)
+            if (e.GhsCollectionChangedType == GhsCollectionChangedType.ItemAdded)
             {
                 GhsHazardCategory category = e.NewItem;
 

@@ -62,7 +62,7 @@ namespace oblavia.Ghs.Core
 		{
 			// Only additions build UI here. Panels for removed statements are taken out in
 			// RemoveHazardStatement.
-			if (e.GhsCollectionChangedType == GhsCollectionChangedType.Added)
+			if (e.GhsCollectionChangedType == GhsCollectionChangedType.ItemAdded)
 			{
 				GhsHazardStatement hState = m_HazardStatements[e.Index];
 				FlowLayoutPanel flp = new FlowLayoutPanel();

@@ -6,7 +6,6 @@ using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using System.Xml.Schema;
-using SVG;
 using oblavia.Ghs.Core.Properties;
 
 namespace oblavia.Ghs.Core
