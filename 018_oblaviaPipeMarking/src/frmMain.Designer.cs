@@ -76,7 +76,7 @@ namespace oblavia.PipeMarking
             this.tpPipeMarker = new System.Windows.Forms.TabPage();
             this.pnlPreview = new System.Windows.Forms.Panel();
             this.tpArrowWrap = new System.Windows.Forms.TabPage();
-            this.arrowWrap = new oblavia.PipeMarking.ArrowWrap();
+            this.arrowWrap = new oblavia.ArrowWrap();
             this.bgwLoadArrows = new System.ComponentModel.BackgroundWorker();
             this.groupBox1.SuspendLayout();
             this.gbResize.SuspendLayout();

@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using System.Threading;
 using System.IO;
 using System.Xml;
-using DuraSuite.ThirdPartyTools.Svg;
 using System.Drawing.Printing;
 using System.ComponentModel;
 using System.Globalization;
@@ -628,7 +627,7 @@ namespace oblavia.PipeMarking
                             Settings.Default.Save();
                         }
                     }
-                    if (pPreview.Method == SupplyPrintMethod.PerLetterSideways)
+                    if (pPreview.Method == frmSupplySize.SignPrintMethod.Letter)
                     {
                         PrintDocument printSign = SetupPrintLetter(pPreview.NewWidth, pPreview.NewLength, pPreview.NewOverlap, pPreview.PrinterSettings);
                         // A null document means the per-letter setup refused this label.
