@@ -545,30 +545,20 @@ namespace oblavia.PipeMarking
             // Read for each page and cleared at the end, so screen painting never sees a preview
             // state.
             m_IsPreview = ((PrintDocument)sender).PrintController.IsPreview;
+            if (MonoSupport.IsRunningOnMono && !m_IsPreview)
+            {
+                MonoSupport.PrintInPoints(e.Graphics);
+            }
             // A landscape label on a portrait page is turned -90 degrees after a shift by the page
             // height. With Prepend, a label point (x, y) lands on (y, PageHeight - x), so the
             // label length runs up the page from the bottom edge. SetUpPrintDocument never sets
             // Landscape under Mono, so this path is how Mono gets a landscape label.
             if (!e.PageSettings.Landscape && this.rbLandscape.Checked)
             {
-                if (MonoSupport.IsRunningOnMono && !m_IsPreview)
-                {
-                    MonoSupport.PrintTranslate(e.Graphics, 0f, e.PageBounds.Height);
-                }
-                else
-                {
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
-                }
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
                 e.Graphics.RotateTransform(-90, MatrixOrder.Prepend);
             }
-            if (MonoSupport.IsRunningOnMono && !m_IsPreview)
-            {
-                MonoSupport.PrintTranslate(e.Graphics, m_Main.XOffset, m_Main.YOffset);
-            }
-            else
-            {
-                e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset);
-            }
+            e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset);
             if (this.rbLandscape.Checked)
             {
                 // The page is drawn with a font sized from m_FontSize / 100 inches on the printer
@@ -840,6 +830,10 @@ namespace oblavia.PipeMarking
         private void PrintMaxLengthPart(object sender, PrintPageEventArgs e)
         {
             GraphicsState sRestore = e.Graphics.Save();
+            if (MonoSupport.IsRunningOnMono && !m_IsPreview)
+            {
+                MonoSupport.PrintInPoints(e.Graphics);
+            }
             if (this.rbLandscape.Checked)
             {
                 double roundingError = ExtendedPrint.CalculateRoundingError(e.PageSettings.PrinterSettings.PrinterName, e.PageBounds.Width);
@@ -1044,6 +1038,10 @@ namespace oblavia.PipeMarking
         /// <param name="e">Event arguments for print page event. Contains needed graphics context.</param>
         public void PrintLetterPart(object sender, PrintPageEventArgs e)
         {
+            if (MonoSupport.IsRunningOnMono && !m_IsPreview)
+            {
+                MonoSupport.PrintInPoints(e.Graphics);
+            }
             if (this.m_Main != null)
             {
                 e.Graphics.TranslateTransform(this.m_Main.XOffset, this.m_Main.YOffset);
@@ -1352,14 +1350,7 @@ namespace oblavia.PipeMarking
         {
             GraphicsState sRestore = g.Save();
             SizeF textSize = g.MeasureString(text, font);
-            if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-            {
-                MonoSupport.PrintTranslate(g, destRect.X, destRect.Y, MatrixOrder.Prepend);
-            }
-            else
-            {
-                g.TranslateTransform(destRect.X, destRect.Y, MatrixOrder.Prepend);
-            }
+            g.TranslateTransform(destRect.X, destRect.Y, MatrixOrder.Prepend);
             // The text is stretched horizontally only: X is scaled by the target width over the
             // measured width while the height is kept. Example: text 400 wide in a 600 box scales
             // by 1.5. The transforms are prepended, so points are scaled before being moved to
@@ -1384,11 +1375,6 @@ namespace oblavia.PipeMarking
         {
             GraphicsState sRestore = g.Save();
             SizeF textSize = g.MeasureString(text, font);
-            if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-            {
-                MonoSupport.PrintTranslate(g, destRect.X + (destRect.Width - textSize.Width) / 2, destRect.Y, MatrixOrder.Prepend);
-            }
-            else
             {
                 // The text is centred horizontally only, and its top stays at destRect.Y. Example:
                 // a box 600 wide and text 400 wide put the left edge at destRect.X + 100. Text
@@ -1415,10 +1401,6 @@ namespace oblavia.PipeMarking
             int sampleHeight = 0;
             Brush brush = null;
             Brush bkgrnd = null;
-            if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-            {
-                GraphicsExtensions.SetTranslateFactor(g, MonoSupport.TranslateCorrection);
-            }
             ColorMap[] customMap = null;
             // Marker colours are used on screen, and in print when PrintFullColor is set. The
             // ColorMap recolours the arrow artwork's white to the background and its black to the
@@ -1494,22 +1476,9 @@ namespace oblavia.PipeMarking
                             DrawText(g, txtText.Text, m_Font, brush, new RectangleF(curPoint, new SizeF(m_DocWidth - sampleHeight, sizeOfString.Height)));
                         // Rotating and then shifting by the full label size maps each point (x, y)
                         // to (m_DocWidth - x, m_DocHeight - y). The second copy therefore appears
-                        // upside down at the opposite edge. Under Mono while printing, the shift
-                        // is scaled by TranslateCorrection to match the factor set at the top of
-                        // this method.
+                        // upside down at the opposite edge.
                         g.RotateTransform(180f);
-                        if (!MonoSupport.IsRunningOnMono)
-                        {
-                            g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
-                        }
-                        else if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-                        {
-                            g.TranslateTransform(-1 * this.m_DocWidth * MonoSupport.TranslateCorrection, -1 * this.m_DocHeight * MonoSupport.TranslateCorrection);
-                        }
-                        else
-                        {
-                            g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
-                        }
+                        g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
                         // After the flip, left and right trade places, so X moves to the side that
                         // keeps the flipped copy clear of the arrow cell.
                         if (rbLeft.Checked)
@@ -1538,18 +1507,7 @@ namespace oblavia.PipeMarking
                         DrawTextCentered(g, txtText.Text, m_Font, brush, new RectangleF(curPoint, new SizeF(sizeOfString.Width, m_Font.Height)));
                     }
                     g.RotateTransform(180f);
-                    if (!MonoSupport.IsRunningOnMono)
-                    {
-                        g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
-                    }
-                    else if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-                    {
-                        g.TranslateTransform(-1 * this.m_DocWidth * MonoSupport.TranslateCorrection, -1 * this.m_DocHeight * MonoSupport.TranslateCorrection);
-                    }
-                    else
-                    {
-                        g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
-                    }
+                    g.TranslateTransform(-1 * this.m_DocWidth, -1 * this.m_DocHeight);
                     if (rbLeft.Checked)
                         curPoint.X = 0f;
                     else if (rbRight.Checked)
@@ -1635,10 +1593,6 @@ namespace oblavia.PipeMarking
             }
             Brush brush = null;
             Brush backgroundBrush = null;
-            if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview)
-            {
-                GraphicsExtensions.SetTranslateFactor(g, MonoSupport.TranslateCorrection);
-            } 
             ColorMap[] customMap = null;
             if (!m_IsPrinting || oblavia.Properties.Settings.Default.PrintFullColor )
             {
