@@ -1994,7 +1994,20 @@ namespace oblavia.PipeMarking
         private void pnlPreview_Paint(object sender, PaintEventArgs e)
         {
             e.Graphics.Clear(Color.Black);
-            if (this.m_DocWidth > 0 && this.m_DocHeight > 0)
+            if (MonoSupport.IsRunningOnMono && this.rbLandscape.Checked && this.m_DocWidth > 0 && this.m_DocHeight > 0)
+            {
+                // libgdiplus spaces letters by the wrong axis when the two scales differ, so under
+                // Mono the label is drawn at one scale on a bitmap that is then stretched.
+                float scale = (float)this.pnlPreview.Height / this.m_DocHeight;
+                using (Bitmap bmp = new Bitmap(Math.Max(1, (int)(this.m_DocWidth * scale)), Math.Max(1, this.pnlPreview.Height)))
+                using (Graphics bg = Graphics.FromImage(bmp))
+                {
+                    bg.ScaleTransform(scale, scale);
+                    this.DrawLabel(bg, 1);
+                    e.Graphics.DrawImage(bmp, this.pnlPreview.ClientRectangle);
+                }
+            }
+            else if (this.m_DocWidth > 0 && this.m_DocHeight > 0)
             {
                 if (this.rbLandscape.Checked)
                 {
@@ -2011,7 +2024,10 @@ namespace oblavia.PipeMarking
                     e.Graphics.ScaleTransform((float)this.pnlPreview.Height / this.m_DocWidth, (float)this.pnlPreview.Height / this.m_DocWidth);
                 }
             }
-            this.DrawLabel(e.Graphics, 1);
+            if (!MonoSupport.IsRunningOnMono || !this.rbLandscape.Checked)
+            {
+                this.DrawLabel(e.Graphics, 1);
+            }
             if (this.rbLandscape.Checked)
             {
                 this.lblScaledRatio.Text = String.Format("{0:0.000}:{1:0.000}", Math.Round((this.pnlPreview.Width / (double)this.m_DocWidth), 3), Math.Round((this.pnlPreview.Height / (double)this.m_DocHeight), 3));
