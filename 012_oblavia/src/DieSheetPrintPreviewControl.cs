@@ -198,16 +198,10 @@ namespace oblavia
                     RectangleF area = new RectangleF(0, 0, die.Width, die.Height);
                     if (enabled && moreRecords && PaintDie != null)
                     {
-                        // The die is drawn on a bitmap of its own, which clips it: under Mono an
-                        // SVG symbol drawn inside a clip on a scaled-down Graphics is lost.
-                        using (Bitmap bitmap = new Bitmap(Math.Max(1, (int)Math.Ceiling(die.Width * scale)), Math.Max(1, (int)Math.Ceiling(die.Height * scale))))
-                        using (Graphics dieGraphics = Graphics.FromImage(bitmap))
-                        {
-                            dieGraphics.SmoothingMode = g.SmoothingMode;
-                            dieGraphics.ScaleTransform(bitmap.Width / die.Width, bitmap.Height / die.Height);
-                            moreRecords = PaintDie(this, new DieSheetPaintDieEventArgs { RecordIndex = RecordIndex(cell), Graphics = dieGraphics });
-                            g.DrawImage(bitmap, area);
-                        }
+                        GraphicsState dieState = g.Save();
+                        g.SetClip(area);
+                        moreRecords = PaintDie(this, new DieSheetPaintDieEventArgs { RecordIndex = RecordIndex(cell), Graphics = g });
+                        g.Restore(dieState);
                     }
                     using (Pen pen = new Pen(Color.Gray, 0))
                     {

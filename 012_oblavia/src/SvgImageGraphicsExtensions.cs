@@ -44,8 +44,14 @@ namespace oblavia
             {
                 SizeF size = image.m_Svg.GetDimensions();
                 GraphicsState state = g.Save();
+                // The transform is set whole: under Mono, MultiplyTransform moves a clip already
+                // set (a die on a sheet) to the wrong place, and the image is clipped away.
                 using (Matrix toDest = new Matrix(new RectangleF(PointF.Empty, size), destPoints))
-                    g.MultiplyTransform(toDest);
+                using (Matrix transform = g.Transform)
+                {
+                    transform.Multiply(toDest);
+                    g.Transform = transform;
+                }
                 GraphicsExtensions.SwitchColor(image.m_Svg, remap);
                 try
                 {
