@@ -129,12 +129,21 @@ namespace EditModule
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
+			Draw(e.Graphics, ClientRectangle);
+		}
+
+		/// <summary>
+		/// Draws the element as the screen shows it into the given box: by itself while it is a
+		/// visible control, and by its label panel while it is hidden.
+		/// </summary>
+		internal void Draw(Graphics g, Rectangle box)
+		{
 			if (!m_BufferVisible)
 				return;
 			using (Brush brush = new SolidBrush(ForeColor))
-				e.Graphics.DrawString(Text, Font, brush, ClientRectangle, Format);
+				g.DrawString(Text, Font, brush, box, Format);
 			if (m_BorderVisible)
-				e.Graphics.DrawRectangle(Pens.Black, 0, 0, Width - 1, Height - 1);
+				g.DrawRectangle(Pens.Black, box.X, box.Y, box.Width - 1, box.Height - 1);
 		}
 
 		public void Print(Graphics g)
@@ -226,8 +235,13 @@ namespace EditModule
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
+			Draw(e.Graphics, ClientRectangle);
+		}
+
+		internal void Draw(Graphics g, Rectangle box)
+		{
 			if (m_BufferVisible && m_PrintImage != null)
-				e.Graphics.DrawImage(m_PrintImage, 0, 0, Width, Height);
+				g.DrawImage(m_PrintImage, box.X, box.Y, box.Width, box.Height);
 		}
 
 		public void Print(Graphics g)

@@ -98,6 +98,25 @@ namespace EditModule
 		}
 
 		/// <summary>
+		/// The label shows the elements that are not controls on screen (hidden, with BufferVisible
+		/// set) itself, each in its box, the first control on top.
+		/// </summary>
+		protected override void OnPaint(PaintEventArgs e)
+		{
+			base.OnPaint(e);
+			for (int i = Controls.Count - 1; i >= 0; i--)
+			{
+				Control control = Controls[i];
+				if (control.Visible)
+					continue;
+				if (control is cTransparentLabelBase)
+					((cTransparentLabelBase)control).Draw(e.Graphics, control.Bounds);
+				else if (control is cPictureBox)
+					((cPictureBox)control).Draw(e.Graphics, control.Bounds);
+			}
+		}
+
+		/// <summary>
 		/// Prints every element at its place on the label, the first control on top.
 		/// </summary>
 		public void Print(Graphics g)
