@@ -220,17 +220,17 @@ namespace oblavia.Ghs.Osha {
 
         #region Event handlers
             /// <summary>
-            /// On Mono, real print output uses a translate factor of 0.72 and preview keeps the
-            /// default. A wide template is rotated -90 degrees and shifted down by the scaled page
+            /// On Mono, real print output is drawn in points (MonoSupport.PrintInPoints) and preview
+            /// keeps the default. A wide template is rotated -90 degrees and shifted down by the page
             /// height, so it lands on the portrait page.
             /// </summary>
             private void GhsPrintDocument_PrintPage(object sender, PrintPageEventArgs e) {
                 if (MonoSupport.IsRunningOnMono) {
                     PrintDocument pd = sender as PrintDocument;
                     if (!pd.PrintController.IsPreview) {
-                        GraphicsExtensions.SetTranslateFactor(e.Graphics, 0.72f);
+                        MonoSupport.PrintInPoints(e.Graphics);
                     }
-                    if(m_Template.PrintWidth >= m_Template.PrintHeight ) { e.Graphics.TranslateTransform( 0f, e.PageBounds.Height * GraphicsExtensions.GetTranslateFactor(e.Graphics) ); e.Graphics.RotateTransform( -90f ); }
+                    if(m_Template.PrintWidth >= m_Template.PrintHeight ) { e.Graphics.TranslateTransform( 0f, e.PageBounds.Height ); e.Graphics.RotateTransform( -90f ); }
                 }
 
                 // The offset is applied after any Mono rotation, so it is measured in the

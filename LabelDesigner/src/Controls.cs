@@ -8,7 +8,7 @@ namespace EditModule
 {
 	/// <summary>
 	/// A label element that draws itself on the printed page. Print draws at the element's
-	/// position on the label, in hundredths of an inch.
+	/// position on the label, in pixels of 1/96 inch.
 	/// </summary>
 	public interface iPrintableControl
 	{
@@ -17,7 +17,7 @@ namespace EditModule
 	}
 
 	/// <summary>
-	/// A label element laid out in hundredths of an inch (ActualPosition) and shown on screen at
+	/// A label element laid out in pixels of 1/96 inch (ActualPosition) and shown on screen at
 	/// the label panel's scale.
 	/// </summary>
 	internal interface iScalable
@@ -85,8 +85,8 @@ namespace EditModule
 					return false;
 				using (Bitmap b = new Bitmap(1, 1))
 				{
-					// One pixel is one hundredth of an inch, the unit of ActualPosition.
-					b.SetResolution(100, 100);
+					// One pixel is 1/96 inch, the unit of ActualPosition.
+					b.SetResolution(96, 96);
 					using (Graphics g = Graphics.FromImage(b))
 					{
 						SizeF size = g.MeasureString(m_PrintText, m_PrintFont, ActualPosition.Width, Format);

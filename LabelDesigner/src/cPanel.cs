@@ -10,7 +10,7 @@ using System.Xml.Serialization;
 namespace EditModule
 {
 	/// <summary>
-	/// A label: a panel PrintWidth x PrintHeight hundredths of an inch holding the label's text and
+	/// A label: a panel PrintWidth x PrintHeight pixels (1/96 inch) holding the label's text and
 	/// picture elements, shown at CumulativeScale and printed at full size. It is saved as a .dlpx
 	/// document (XmlSerializer with the root "dlpx"):
 	/// <code>
@@ -19,7 +19,7 @@ namespace EditModule
 	///   &lt;picture name="HazardSymbol1" x="10" y="70" width="100" height="100" /&gt;
 	/// &lt;/printable_control&gt;&lt;/dlpx&gt;
 	/// </code>
-	/// Positions and sizes are in hundredths of an inch, font sizes in points.
+	/// Positions and sizes are in pixels of 1/96 inch, font sizes in points.
 	/// </summary>
 	public class cPanel : Panel, iPrintableControl, ICloneable, IXmlSerializable
 	{
@@ -42,9 +42,12 @@ namespace EditModule
 
 		public int PrintHeight { get; set; }
 
+		/// <summary>
+		/// The printed size in hundredths of an inch.
+		/// </summary>
 		public Size PrintSize
 		{
-			get { return new Size(PrintWidth, PrintHeight); }
+			get { return new Size((int)Math.Round(PrintWidth * 100f / 96), (int)Math.Round(PrintHeight * 100f / 96)); }
 		}
 
 		/// <summary>
