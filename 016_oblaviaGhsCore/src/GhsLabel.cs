@@ -346,12 +346,12 @@ namespace oblavia.Ghs.Core {
         }
 
         /// <summary>
-        /// Only acts when the language Id differs. Reloads this product's label in the new language
-        /// and copies its texts, supplier, signal word and symbols. ECNumber and the advanced flag
-        /// stay as they were.
+        /// Only acts when the language Id differs (or none is set). Reloads this product's label in
+        /// the new language and copies its texts, supplier, signal word, statements and symbols.
+        /// ECNumber and the advanced flag stay as they were.
         /// </summary>
         public void SetLanguage(GhsLanguage language, IGhsDatabase ghsDatabase) {
-            if (language.Id != m_Language.Id) {
+            if (m_Language == null || language.Id != m_Language.Id) {
                 GhsLabel newLabel = ghsDatabase.GetGhsLabel(m_ProductId, language);
                 m_CASNumber = newLabel.m_CASNumber;
                 m_Supplier = newLabel.m_Supplier;
@@ -371,9 +371,14 @@ namespace oblavia.Ghs.Core {
                     }
                 }
 
-                m_HazardCategories = newLabel.m_HazardCategories;
+                // The new language's items go into collections owned by and wired to this label,
+                // as Clear makes them, so later edits refresh this label.
+                m_HazardCategories = new GhsHazardCategoryCollection(this, new List<GhsHazardCategory>(newLabel.m_HazardCategories));
+                m_HazardCategories.CollectionChanged += new GhsObservableCollection<GhsHazardCategory>.GhsCollectionChangedEventHandler(m_HazardCategories_CollectionChanged);
+                m_HazardStatements = new GhsHazardStatementCollection(this, new List<GhsHazardStatement>(newLabel.m_HazardStatements));
+                m_HazardStatements.CollectionChanged += new GhsObservableCollection<GhsHazardStatement>.GhsCollectionChangedEventHandler(m_HazardStatements_CollectionChanged);
                 m_HazardStatement = newLabel.m_HazardStatement;
-                m_HazardSymbols = newLabel.m_HazardSymbols;
+                m_HazardSymbols = new GhsHazardSymbolCollection(this, new List<GhsHazardSymbol>(newLabel.m_HazardSymbols));
                 m_SignalWord = newLabel.m_SignalWord;
                 m_FirstAidMeasures = newLabel.m_FirstAidMeasures;
                 m_FireFightingMeasures = newLabel.m_FireFightingMeasures;
