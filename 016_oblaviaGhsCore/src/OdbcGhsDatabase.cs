@@ -26,9 +26,10 @@ namespace oblavia.Ghs.Core
 		
 		/// <summary>
 		/// Each statement reads the last generated id in a different SQL dialect. GetLastId tries
-		/// them in this order.
+		/// them in this order. PostgreSQL's comes first: a failed statement aborts its transaction,
+		/// so no later one could run there.
 		/// </summary>
-		private static string[] s_IdSqlQueries = { "SELECT LAST_INSERT_ID();", "SELECT @@IDENTITY;", "SELECT last_insert_rowid();", "SELECT LASTVAL();" };
+		private static string[] s_IdSqlQueries = { "SELECT LASTVAL();", "SELECT LAST_INSERT_ID();", "SELECT @@IDENTITY;", "SELECT last_insert_rowid();" };
 		
 		/// <summary>
 		/// GDI metafile functions used by GetBytesFromEmfOrWmf. Passing a zero size and a null

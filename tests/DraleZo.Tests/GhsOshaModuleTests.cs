@@ -1,0 +1,271 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using oblavia;
+using oblavia.DraleZo;
+using oblavia.Ghs.Core;
+using Xunit;
+
+namespace DraleZo.Tests
+{
+    /// <summary>
+    /// The GHS OSHA module's jobs through the shell, with the real module from bin/modules (and the
+    /// Label Designer it lays labels out with) on a chemicals.db that the module's own creation
+    /// path makes in a temporary folder. Message boxes are noted and answered Yes (or OK).
+    /// </summary>
+    public class GhsOshaModuleTests : IDisposable
+    {
+        private static readonly string Repo = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", ".."));
+        private readonly string m_Dir = Path.Combine(Path.GetTempPath(), "ghs-" + Guid.NewGuid().ToString("N"));
+        private readonly string m_Db;
+        private readonly List<string> m_Boxes = new List<string>();
+        private readonly Shell m_Shell;
+        private string m_Printed;
+
+        public GhsOshaModuleTests()
+        {
+            m_Db = Path.Combine(m_Dir, "chemicals.db");
+            Directory.CreateDirectory(m_Dir);
+            Directory.CreateDirectory(Shell.ModulesDir);
+            foreach (string dll in new[] { "oblavia.Ghs.Osha.dll", "Label Designer.dll" })
+                File.Copy(Path.Combine(Repo, "bin", "modules", dll), Path.Combine(Shell.ModulesDir, dll), true);
+            // The module opens the database its settings name; there is none yet, so it offers to create it.
+            Type settings = Assembly.LoadFile(Path.Combine(Shell.ModulesDir, "oblavia.Ghs.Osha.dll")).GetType("oblavia.Ghs.Osha.Properties.Settings");
+            object defaults = settings.GetProperty("Default").GetValue(null);
+            settings.GetProperty("dbPath").SetValue(defaults, m_Db);
+            settings.GetProperty("UpgradeRequired").SetValue(defaults, false);
+            settings.GetProperty("FixedSymbols").SetValue(defaults, false);
+            MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) =>
+            {
+                m_Boxes.Add(text);
+                return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes;
+            };
+            Shell.Answer<frmSplash>(picker =>
+            {
+                ((ListView)Shell.Field(picker, "lvModules")).Items.Cast<ListViewItem>().Single(i => i.Text == "GHS OSHA").Selected = true;
+                picker.DialogResult = DialogResult.OK;
+            });
+            m_Shell = new Shell(new string[0]);
+        }
+
+        private IMainControl Module { get { return m_Shell.Get<IMainControl>("activeModule"); } }
+
+        private Form Form { get { return Module.MainForm; } }
+
+        private IGhsDatabase Db
+        {
+            get { return (IGhsDatabase)Module.GetType().GetProperty("IGhsDatabase", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Module); }
+        }
+
+        private GhsLabel Label { get { return (GhsLabel)Shell.Field(Form, "m_GhsLabel"); } }
+
+        private T Control<T>(string name) { return (T)Shell.Field(Form, name); }
+
+        private string Sqlite(string query)
+        {
+            return Run("sqlite3", "\"" + m_Db + "\" \"" + query + "\"");
+        }
+
+        private static string Run(string program, string arguments)
+        {
+            ProcessStartInfo start = new ProcessStartInfo(program, arguments) { UseShellExecute = false, RedirectStandardOutput = true };
+            using (Process p = Process.Start(start))
+            {
+                string output = p.StandardOutput.ReadToEnd().Trim();
+                p.WaitForExit();
+                return output;
+            }
+        }
+
+        /// <summary>Saves a basic label of the given categories (ids of the shipped data) and reopens the database.</summary>
+        private void Product(IGhsDatabase db, string name, string un, string cas, string ec, params int[] categories)
+        {
+            GhsLanguage english = db.GetLanguages()[0];
+            GhsSupplier supplier = db.GetSuppliers().FirstOrDefault();
+            if (supplier == null)
+            {
+                supplier = new GhsSupplier { Name = "Sample Chemicals Inc.", Address1 = "100 Main Street", City = "Springfield", Country = "USA", EmergencyPhone = "555-0199" };
+                supplier.Id = db.SaveSupplier(supplier);
+            }
+            GhsLabel label = new GhsLabel(english) { ProductName = name, UNNumber = un, CASNumber = cas, ECNumber = ec, Supplier = supplier, PrecautionaryMeasures = "Keep container tightly closed." };
+            foreach (int id in categories)
+                label.HazardCategories.Add(db.GetHazardCategory(id, english));
+            Assert.NotEqual(-1, db.SaveLabel(label));
+        }
+
+        private void Reopen(string database)
+        {
+            Assert.True(Module.SetDatabaseFile(database));
+            Shell.Pump(() => false, 300);
+        }
+
+        /// <summary>Runs a print job and returns the text of the PDFs it makes, one a label.</summary>
+        private string PrintedText(Action print, int labels = 1)
+        {
+            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
+            Directory.CreateDirectory(pdfs);
+            DateTime start = DateTime.Now;
+            print();
+            string[] printed = new string[0];
+            Shell.Pump(() => (printed = Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)).ToArray()).Length >= labels, 30000);
+            Shell.Pump(() => false, 1000);
+            Assert.Equal(labels, printed.Length);
+            m_Printed = printed[0];
+            return string.Join("\n", printed.Select(pdf => Run("pdftotext", "\"" + pdf + "\" -")));
+        }
+
+        [Fact]
+        public void LoadCreatesTheDatabaseFromTheGhsScriptsAndOpensIt()
+        {
+            Assert.Contains("The database " + m_Db + " does not exist. Create it?", m_Boxes);
+            Assert.Equal("11|2|17", Sqlite("SELECT (SELECT count(*) FROM HazardSymbol), (SELECT count(*) FROM CompetentAuthority), (SELECT count(*) FROM HazardCategory)"));
+            Assert.Equal(m_Db, Module.DatabaseFile);
+            Assert.Equal(m_Db, Module.DatabaseHistory[0]);
+            Assert.Equal(0, Module.RecordTotal);
+            Assert.True(Form.Enabled);
+        }
+
+        [Fact]
+        public void ConnectionStringOpensADatabaseOnAPostgreSqlServer()
+        {
+            string cs = Run(Path.Combine(Repo, "tools", "ghs-postgres"), "");
+            string dir = cs.Split(';').Single(p => p.StartsWith("Servername=")).Substring(11);
+            try
+            {
+                Reopen(cs);
+                Assert.Equal(cs, Module.DatabaseFile);
+                Assert.Equal("OdbcGhsDatabase", Db.GetType().Name);
+                Product(Db, "Ethanol", "1170", "64-17-5", "200-578-6", 4, 12);
+                Reopen(cs);
+                Assert.Equal(1, Module.RecordTotal);
+                Assert.Equal("Ethanol", Label.ProductName);
+                Assert.Equal("Danger", Label.SignalWord.SignalWord);
+                Assert.Equal(new[] { "Flammable", "Exclamation" }, Label.HazardSymbols.Select(s => s.Name));
+            }
+            finally
+            {
+                Run(Path.Combine(Repo, "tools", "ghs-postgres"), "stop " + dir);
+            }
+        }
+
+        [Fact]
+        public void BrowseAndSearchByNameUnCasAndEcNumber()
+        {
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 4, 16);
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4, 12, 16);
+            Reopen(m_Db);
+            Assert.Equal("Acetone", Label.ProductName);
+            Module.GoToNextRecord();
+            Assert.Equal("Toluene", Label.ProductName);
+            string[] types = Module.SearchTypes;
+            Assert.Equal(new[] { "Acetone" }, Module.SearchDatabase("Ace", types[0]));
+            Assert.Equal(new[] { "1294" }, Module.SearchDatabase("129", types[1]));
+            Assert.Equal("Toluene", Label.ProductName);
+            Assert.Equal(new[] { "67-64-1" }, Module.SearchDatabase("67-", types[2]));
+            Assert.Equal(new[] { "200-662-2" }, Module.SearchDatabase("200-6", types[3]));
+            Assert.Equal("Acetone", Label.ProductName);
+            Module.ClearSearchResults();
+            Assert.Equal(2, Module.RecordTotal);
+        }
+
+        [Fact]
+        public void NewEditSaveAndDeleteAProduct()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.New));
+            Control<TextBox>("txtName").Text = "Methanol";
+            Control<TextBox>("txtECNumber").Text = "200-659-6";
+            ComboBox suppliers = Control<ComboBox>("cmbSuppliers");
+            suppliers.SelectedIndex = 0;
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("Methanol|200-659-6|Sample Chemicals Inc.", Sqlite("SELECT ProductName, ECNumber, SupplierName FROM Product JOIN Supplier USING (SupplierId) WHERE ProductName = 'Methanol'"));
+            // The new row is in the module's list with its EC number, so a search finds it.
+            Assert.Equal(new[] { "200-659-6" }, Module.SearchDatabase("200-659", Module.SearchTypes[3]));
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Control<TextBox>("txtUNNumber").Text = "1230";
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("1230", Sqlite("SELECT UNNumber FROM Product WHERE ProductName = 'Methanol'"));
+            Assert.True(Module.DeleteRecord());
+            Assert.Contains("Delete \"Methanol\"?", m_Boxes);
+            Assert.Equal("Acetone", Sqlite("SELECT ProductName FROM Product"));
+        }
+
+        [Fact]
+        public void QuickPrintPutsTheLabelWithItsPictogramsAndStatementsOnThePage()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4, 12, 16);
+            Reopen(m_Db);
+            string text = PrintedText(Module.QuickPrint);
+            Assert.Contains("Acetone", text);
+            Assert.Contains("DANGER", text);
+            // The pictograms' red borders are drawn on the page, below the product name.
+            string png = Path.Combine(m_Dir, "page");
+            Run("pdftoppm", "-r 20 -png -singlefile \"" + m_Printed + "\" \"" + png + "\"");
+            using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(png + ".png"))
+                Assert.True(Enumerable.Range(0, page.Height / 3).Count(y => Enumerable.Range(0, page.Width).Any(x => page.GetPixel(x, y).R > 200 && page.GetPixel(x, y).G < 80)) > 5);
+            Assert.Contains("Highly flammable liquid and vapour. Causes serious eye irritation.", text.Replace("\n", " "));
+            Assert.Contains("Keep container tightly closed.", text);
+            Assert.Contains("67-64-1", text);
+        }
+
+        [Fact]
+        public void PrintAllPrintsEveryProduct()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            string text = PrintedText(Module.PrintAll, 2);
+            Assert.Contains("Print all 2 labels?", m_Boxes);
+            Assert.Contains("Acetone", text);
+            Assert.Contains("Toluene", text);
+        }
+
+        [Fact]
+        public void DieCutSheetsFitTheLabelAndPrintEachRecordInItsDie()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            IPrintDieCutSheets dies = (IPrintDieCutSheets)Module;
+            Assert.Equal(new System.Drawing.Size(400, 600), dies.DieSize);
+            Assert.Contains("Width=\"400\" Height=\"600\"", File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "DieCutSheets", "JallaVo.xml")));
+            DataRecord record = dies.Records.Cast<DataRecord>().Single();
+            using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(400, 600))
+            using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(page))
+            {
+                g.Clear(System.Drawing.Color.White);
+                dies.PrintDie(record, g);
+                // The Flammable pictogram's red border is drawn in the die.
+                Assert.Contains(Enumerable.Range(0, 200).Select(y => page.GetPixel(60, y)), c => c.R > 200 && c.G < 80);
+            }
+        }
+
+        [Fact]
+        public void SettingsTabFixesTheSymbolCount()
+        {
+            Control tab = ((IMainControlEx)Module).ModuleSettingsTab;
+            ((CheckBox)Shell.Field(tab, "chkFixedSymbol")).Checked = true;
+            ((NumericUpDown)Shell.Field(tab, "nudFixedSymbols")).Value = 3;
+            ((IAcceptSettings)tab).AcceptSettings();
+            Type settings = Module.GetType().Assembly.GetType("oblavia.Ghs.Osha.Properties.Settings");
+            object defaults = settings.GetProperty("Default").GetValue(null);
+            Assert.Equal(true, settings.GetProperty("FixedSymbols").GetValue(defaults));
+            Assert.Equal(3, settings.GetProperty("FixedSymbolsCount").GetValue(defaults));
+        }
+
+        public void Dispose()
+        {
+            // As the shell does when it leaves the module: the module's form is static until then.
+            Module.Close();
+            MessageBoxProxy.Answer = null;
+            m_Shell.Dispose();
+            foreach (string dll in new[] { "oblavia.Ghs.Osha.dll", "Label Designer.dll" })
+                File.Delete(Path.Combine(Shell.ModulesDir, dll));
+            Directory.Delete(m_Dir, true);
+        }
+    }
+}
