@@ -103,19 +103,30 @@ namespace DraleZo.Tests
             Shell.Pump(() => false, 300);
         }
 
-        /// <summary>Runs a print job and returns the text of the PDFs it makes, one a label.</summary>
-        private string PrintedText(Action print, int labels = 1)
+        /// <summary>
+        /// Runs a print job and returns the text of the new PDFs (one a label) that name the given
+        /// products; other programs may print into the same folder meanwhile.
+        /// </summary>
+        private string PrintedText(Action print, params string[] products)
         {
             string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
             Directory.CreateDirectory(pdfs);
             DateTime start = DateTime.Now;
             print();
-            string[] printed = new string[0];
-            Shell.Pump(() => (printed = Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)).ToArray()).Length >= labels, 30000);
-            Shell.Pump(() => false, 1000);
-            Assert.Equal(labels, printed.Length);
-            m_Printed = printed[0];
-            return string.Join("\n", printed.Select(pdf => Run("pdftotext", "\"" + pdf + "\" -")));
+            Dictionary<string, string> printed = new Dictionary<string, string>();
+            Shell.Pump(() =>
+            {
+                foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
+                {
+                    string text = Run("pdftotext", "\"" + pdf + "\" -");
+                    if (products.Any(text.Contains))
+                        printed[pdf] = text;
+                }
+                return products.All(p => printed.Values.Any(t => t.Contains(p)));
+            }, 30000);
+            Assert.Equal(products.Length, printed.Count);
+            m_Printed = printed.Keys.First();
+            return string.Join("\n", printed.Values);
         }
 
         [Fact]
@@ -200,7 +211,7 @@ namespace DraleZo.Tests
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4, 12, 16);
             Reopen(m_Db);
-            string text = PrintedText(Module.QuickPrint);
+            string text = PrintedText(Module.QuickPrint, "Acetone");
             Assert.Contains("Acetone", text);
             Assert.Contains("DANGER", text);
             // The pictograms' red borders are drawn on the page, below the product name.
@@ -219,7 +230,7 @@ namespace DraleZo.Tests
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
             Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
             Reopen(m_Db);
-            string text = PrintedText(Module.PrintAll, 2);
+            string text = PrintedText(Module.PrintAll, "Acetone", "Toluene");
             Assert.Contains("Print all 2 labels?", m_Boxes);
             Assert.Contains("Acetone", text);
             Assert.Contains("Toluene", text);
