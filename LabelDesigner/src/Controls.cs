@@ -8,7 +8,7 @@ namespace EditModule
 {
 	/// <summary>
 	/// A label element that draws itself on the printed page. Print draws at the element's
-	/// position on the label, in hundredths of an inch.
+	/// position on the label, in pixels of 1/96 inch.
 	/// </summary>
 	public interface iPrintableControl
 	{
@@ -17,7 +17,7 @@ namespace EditModule
 	}
 
 	/// <summary>
-	/// A label element laid out in hundredths of an inch (ActualPosition) and shown on screen at
+	/// A label element laid out in pixels of 1/96 inch (ActualPosition) and shown on screen at
 	/// the label panel's scale.
 	/// </summary>
 	internal interface iScalable
@@ -85,8 +85,8 @@ namespace EditModule
 					return false;
 				using (Bitmap b = new Bitmap(1, 1))
 				{
-					// One pixel is one hundredth of an inch, the unit of ActualPosition.
-					b.SetResolution(100, 100);
+					// One pixel is 1/96 inch, the unit of ActualPosition.
+					b.SetResolution(96, 96);
 					using (Graphics g = Graphics.FromImage(b))
 					{
 						SizeF size = g.MeasureString(m_PrintText, m_PrintFont, ActualPosition.Width, Format);
@@ -129,12 +129,21 @@ namespace EditModule
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
+			Draw(e.Graphics, ClientRectangle);
+		}
+
+		/// <summary>
+		/// Draws the element as the screen shows it into the given box: by itself while it is a
+		/// visible control, and by its label panel while it is hidden.
+		/// </summary>
+		internal void Draw(Graphics g, Rectangle box)
+		{
 			if (!m_BufferVisible)
 				return;
 			using (Brush brush = new SolidBrush(ForeColor))
-				e.Graphics.DrawString(Text, Font, brush, ClientRectangle, Format);
+				g.DrawString(Text, Font, brush, box, Format);
 			if (m_BorderVisible)
-				e.Graphics.DrawRectangle(Pens.Black, 0, 0, Width - 1, Height - 1);
+				g.DrawRectangle(Pens.Black, box.X, box.Y, box.Width - 1, box.Height - 1);
 		}
 
 		public void Print(Graphics g)
@@ -226,8 +235,13 @@ namespace EditModule
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
+			Draw(e.Graphics, ClientRectangle);
+		}
+
+		internal void Draw(Graphics g, Rectangle box)
+		{
 			if (m_BufferVisible && m_PrintImage != null)
-				e.Graphics.DrawImage(m_PrintImage, 0, 0, Width, Height);
+				g.DrawImage(m_PrintImage, box.X, box.Y, box.Width, box.Height);
 		}
 
 		public void Print(Graphics g)
