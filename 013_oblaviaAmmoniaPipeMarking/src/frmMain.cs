@@ -600,26 +600,17 @@ namespace oblavia.AmmoniaPipeMarking {
             // reused for later pages.
             GraphicsState gs = e.Graphics.Save();
             m_IsPreview = (sender as PrintDocument).PrintController.IsPreview;
+            if (MonoSupport.IsRunningOnMono && !m_IsPreview) {
+                MonoSupport.PrintInPoints(e.Graphics);
+            }
             if (!e.PageSettings.Landscape) {
                 // Default printing direction on Windows and Mono is portrait 
-                if (MonoSupport.IsRunningOnMono && !m_IsPreview) {
-                    e.Graphics.SetTranslateFactor(0.72f);
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height * MonoSupport.TranslateCorrection, MatrixOrder.Prepend);
-                }
-                else {
-                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
-                }
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
                 e.Graphics.RotateTransform(-90.0F, MatrixOrder.Prepend);
             }
             // The host's calibration offsets apply after rotation, in label coordinates.
             if (m_Main != null) {
-                if (MonoSupport.IsRunningOnMono && !m_IsPreview) {
-                    e.Graphics.TranslateTransform(m_Main.XOffset * MonoSupport.TranslateCorrection,
-                                            m_Main.YOffset, MatrixOrder.Prepend);
-                }
-                else {
-                    e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset, MatrixOrder.Prepend);
-                }
+                e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset, MatrixOrder.Prepend);
             }
             // A zero size would draw nothing useful, so the page is cancelled with an error.
             if (m_DocWidth != 0 && m_DocHeight != 0) {
@@ -1104,8 +1095,7 @@ namespace oblavia.AmmoniaPipeMarking {
                     backColorBrush = new SolidBrush(m_MarkerBackColor);
                 }
 
-                // The offset is multiplied by the graphics' translate factor, which PrintPage
-                // changes for the Mono printer path.
+                // The offset is multiplied by the graphics' translate factor.
                 g.TranslateTransform(rect.X * g.GetTranslateFactor(), rect.Y * g.GetTranslateFactor(), System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 g.ScaleTransform((float)rect.Width / m_DocWidth, (float)rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 String fMarker = String.Empty;
@@ -1150,9 +1140,6 @@ namespace oblavia.AmmoniaPipeMarking {
                 int specialCharacterSpace = letterM.HorizontalBearingY;
                 // Centres the 'M' glyph height vertically, then shifts by the font's offset.
                 float textY = (m_DocHeight - textHeight) / 2.0f - m_VerticalFontOffset * ((m_IsPrinting) ? 1.0416666f : 1);
-                if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview) {
-                    textY *= MonoSupport.TranslateCorrection;
-                }
 
                 //Arrows Rectangles (Left and Right)
                 RectangleF arrowRectLeft = (!rbBaseArrowsNone.Checked && (rbArrowsLeft.Checked || rbArrowsBoth.Checked)) ? new RectangleF(
@@ -1197,12 +1184,6 @@ namespace oblavia.AmmoniaPipeMarking {
                                 lineSpaceArrowWidth, 
                                 lineSpaceHeight );
 
-                // Only x positions of the two text areas are corrected for the Mono printer. Bands
-                // and arrows stay at their layout positions.
-                if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview) {
-                    componentRect.Location = new PointF(componentRect.X * MonoSupport.TranslateCorrection, componentRect.Y);
-                    bodyRect.Location = new PointF(bodyRect.X * MonoSupport.TranslateCorrection, bodyRect.Y);
-                }
 
                 /*
                  * Fill in the space for the whole drawing area
@@ -1315,7 +1296,18 @@ namespace oblavia.AmmoniaPipeMarking {
             SizeF textSize = g.MeasureString(text, font);
             g.TranslateTransform(destRect.X, destRect.Y, MatrixOrder.Prepend);
             g.ScaleTransform(destRect.Width / textSize.Width, 1.0f, MatrixOrder.Prepend);
-            g.DrawString(text, font, Brushes.Black, 0.0f, 0.0f);
+            if (MonoSupport.IsRunningOnMono) {
+                // libgdiplus spaces glyphs by the wrong axis when the two scales differ; the
+                // outlines of a path take the scale as drawn. The em size is in page units.
+                using (GraphicsPath path = new GraphicsPath()) {
+                    float emSize = font.SizeInPoints * ((g.PageUnit == GraphicsUnit.Point) ? 1f : g.DpiY / 72f);
+                    path.AddString(text, font.FontFamily, (int)font.Style, emSize, PointF.Empty, StringFormat.GenericDefault);
+                    g.FillPath(Brushes.Black, path);
+                }
+            }
+            else {
+                g.DrawString(text, font, Brushes.Black, 0.0f, 0.0f);
+            }
             g.Restore(gs);
         }
 
@@ -1346,9 +1338,6 @@ namespace oblavia.AmmoniaPipeMarking {
                 float textHeight = letterM.Height * ((m_IsPrinting) ? 1.0416666f : 1);
                 float textY = (m_DocHeight - textHeight) / 2.0f - m_VerticalFontOffset * ((m_IsPrinting) ? 1.0416666f : 1);
 
-                if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview) {
-                    textY *= MonoSupport.TranslateCorrection;
-                }
 
                 float horzPadding = m_BandWidth * 0.05F;
                 float vertPadding = m_DocHeight * 0.05F;
@@ -1356,10 +1345,6 @@ namespace oblavia.AmmoniaPipeMarking {
                 RectangleF textRect = new RectangleF(1, textY, m_DocWidth - m_BandWidth, textHeight);
                 
                 RectangleF bodyRect = new RectangleF(textRect.Right + horzPadding, vertPadding, m_BandWidth - horzPadding * 2, m_DocHeight - vertPadding * 2);
-                if (MonoSupport.IsRunningOnMono && m_IsPrinting && !m_IsPreview) {
-                    textRect.Location = new PointF(textRect.X * MonoSupport.TranslateCorrection, textRect.Y);
-                    bodyRect.Location = new PointF(bodyRect.X, bodyRect.Y);
-                }
 
                 if (!m_IsPrinting || oblavia.Properties.Settings.Default.PrintFullColor) {
                     g.FillRectangle(backColorBrush, new Rectangle(0, 0, m_DocWidth, m_DocHeight));
