@@ -1002,10 +1002,21 @@ namespace oblavia.AmmoniaPipeMarking {
         /// </summary>
         private void PrintMaxLengthPart(object sender, PrintPageEventArgs e) {
             GraphicsState gs = e.Graphics.Save();
-            double roundingError = ExtendedPrint.CalculateRoundingError(e.PageSettings.PrinterSettings.PrinterName, e.PageBounds.Width);
-            // Example with page width 2575, no rounding error, overlap 100: column 2 shifts by
-            // -(2575 * 2 - 200) = -4950.
-            e.Graphics.TranslateTransform(-((e.PageBounds.Width - (float)roundingError) * m_CurrentPrintCol - m_PrintSignOverlap * m_CurrentPrintCol),
+            if (MonoSupport.IsRunningOnMono && !m_IsPreview) {
+                MonoSupport.PrintInPoints(e.Graphics);
+            }
+            int pieceLength = e.PageBounds.Width;
+            if (!e.PageSettings.Landscape) {
+                // Mono gets upright pieces (SetupPrintMaxLength sets landscape elsewhere only), so
+                // the marker is turned onto them as in m_PrintDocument_PrintPage.
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
+                e.Graphics.RotateTransform(-90.0F, MatrixOrder.Prepend);
+                pieceLength = e.PageBounds.Height;
+            }
+            double roundingError = ExtendedPrint.CalculateRoundingError(e.PageSettings.PrinterSettings.PrinterName, pieceLength);
+            // Example with a piece length of 2575, no rounding error, overlap 100: column 2 shifts
+            // by -(2575 * 2 - 200) = -4950.
+            e.Graphics.TranslateTransform(-((pieceLength - (float)roundingError) * m_CurrentPrintCol - m_PrintSignOverlap * m_CurrentPrintCol),
                     -m_SupplyWidth * m_CurrentPrintRow);
             if (rbMarkerPipe.Checked) {
                 DrawPipeMarker(e.Graphics, new RectangleF(0, 0, m_DocWidth, m_DocHeight));
