@@ -712,13 +712,12 @@ namespace oblavia.PipeMarking
             this.m_SupplyHeight = printLength; 
             this.m_SupplyWidth = width;
             this.m_PrintSignOverlap = overlap;
-            // The names cross over: workingHeight holds the label length (m_DocWidth) and
-            // workingWidth the label height (m_DocHeight).
-            int workingHeight = this.m_DocWidth;
-            int workingWidth = this.m_DocHeight;
+            // The pieces run along the label's length (m_DocWidth) and stack across its height.
+            int workingHeight = this.m_DocHeight;
+            int workingWidth = this.m_DocWidth;
             if (this.rbLandscape.Checked)
             {
-                // Landscape counts ceil(m_DocHeight / printLength) columns and ceil(m_DocWidth /
+                // Landscape counts ceil(m_DocWidth / printLength) columns and ceil(m_DocHeight /
                 // width) rows. Portrait computes the same two quotients and assigns them the other
                 // way round.
                 this.m_NumColumns = (int)Math.Ceiling((double)workingWidth / this.m_SupplyHeight);
@@ -730,6 +729,12 @@ namespace oblavia.PipeMarking
                 this.m_NumColumns = (int)Math.Ceiling((double)workingHeight / this.m_SupplyWidth);
             }
             this.m_SupplyHeight = printLength;
+            if (MonoSupport.IsRunningOnMono)
+            {
+                // Mono turns only the first page by the document's setting, so every piece is
+                // printed upright and PrintMaxLengthPart turns the label onto it.
+                this.m_PrintDocument.DefaultPageSettings.Landscape = false;
+            }
             this.m_PrintDocument.DefaultPageSettings.PaperSize = new PaperSize("DS_SignPrint", width, printLength);
             this.m_PrintDocument.DefaultPageSettings.Margins = new Margins(0, 0, 0, 0);
             // The page handler rewinds these counters after the last page, so repeated jobs also
@@ -836,11 +841,20 @@ namespace oblavia.PipeMarking
             }
             if (this.rbLandscape.Checked)
             {
-                double roundingError = ExtendedPrint.CalculateRoundingError(e.PageSettings.PrinterSettings.PrinterName, e.PageBounds.Width);
-                // Each column moves the label left by one page width less the overlap, so adjacent
-                // pieces repeat m_PrintSignOverlap of the label. The ExtendedPrint rounding error
-                // is taken off the page width before stepping.
-                e.Graphics.TranslateTransform(-1 * ((e.PageBounds.Width - (float)roundingError) * this.m_CurrentPrintCol - this.m_PrintSignOverlap * this.m_CurrentPrintCol),
+                int pieceLength = e.PageBounds.Width;
+                if (e.PageBounds.Height > e.PageBounds.Width)
+                {
+                    // Upright pieces (as Mono prints them) get the label turned onto them, as
+                    // m_PDoc_PrintPage does.
+                    e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
+                    e.Graphics.RotateTransform(-90, MatrixOrder.Prepend);
+                    pieceLength = e.PageBounds.Height;
+                }
+                double roundingError = ExtendedPrint.CalculateRoundingError(e.PageSettings.PrinterSettings.PrinterName, pieceLength);
+                // Each column moves the label left by one piece length less the overlap, so
+                // adjacent pieces repeat m_PrintSignOverlap of the label. The ExtendedPrint
+                // rounding error is taken off the piece length before stepping.
+                e.Graphics.TranslateTransform(-1 * ((pieceLength - (float)roundingError) * this.m_CurrentPrintCol - this.m_PrintSignOverlap * this.m_CurrentPrintCol),
                     -1 * (this.m_SupplyWidth * this.m_CurrentPrintRow * 2));
                 DrawLabelLandscape(e.Graphics, 1);
             }

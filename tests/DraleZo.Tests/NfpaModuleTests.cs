@@ -62,7 +62,7 @@ namespace DraleZo.Tests
         }
 
         /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
-        private static string Run(string program, string arguments, string input = "")
+        internal static string Run(string program, string arguments, string input = "")
         {
             ProcessStartInfo start = new ProcessStartInfo(program, arguments)
             { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
