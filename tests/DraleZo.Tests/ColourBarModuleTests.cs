@@ -13,11 +13,11 @@ using Xunit;
 namespace DraleZo.Tests
 {
     /// <summary>
-    /// The shell with one of the colour-bar modules (2x2, 8.8 x 8, 4 x 3.5) built into bin/modules,
-    /// on a database made from the nfpa.sql that the suite ships, with extra SQL where a test
-    /// needs it. Message boxes that come up are noted and answered No.
+    /// The shell with one of the NFPA-family modules (NFPA 6x9, the colour bars 2x2, 8.8 x 8,
+    /// 4 x 3.5) built into bin/modules, on a database made from the nfpa.sql that the suite ships,
+    /// with extra SQL where a test needs it. Message boxes that come up are noted and answered No.
     /// </summary>
-    internal sealed class ColourBarShell : IDisposable
+    internal sealed class NfpaShell : IDisposable
     {
         private static readonly string Repo = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", ".."));
         public readonly string Db = Path.Combine(Path.GetTempPath(), "nfpa-" + Guid.NewGuid().ToString("N") + ".db");
@@ -26,7 +26,7 @@ namespace DraleZo.Tests
         private readonly Timer m_BoxWatch = new Timer { Interval = 100 };
         public readonly Shell Shell;
 
-        public ColourBarShell(string assembly, string name, string sql = "")
+        public NfpaShell(string assembly, string name, string sql = "")
         {
             Sqlite(File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "nfpa.sql")) + sql);
             m_Module = Path.Combine(Shell.ModulesDir, assembly + ".dll");
@@ -94,7 +94,7 @@ namespace DraleZo.Tests
         public void TwoByTwoSwitchesSymbolsAndHazardTextWithTheirEditButtonsByMode()
         {
             oblavia.Properties.Settings.Default.nfpaShowSymbols = true;
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
             {
                 Func<string, bool> shown = c => cb.Get<Control>(c).Visible;
                 cb.Click("btnTogglePics_Click");
@@ -116,7 +116,7 @@ namespace DraleZo.Tests
             // Four more symbols, eleven in all; "./" names each file apart from its plain name.
             string sql = "INSERT INTO symbols (symbol_name, old_symbol_name, symbol_filename) VALUES ('Flame 2', '', './flame.svg'), " +
                 "('Skull 2', '', './skull.svg'), ('Corrosion 2', '', './corrosion.svg'), ('Exclamation 2', '', './exclamation.svg');";
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
             {
                 cb.Click("btnEdit_Click");
                 int picked = 0;
@@ -138,7 +138,7 @@ namespace DraleZo.Tests
         [Fact]
         public void FourByThreePrintsOnItsOwnLabelSize()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
             {
                 string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
                 Directory.CreateDirectory(pdfs);
@@ -170,7 +170,7 @@ namespace DraleZo.Tests
         [Fact]
         public void OverwritingAnotherChemicalByNameWritesThatChemicalsRelations()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
             {
                 // Acetone is on screen; the new label takes Toluene's name.
                 cb.Click("btnNewLabel_Click");
@@ -193,7 +193,7 @@ namespace DraleZo.Tests
         [Fact]
         public void SavingANewLabelWithoutANameIsRefused()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
             {
                 cb.Click("btnNewLabel_Click");
                 cb.Click("btnSave_Click");
@@ -207,7 +207,7 @@ namespace DraleZo.Tests
         public void AChemicalWithAMissingSymbolFileIsShownAndDrawnWithTheOthers()
         {
             string sql = "UPDATE symbols SET symbol_filename = 'missing.svg' WHERE symbol_id = 1;";
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
             {
                 cb.Find("Methanol");
                 cb.Find("Acetone");
@@ -222,7 +222,7 @@ namespace DraleZo.Tests
         [Fact]
         public void ADatabaseSwitchListsEachSpecificHazardOnce()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
             {
                 Assert.True(cb.Module.SetDatabaseFile(cb.Db));
                 Assert.Equal(3, cb.Get<CheckedListBox>("clbSpecific").Items.Count);
@@ -235,7 +235,7 @@ namespace DraleZo.Tests
             oblavia.Properties.Settings.Default.nfpaShowSymbols = false;
             try
             {
-                using (ColourBarShell cb = new ColourBarShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+                using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
                 {
                     Assert.False(cb.Module.DisplaySymbols);
                     Assert.Equal(new[] { false, true }, new[] { cb.Get<Control>("pnlSymbols").Visible, cb.Get<Control>("lblHealthHazards").Visible });
@@ -250,7 +250,7 @@ namespace DraleZo.Tests
         [Fact]
         public void ANewLabelSavedAfterASaveAsIsWritten()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar"))
             {
                 Shell.Answer<frmSaveRecordAs>(dialog =>
                 {
@@ -268,7 +268,7 @@ namespace DraleZo.Tests
         [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
-            using (ColourBarShell cb = new ColourBarShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+            using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
             {
                 Bitmap shot = null;
                 bool auto = false;
