@@ -33,11 +33,6 @@ namespace EditModule
 			pDragSelect = new Panel();
 		}
 
-		/// <summary>
-		/// The file name the label was designed under, e.g. "OSHA-4x6-2.dlpx".
-		/// </summary>
-		public string LabelName { get; set; }
-
 		public int PrintWidth { get; set; }
 
 		public int PrintHeight { get; set; }
@@ -164,8 +159,8 @@ namespace EditModule
 			doc.Load(reader.ReadSubtree());
 			reader.Read();
 			XmlElement label = (XmlElement)doc.DocumentElement.SelectSingleNode("printable_control");
-			LabelName = label.SelectSingleNode("name").InnerText;
-			Name = LabelName;
+			// The file name the label was saved under, e.g. "OSHA-4x6-2.dlpx".
+			Name = label.SelectSingleNode("name").InnerText;
 			PrintWidth = Int(label.SelectSingleNode("width").InnerText);
 			PrintHeight = Int(label.SelectSingleNode("height").InnerText);
 			foreach (XmlNode node in label.ChildNodes)
@@ -200,7 +195,7 @@ namespace EditModule
 		public void WriteXml(XmlWriter writer)
 		{
 			writer.WriteStartElement("printable_control");
-			writer.WriteElementString("name", LabelName);
+			writer.WriteElementString("name", Name);
 			writer.WriteElementString("width", PrintWidth.ToString(CultureInfo.InvariantCulture));
 			writer.WriteElementString("height", PrintHeight.ToString(CultureInfo.InvariantCulture));
 			foreach (Control control in Controls)

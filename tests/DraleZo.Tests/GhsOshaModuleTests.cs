@@ -206,6 +206,100 @@ namespace DraleZo.Tests
             Assert.Equal("Acetone", Sqlite("SELECT ProductName FROM Product"));
         }
 
+        private void Click(string handler)
+        {
+            Form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
+            Shell.Pump(() => false, 300);
+        }
+
+        private static void Press(Form dialog, string handler)
+        {
+            dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
+        }
+
+        [Fact]
+        public void HazardCategoriesPrecautionsAndSupplierAreEditedInTheirDialogs()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 16);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Shell.Answer<frmGhsHazardCategories>(dialog =>
+            {
+                ListView list = (ListView)Shell.Field(dialog, "lvHazards");
+                Shell.Pump(() => list.Items.Count == 16);
+                list.Items.Cast<ListViewItem>().Single(i => ((GhsHazardCategory)i.Tag).HazardStatement.Code == "H225").Checked = true;
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditHazards_Click");
+            Assert.Equal("Danger", Label.SignalWord.SignalWord);
+            Assert.Equal(new[] { "Exclamation", "Flammable" }, Label.HazardSymbols.Select(s => s.Name).OrderBy(n => n));
+            Shell.Answer<frmPrecautionaryStatements>(dialog =>
+            {
+                DataGridView rows = (DataGridView)Shell.Field(dialog, "dgvStatements");
+                rows.CurrentCell = rows.Rows.Cast<DataGridViewRow>().Single(r => r.Cells.Cast<DataGridViewCell>().Any(c => "P210".Equals(c.Value))).Cells[0];
+                Press(dialog, "btnAddStatement_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditPrecaution_Click");
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Shelbyville";
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("H225 H336", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardStatementCode AS c FROM Product_HazardCategory JOIN HazardCategory USING (HazardCategoryId) JOIN HazardStatement USING (HazardStatementId) ORDER BY c)"));
+            Assert.Contains("Keep away from heat, hot surfaces", Sqlite("SELECT PrecautionStatement FROM ProductT"));
+            Assert.Equal("Shelbyville", Sqlite("SELECT City FROM Supplier"));
+        }
+
+        [Fact]
+        public void AnAdvancedLabelTakesTheSignalWordStatementsAndSymbolsChosenForIt()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Click("tsbtnAdvanced_Click");
+            Assert.True(Label.Advanced);
+            ComboBox words = Control<ComboBox>("cmbSignalWord");
+            words.SelectedItem = words.Items.Cast<GhsSignalWord>().Single(w => w.SignalWord == "Warning");
+            Shell.Answer<frmGhsHazardStatements>(dialog =>
+            {
+                ListView list = (ListView)Shell.Field(dialog, "lvHazardStatements");
+                list.Items.Cast<ListViewItem>().Single(i => i.Text == "H336").Checked = true;
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditHazards_Click");
+            Shell.Answer<frmGhsHazardSymbols>(dialog =>
+            {
+                ListView available = (ListView)Shell.Field(dialog, "lvAvailable");
+                available.Items.Cast<ListViewItem>().Single(i => i.Text == "Health").Selected = true;
+                Press(dialog, "tsbtnAddSelected_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditSymbols_Click");
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("1|Warning", Sqlite("SELECT Advanced, SignalWord FROM Product JOIN Product_SignalWord USING (ProductId) JOIN SignalWordT USING (SignalWordId) WHERE LanguageId = 1"));
+            Assert.Equal("H225 H336", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardStatementCode AS c FROM Product_HazardStatement JOIN HazardStatement USING (HazardStatementId) ORDER BY c)"));
+            Assert.Equal("Flammable Health", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardSymbolName AS c FROM Product_HazardSymbol JOIN HazardSymbol USING (HazardSymbolId) ORDER BY c)"));
+        }
+
+        [Fact]
+        public void TheLabelLanguageAndStyleAreChosenFromTheToolbar()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Control<ToolStripComboBox>("tscmbLanguages").SelectedIndex = 1;
+            Shell.Pump(() => false, 300);
+            Assert.Equal("Peligro", Label.SignalWord.SignalWord);
+            Assert.Equal("Líquido y vapores muy inflamables. ", Label.HazardStatement);
+            ToolStripDropDownButton styles = Control<ToolStripDropDownButton>("tsddbtnStyle");
+            styles.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == "OSHA-6x9").PerformClick();
+            Shell.Pump(() => false, 300);
+            Assert.Equal(new System.Drawing.Size(600, 900), ((IPrintDieCutSheets)Module).DieSize);
+        }
+
         [Fact]
         public void QuickPrintPutsTheLabelWithItsPictogramsAndStatementsOnThePage()
         {
