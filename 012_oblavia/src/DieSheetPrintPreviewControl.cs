@@ -77,11 +77,15 @@ namespace oblavia
             set { m_AutoZoom = value; Invalidate(); }
         }
 
-        /// <summary>1.0 shows the sheet at its real size; setting it turns AutoZoom off.</summary>
+        /// <summary>
+        /// 1.0 shows the sheet at its real size; setting it on the shown control turns AutoZoom
+        /// off. A form's designer code sets it before the control is created, after AutoZoom, and
+        /// that keeps AutoZoom as the designer set it.
+        /// </summary>
         public double Zoom
         {
             get { return m_Zoom; }
-            set { m_Zoom = value; m_AutoZoom = false; Invalidate(); }
+            set { m_Zoom = value; m_AutoZoom = m_AutoZoom && !Created; Invalidate(); }
         }
 
         public int Columns
