@@ -331,6 +331,46 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void PrintSelectionPrintsTheSearchResults()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Module.SearchDatabase("Tol", Module.SearchTypes[0]);
+            Assert.Contains("Toluene", PrintedText(Module.PrintSelection, "Toluene"));
+        }
+
+        [Fact]
+        public void PrintCustomPrintsTheProductsChosenInItsDialog()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Shell.Answer<frmGhsPrintCustom>(dialog =>
+            {
+                Press(dialog, "tsbtnAddAll_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            string text = PrintedText(Module.PrintCustom, "Acetone", "Toluene");
+            Assert.Contains("Flammable liquid and vapour", text);
+        }
+
+        [Fact]
+        public void PrintPreviewShowsTheLabelsDocument()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            string document = null;
+            Shell.Answer<frmPrintPreview>(preview =>
+            {
+                document = preview.PrintPreviewControl.Document.DocumentName;
+                preview.Close();
+            });
+            Module.PrintPreview();
+            Assert.Equal("DuraSuite - GHS OSHA - Acetone", document);
+        }
+
+        [Fact]
         public void DieCutSheetsFitTheLabelAndPrintEachRecordInItsDie()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
