@@ -389,6 +389,54 @@ namespace DraleZo.Tests
             }
         }
 
+        /// <summary>Answers the next common dialog (print, save) that Mono shows as a form of its own.</summary>
+        private static void AnswerCommonDialog(Action<List<Control>> answer)
+        {
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
+            timer.Tick += delegate
+            {
+                Form dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == "DialogForm");
+                if (dialog == null)
+                    return;
+                timer.Dispose();
+                List<Control> controls = new List<Control> { dialog };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                answer(controls);
+            };
+            timer.Start();
+        }
+
+        [Fact]
+        public void PrintThroughThePrintDialogPutsTheLabelOnThePage()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+            Assert.Contains("Highly flammable liquid and vapour.", PrintedText(Module.Print, "Acetone"));
+        }
+
+        [Fact]
+        public void ExportWritesTheLabelAsALabelDesignerDocument()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            string file = Path.Combine(m_Dir, "acetone.dlpx");
+            // Mono's save dialog: the file name box and its Save button.
+            AnswerCommonDialog(controls =>
+            {
+                controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = file;
+                controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
+            });
+            Click("tsbtnExport_Click");
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.Load(file);
+            Assert.Equal("acetone.dlpx", doc.SelectSingleNode("dlpx/printable_control/name").InnerText);
+            Assert.Equal("Acetone", doc.SelectSingleNode("dlpx/printable_control/text[@name='ProductIdentifier']").InnerText);
+            Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
+            Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']"));
+        }
+
         [Fact]
         public void SettingsTabFixesTheSymbolCount()
         {
