@@ -1020,11 +1020,13 @@ namespace oblavia.Ghs.Core
 			if (label.HazardCategories.Count == 0)
 			{
 				List<int> hCategories2 = new List<int>();
+				List<object> statementData = new List<object>();
 				using (OdbcConnection con = new OdbcConnection(m_DatabasePath))
 				using (OdbcCommand cmd = new OdbcCommand(Resources.SQL.Odbc.SelectProduct_HazardCategory, con))
 				{
 					con.Open();
 					cmd.Parameters.Add("@CompetentAuthorityId", CompetentAuthority.Id);
+					cmd.Parameters.Add("@LanguageId", label.Language.Id);
 					cmd.Parameters.Add("@ProductId", label.ProductId);
 					
 					using (OdbcDataReader reader = cmd.ExecuteReader())
@@ -1032,13 +1034,17 @@ namespace oblavia.Ghs.Core
 						while (reader.Read())
 						{
 							hCategories2.Add((int)reader["HazardCategoryId"]);
+							statementData.Add(reader["StatementData"]);
 						}
 					}
 				}
 				
-				foreach (int id in hCategories2)
+				for (int i = 0; i < hCategories2.Count; i++)
 				{
-					GhsHazardCategory category = GetHazardCategory(id, label.Language);
+					GhsHazardCategory category = GetHazardCategory(hCategories2[i], label.Language);
+					// The filler text saved with the category, set before Add builds the label's text.
+					if (category.HazardStatement != null && !(statementData[i] is DBNull))
+						category.HazardStatement.StatementData = statementData[i].ToString();
 					label.HazardCategories.Add(category);
 				}
 			}

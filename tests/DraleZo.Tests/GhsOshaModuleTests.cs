@@ -156,6 +156,11 @@ namespace DraleZo.Tests
                 Assert.Equal("Ethanol", Label.ProductName);
                 Assert.Equal("Danger", Label.SignalWord.SignalWord);
                 Assert.Equal(new[] { "Flammable", "Exclamation" }, Label.HazardSymbols.Select(s => s.Name));
+                // A basic label keeps the text filled into its statement.
+                GhsLabel organs = new GhsLabel(Label.Language) { ProductName = "Methanol", Supplier = Label.Supplier };
+                organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
+                organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
+                Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
             }
             finally
             {
