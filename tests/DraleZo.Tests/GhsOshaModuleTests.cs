@@ -104,8 +104,8 @@ namespace DraleZo.Tests
         }
 
         /// <summary>
-        /// Runs a print job and returns the text of the new PDFs (one a label) that name the given
-        /// products; other programs may print into the same folder meanwhile.
+        /// Runs a print job and returns the text of the new GHS OSHA PDFs (one a label) that name the
+        /// given products; other programs may print into the same folder meanwhile.
         /// </summary>
         private string PrintedText(Action print, params string[] products)
         {
@@ -119,7 +119,8 @@ namespace DraleZo.Tests
                 foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
                 {
                     string text = Run("pdftotext", "\"" + pdf + "\" -");
-                    if (products.Any(text.Contains))
+                    // The GHS OSHA label's own header tells it from other labels of the same product.
+                    if (text.Contains("Signal Word") && products.Any(text.Contains))
                         printed[pdf] = text;
                 }
                 return products.All(p => printed.Values.Any(t => t.Contains(p)));
