@@ -104,8 +104,8 @@ namespace DraleZo.Tests
         }
 
         /// <summary>
-        /// Runs a print job and returns the text of the new PDFs (one a label) that name the given
-        /// products; other programs may print into the same folder meanwhile.
+        /// Runs a print job and returns the text of the new GHS OSHA PDFs (one a label) that name the
+        /// given products; other programs may print into the same folder meanwhile.
         /// </summary>
         private string PrintedText(Action print, params string[] products)
         {
@@ -119,7 +119,8 @@ namespace DraleZo.Tests
                 foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
                 {
                     string text = Run("pdftotext", "\"" + pdf + "\" -");
-                    if (products.Any(text.Contains))
+                    // The GHS OSHA label's own header tells it from other labels of the same product.
+                    if (text.Contains("Signal Word") && products.Any(text.Contains))
                         printed[pdf] = text;
                 }
                 return products.All(p => printed.Values.Any(t => t.Contains(p)));
@@ -156,6 +157,11 @@ namespace DraleZo.Tests
                 Assert.Equal("Ethanol", Label.ProductName);
                 Assert.Equal("Danger", Label.SignalWord.SignalWord);
                 Assert.Equal(new[] { "Flammable", "Exclamation" }, Label.HazardSymbols.Select(s => s.Name));
+                // A basic label keeps the text filled into its statement.
+                GhsLabel organs = new GhsLabel(Label.Language) { ProductName = "Methanol", Supplier = Label.Supplier };
+                organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
+                organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
+                Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
             }
             finally
             {
@@ -206,6 +212,100 @@ namespace DraleZo.Tests
             Assert.Equal("Acetone", Sqlite("SELECT ProductName FROM Product"));
         }
 
+        private void Click(string handler)
+        {
+            Form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
+            Shell.Pump(() => false, 300);
+        }
+
+        private static void Press(Form dialog, string handler)
+        {
+            dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
+        }
+
+        [Fact]
+        public void HazardCategoriesPrecautionsAndSupplierAreEditedInTheirDialogs()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 16);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Shell.Answer<frmGhsHazardCategories>(dialog =>
+            {
+                ListView list = (ListView)Shell.Field(dialog, "lvHazards");
+                Shell.Pump(() => list.Items.Count == 16);
+                list.Items.Cast<ListViewItem>().Single(i => ((GhsHazardCategory)i.Tag).HazardStatement.Code == "H225").Checked = true;
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditHazards_Click");
+            Assert.Equal("Danger", Label.SignalWord.SignalWord);
+            Assert.Equal(new[] { "Exclamation", "Flammable" }, Label.HazardSymbols.Select(s => s.Name).OrderBy(n => n));
+            Shell.Answer<frmPrecautionaryStatements>(dialog =>
+            {
+                DataGridView rows = (DataGridView)Shell.Field(dialog, "dgvStatements");
+                rows.CurrentCell = rows.Rows.Cast<DataGridViewRow>().Single(r => r.Cells.Cast<DataGridViewCell>().Any(c => "P210".Equals(c.Value))).Cells[0];
+                Press(dialog, "btnAddStatement_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditPrecaution_Click");
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Shelbyville";
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("H225 H336", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardStatementCode AS c FROM Product_HazardCategory JOIN HazardCategory USING (HazardCategoryId) JOIN HazardStatement USING (HazardStatementId) ORDER BY c)"));
+            Assert.Contains("Keep away from heat, hot surfaces", Sqlite("SELECT PrecautionStatement FROM ProductT"));
+            Assert.Equal("Shelbyville", Sqlite("SELECT City FROM Supplier"));
+        }
+
+        [Fact]
+        public void AnAdvancedLabelTakesTheSignalWordStatementsAndSymbolsChosenForIt()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Click("tsbtnAdvanced_Click");
+            Assert.True(Label.Advanced);
+            ComboBox words = Control<ComboBox>("cmbSignalWord");
+            words.SelectedItem = words.Items.Cast<GhsSignalWord>().Single(w => w.SignalWord == "Warning");
+            Shell.Answer<frmGhsHazardStatements>(dialog =>
+            {
+                ListView list = (ListView)Shell.Field(dialog, "lvHazardStatements");
+                list.Items.Cast<ListViewItem>().Single(i => i.Text == "H336").Checked = true;
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditHazards_Click");
+            Shell.Answer<frmGhsHazardSymbols>(dialog =>
+            {
+                ListView available = (ListView)Shell.Field(dialog, "lvAvailable");
+                available.Items.Cast<ListViewItem>().Single(i => i.Text == "Health").Selected = true;
+                Press(dialog, "tsbtnAddSelected_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditSymbols_Click");
+            Assert.True(Module.SaveRecord());
+            Assert.Equal("1|Warning", Sqlite("SELECT Advanced, SignalWord FROM Product JOIN Product_SignalWord USING (ProductId) JOIN SignalWordT USING (SignalWordId) WHERE LanguageId = 1"));
+            Assert.Equal("H225 H336", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardStatementCode AS c FROM Product_HazardStatement JOIN HazardStatement USING (HazardStatementId) ORDER BY c)"));
+            Assert.Equal("Flammable Health", Sqlite("SELECT group_concat(c, ' ') FROM (SELECT HazardSymbolName AS c FROM Product_HazardSymbol JOIN HazardSymbol USING (HazardSymbolId) ORDER BY c)"));
+        }
+
+        [Fact]
+        public void TheLabelLanguageAndStyleAreChosenFromTheToolbar()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Control<ToolStripComboBox>("tscmbLanguages").SelectedIndex = 1;
+            Shell.Pump(() => false, 300);
+            Assert.Equal("Peligro", Label.SignalWord.SignalWord);
+            Assert.Equal("Líquido y vapores muy inflamables. ", Label.HazardStatement);
+            ToolStripDropDownButton styles = Control<ToolStripDropDownButton>("tsddbtnStyle");
+            styles.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == "OSHA-6x9").PerformClick();
+            Shell.Pump(() => false, 300);
+            Assert.Equal(new System.Drawing.Size(600, 900), ((IPrintDieCutSheets)Module).DieSize);
+        }
+
         [Fact]
         public void QuickPrintPutsTheLabelWithItsPictogramsAndStatementsOnThePage()
         {
@@ -237,6 +337,46 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void PrintSelectionPrintsTheSearchResults()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Module.SearchDatabase("Tol", Module.SearchTypes[0]);
+            Assert.Contains("Toluene", PrintedText(Module.PrintSelection, "Toluene"));
+        }
+
+        [Fact]
+        public void PrintCustomPrintsTheProductsChosenInItsDialog()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Shell.Answer<frmGhsPrintCustom>(dialog =>
+            {
+                Press(dialog, "tsbtnAddAll_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            string text = PrintedText(Module.PrintCustom, "Acetone", "Toluene");
+            Assert.Contains("Flammable liquid and vapour", text);
+        }
+
+        [Fact]
+        public void PrintPreviewShowsTheLabelsDocument()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            string document = null;
+            Shell.Answer<frmPrintPreview>(preview =>
+            {
+                document = preview.PrintPreviewControl.Document.DocumentName;
+                preview.Close();
+            });
+            Module.PrintPreview();
+            Assert.Equal("DuraSuite - GHS OSHA - Acetone", document);
+        }
+
+        [Fact]
         public void DieCutSheetsFitTheLabelAndPrintEachRecordInItsDie()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
@@ -253,6 +393,54 @@ namespace DraleZo.Tests
                 // The Flammable pictogram's red border is drawn in the die.
                 Assert.Contains(Enumerable.Range(0, 200).Select(y => page.GetPixel(60, y)), c => c.R > 200 && c.G < 80);
             }
+        }
+
+        /// <summary>Answers the next common dialog (print, save) that Mono shows as a form of its own.</summary>
+        private static void AnswerCommonDialog(Action<List<Control>> answer)
+        {
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
+            timer.Tick += delegate
+            {
+                Form dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == "DialogForm");
+                if (dialog == null)
+                    return;
+                timer.Dispose();
+                List<Control> controls = new List<Control> { dialog };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                answer(controls);
+            };
+            timer.Start();
+        }
+
+        [Fact]
+        public void PrintThroughThePrintDialogPutsTheLabelOnThePage()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+            Assert.Contains("Highly flammable liquid and vapour.", PrintedText(Module.Print, "Acetone"));
+        }
+
+        [Fact]
+        public void ExportWritesTheLabelAsALabelDesignerDocument()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            string file = Path.Combine(m_Dir, "acetone.dlpx");
+            // Mono's save dialog: the file name box and its Save button.
+            AnswerCommonDialog(controls =>
+            {
+                controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = file;
+                controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
+            });
+            Click("tsbtnExport_Click");
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.Load(file);
+            Assert.Equal("acetone.dlpx", doc.SelectSingleNode("dlpx/printable_control/name").InnerText);
+            Assert.Equal("Acetone", doc.SelectSingleNode("dlpx/printable_control/text[@name='ProductIdentifier']").InnerText);
+            Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
+            Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']"));
         }
 
         [Fact]
