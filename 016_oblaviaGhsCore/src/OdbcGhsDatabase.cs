@@ -9,6 +9,7 @@ using System.Text;
 using System.Text.RegularExpressions;
 using System.Drawing;
 using System.Runtime.InteropServices;
+using oblavia.Ghs.Core.Properties;
 
 namespace oblavia.Ghs.Core
 {
@@ -25,9 +26,10 @@ namespace oblavia.Ghs.Core
 		
 		/// <summary>
 		/// Each statement reads the last generated id in a different SQL dialect. GetLastId tries
-		/// them in this order.
+		/// them in this order. PostgreSQL's comes first: a failed statement aborts its transaction,
+		/// so no later one could run there.
 		/// </summary>
-		private static string[] s_IdSqlQueries = { "SELECT LAST_INSERT_ID();", "SELECT @@IDENTITY;", "SELECT last_insert_rowid();", "SELECT LASTVAL();" };
+		private static string[] s_IdSqlQueries = { "SELECT LASTVAL();", "SELECT LAST_INSERT_ID();", "SELECT @@IDENTITY;", "SELECT last_insert_rowid();" };
 		
 		/// <summary>
 		/// GDI metafile functions used by GetBytesFromEmfOrWmf. Passing a zero size and a null
@@ -1018,11 +1020,13 @@ namespace oblavia.Ghs.Core
 			if (label.HazardCategories.Count == 0)
 			{
 				List<int> hCategories2 = new List<int>();
+				List<object> statementData = new List<object>();
 				using (OdbcConnection con = new OdbcConnection(m_DatabasePath))
 				using (OdbcCommand cmd = new OdbcCommand(Resources.SQL.Odbc.SelectProduct_HazardCategory, con))
 				{
 					con.Open();
 					cmd.Parameters.Add("@CompetentAuthorityId", CompetentAuthority.Id);
+					cmd.Parameters.Add("@LanguageId", label.Language.Id);
 					cmd.Parameters.Add("@ProductId", label.ProductId);
 					
 					using (OdbcDataReader reader = cmd.ExecuteReader())
@@ -1030,13 +1034,17 @@ namespace oblavia.Ghs.Core
 						while (reader.Read())
 						{
 							hCategories2.Add((int)reader["HazardCategoryId"]);
+							statementData.Add(reader["StatementData"]);
 						}
 					}
 				}
 				
-				foreach (int id in hCategories2)
+				for (int i = 0; i < hCategories2.Count; i++)
 				{
-					GhsHazardCategory category = GetHazardCategory(id, label.Language);
+					GhsHazardCategory category = GetHazardCategory(hCategories2[i], label.Language);
+					// The filler text saved with the category, set before Add builds the label's text.
+					if (category.HazardStatement != null && !(statementData[i] is DBNull))
+						category.HazardStatement.StatementData = statementData[i].ToString();
 					label.HazardCategories.Add(category);
 				}
 			}
