@@ -1309,9 +1309,13 @@ namespace oblavia.AmmoniaPipeMarking {
             g.ScaleTransform(destRect.Width / textSize.Width, 1.0f, MatrixOrder.Prepend);
             if (MonoSupport.IsRunningOnMono) {
                 // libgdiplus spaces glyphs by the wrong axis when the two scales differ; the
-                // outlines of a path take the scale as drawn. The em size is in page units.
+                // outlines of a path take the scale as drawn. The em is the font's size in page
+                // units; Mono's print surface (in points) draws strings at their point size
+                // whatever the world scale, so there the path undoes that scale.
                 using (GraphicsPath path = new GraphicsPath()) {
-                    float emSize = font.SizeInPoints * ((g.PageUnit == GraphicsUnit.Point) ? 1f : g.DpiY / 72f);
+                    float[] m = g.Transform.Elements;
+                    float emSize = (g.PageUnit == GraphicsUnit.Point) ?
+                        font.SizeInPoints / (float)Math.Sqrt(m[2] * m[2] + m[3] * m[3]) : font.SizeInPoints * g.DpiY / 72f;
                     path.AddString(text, font.FontFamily, (int)font.Style, emSize, PointF.Empty, StringFormat.GenericDefault);
                     g.FillPath(Brushes.Black, path);
                 }
