@@ -139,14 +139,7 @@ namespace DraleZo.Tests
         public void SignIsPrintedInPiecesNoLongerThanTheSupply()
         {
             MakeBaseLabel();
-            Answer("frmSupplySize", dialog =>
-            {
-                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "MaxLength"));
-                Set(dialog, "NewWidth", 150);
-                Set(dialog, "NewLength", 600);
-                Set(dialog, "NewOverlap", 20);
-                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
-            });
+            AnswerSignInPieces(150, 600, 20);
             PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && IsLabel(p));
             int length = Field("m_DocWidth");
             // Pieces of at most 6 inches that overlap by 0.2 cover the marker.

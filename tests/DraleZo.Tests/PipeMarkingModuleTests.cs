@@ -151,14 +151,7 @@ namespace DraleZo.Tests
         {
             MakeMarker("STEAM");
             Control<TextBox>("txtHeight").Text = "1";
-            Answer("frmSupplySize", dialog =>
-            {
-                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "MaxLength"));
-                Set(dialog, "NewWidth", 100);
-                Set(dialog, "NewLength", 300);
-                Set(dialog, "NewOverlap", 20);
-                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
-            });
+            AnswerSignInPieces(100, 300, 20);
             PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1);
             // 8 inches in pieces of at most 3 that share 0.2: three pieces of 2.8 inches.
             Assert.Equal(3, pdf.Pages.Count);

@@ -105,6 +105,19 @@ namespace DraleZo.Tests
             timer.Start();
         }
 
+        /// <summary>Answers the module's sign dialog: pieces of at most length, overlapping.</summary>
+        protected void AnswerSignInPieces(int width, int length, int overlap)
+        {
+            Answer("frmSupplySize", dialog =>
+            {
+                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "MaxLength"));
+                Set(dialog, "NewWidth", width);
+                Set(dialog, "NewLength", length);
+                Set(dialog, "NewOverlap", overlap);
+                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
+            });
+        }
+
         /// <summary>
         /// Runs the command and returns the PDF it printed: the first new one that the test
         /// recognises (other programs may be printing to the same queue).
