@@ -152,7 +152,7 @@ namespace DraleZo.Tests
             MakeMarker("STEAM");
             Control<TextBox>("txtHeight").Text = "1";
             AnswerSignInPieces(100, 300, 20);
-            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1);
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Contains("STEAM"));
             // 8 inches in pieces of at most 3 that share 0.2: three pieces of 2.8 inches.
             Assert.Equal(3, pdf.Pages.Count);
             Assert.All(pdf.Pages, p => Assert.Equal(72f, Math.Min(p.Width, p.Height)));
@@ -248,7 +248,7 @@ namespace DraleZo.Tests
                 dialog.Method = frmArrowWrapSign.SignPrintMethod.Letter;
                 Call(dialog, "btnOK_Click", null, EventArgs.Empty);
             });
-            pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1);
+            pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Count == 0 && Math.Abs(p.Pages[0].Width - width * 0.72f) < 1);
             Assert.Equal(count, pdf.Pages.Count);
             Assert.Empty(m_Boxes);
         }
