@@ -968,6 +968,13 @@ namespace oblavia.PipeMarking
             }
             this.m_CurrentPrintRow = 0;
             this.m_LetterIndex = 0;
+            if (MonoSupport.IsRunningOnMono)
+            {
+                // Mono keeps the document's paper for every page whatever QueryPageSettings sets,
+                // so the letter page is the document's paper from the start.
+                this.m_PrintDocument.DefaultPageSettings.Landscape = false;
+                this.PrintSignLetterPageSettings(this.m_PrintDocument, new QueryPageSettingsEventArgs(this.m_PrintDocument.DefaultPageSettings));
+            }
             rows = this.m_MaxPrintRows;
             // The reported column count is the number of pages actually produced: Length with no
             // arrow, Length + 2 with one.
@@ -1055,6 +1062,13 @@ namespace oblavia.PipeMarking
             if (MonoSupport.IsRunningOnMono && !m_IsPreview)
             {
                 MonoSupport.PrintInPoints(e.Graphics);
+            }
+            if (MonoSupport.IsRunningOnMono && this.rbLandscape.Checked && e.PageBounds.Width > e.PageBounds.Height)
+            {
+                // A page that Mono hands over across the supply gets the letter turned onto it,
+                // as m_PDoc_PrintPage does.
+                e.Graphics.TranslateTransform(0, e.PageBounds.Height, MatrixOrder.Prepend);
+                e.Graphics.RotateTransform(-90, MatrixOrder.Prepend);
             }
             if (this.m_Main != null)
             {

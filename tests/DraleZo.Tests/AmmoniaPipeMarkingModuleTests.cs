@@ -57,7 +57,7 @@ namespace DraleZo.Tests
         public void QuickPrintPrintsTheMarkerOnItsPage()
         {
             MakeBaseLabel();
-            PrintedPdf pdf = Printed(() => Click("btnPrint_Click"), IsLabel);
+            PrintedPdf pdf = Printed(() => Click("btnPrint_Click"), p => IsLabel(p) && p.Pages.Count == 1);
             // The page is the label: 1.5 inches high, the 8 inch body and its arrow long.
             SizeF page = pdf.Pages[0];
             Assert.Equal(Field("m_DocWidth") * 0.72f, Math.Max(page.Width, page.Height), 0);
@@ -85,7 +85,7 @@ namespace DraleZo.Tests
             Assert.Same(Control<PrintDocument>("m_PrintDocument"), shown);
 
             Answer("DialogForm", dialog => dialog.DialogResult = DialogResult.OK);
-            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), IsLabel);
+            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), p => IsLabel(p) && p.Pages.Count == 1);
             using (Bitmap bitmap = pdf.Render())
             {
                 AssertInside(bitmap);
@@ -155,7 +155,7 @@ namespace DraleZo.Tests
 
         private static bool IsLabel(PrintedPdf pdf)
         {
-            return Math.Min(pdf.Pages[0].Width, pdf.Pages[0].Height) == 108;
+            return pdf.Words.Count == 0 && Math.Min(pdf.Pages[0].Width, pdf.Pages[0].Height) == 108;
         }
 
         /// <summary>The drawing keeps clear of the page edges.</summary>

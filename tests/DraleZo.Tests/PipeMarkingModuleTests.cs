@@ -124,7 +124,7 @@ namespace DraleZo.Tests
             MakeMarker("STEAM");
             // Mono shows the print dialog on a CommonDialog form.
             Answer("DialogForm", dialog => dialog.DialogResult = DialogResult.OK);
-            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), p => p.Words.Contains("STEAM"));
+            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), p => p.Pages.Count == 1 && p.Words.Contains("STEAM"));
             Assert.Equal(new[] { "STEAM" }, pdf.Words);
             Assert.Empty(pdf.Outside);
         }
