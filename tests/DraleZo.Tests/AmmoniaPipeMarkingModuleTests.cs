@@ -1,8 +1,10 @@
 using System;
 using System.Drawing;
 using System.Drawing.Printing;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using oblavia;
 using Xunit;
 
 namespace DraleZo.Tests
@@ -13,6 +15,31 @@ namespace DraleZo.Tests
     /// </summary>
     public class AmmoniaPipeMarkingModuleTests : PipeModuleTestBase
     {
+        /// <summary>The lists the module writes back to the data folder on closing, as they were.</summary>
+        private static readonly string[] s_Lists = { "apm_comp.cfg", "apm_mark.cfg" };
+        private readonly string[] m_Kept = s_Lists.Select(Keep).ToArray();
+
+        private static string Keep(string list)
+        {
+            // The module keeps its lists in the data folder, which the start command makes.
+            Directory.CreateDirectory(PathSupport.DuraSuiteDataPath);
+            string file = Path.Combine(PathSupport.DuraSuiteDataPath, list);
+            return File.Exists(file) ? File.ReadAllText(file) : null;
+        }
+
+        public override void Dispose()
+        {
+            base.Dispose();
+            for (int i = 0; i < s_Lists.Length; i++)
+            {
+                string file = Path.Combine(PathSupport.DuraSuiteDataPath, s_Lists[i]);
+                if (m_Kept[i] == null)
+                    File.Delete(file);
+                else
+                    File.WriteAllText(file, m_Kept[i]);
+            }
+        }
+
         public AmmoniaPipeMarkingModuleTests() : base("oblavia.AmmoniaPipeMarking.dll", "Ammonia Pipe Marking", new string[0])
         {
             ListBox components = Control<ListBox>("lbComponents");
