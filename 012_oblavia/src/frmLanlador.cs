@@ -1311,8 +1311,12 @@ namespace oblavia
                 }
             }
 
+            // The preview swaps in its own print controller (Mono keeps it), so the one that prints
+            // is put back for the labels printed after the preview.
+            PrintController printController = pDoc.PrintController;
             pPDlg.Document = pDoc;
             pPDlg.ShowDialog();
+            pDoc.PrintController = printController;
         }
         #endregion
 
@@ -1452,9 +1456,9 @@ namespace oblavia
             txtVac.Visible = true;
             txtCondition.Visible = true;
             cmbVacShock.Visible = true;
-            // Index 0 is the DC entry, so each switch into edit mode starts the AC/DC choice at
-            // DC.
-            cmbVacShock.SelectedIndex = 0;
+            // Index 0 is the DC entry and 1 the AC entry: an edited label keeps its own choice,
+            // a new one starts at DC.
+            cmbVacShock.SelectedIndex = currentMode == DisplayMode.Edit ? currentLabel.IsAC : 0;
             toolStripButtonIncidentEnergy.Enabled = true;
             toolStripButtonShowCategory.Enabled = true;
             if (toolStripButtonShowCategory.Checked == true)
@@ -2392,7 +2396,7 @@ namespace oblavia
 
             printControl(g, lblShockProtection, lblShockProtection.Text);
             string strLabel = string.Empty;
-            if (Convert.ToBoolean(currentLabel.IsAC))
+            if (Convert.ToBoolean(label.IsAC))
             {
                 strLabel = mc.StringTable["vacshockhazardwhen"].ToString();
                 if (strLabel.Contains("[value]"))
