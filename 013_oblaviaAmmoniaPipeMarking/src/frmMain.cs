@@ -1277,13 +1277,9 @@ namespace oblavia.AmmoniaPipeMarking {
                 }
             
                 // On screen, drawing is clipped to the label so text scaled into the layout cannot
-                // spill into the panel. On Mono the clip also shifts by the preview's vertical
-                // offset.
-                if (MonoSupport.IsRunningOnMono && !m_IsPrinting) {
-                    g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
-                    g.TranslateClip(0, rect.Y);
-                }
-                else if (!MonoSupport.IsRunningOnMono && !m_IsPrinting) {
+                // spill into the panel. The clip is set in label units, through the transform that
+                // already holds the preview's offset, on Mono as elsewhere.
+                if (!m_IsPrinting) {
                     g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
                 DrawText(g, fMarker, m_Font, componentRect);
@@ -1365,11 +1361,8 @@ namespace oblavia.AmmoniaPipeMarking {
                     g.FillRectangle(backColorBrush, new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
 
-                if (MonoSupport.IsRunningOnMono && !m_IsPrinting) {
-                    g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
-                    g.TranslateClip(0, rect.Y);
-                }
-                else if (!MonoSupport.IsRunningOnMono && !m_IsPrinting) {
+                // As in DrawPipeMarker, the clip is set through the transform, on Mono as elsewhere.
+                if (!m_IsPrinting) {
                     g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
                 DrawText(g, lbMarkers.Text.ToUpper(), m_Font, textRect);
