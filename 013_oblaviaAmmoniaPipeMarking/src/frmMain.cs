@@ -1277,13 +1277,9 @@ namespace oblavia.AmmoniaPipeMarking {
                 }
             
                 // On screen, drawing is clipped to the label so text scaled into the layout cannot
-                // spill into the panel. On Mono the clip also shifts by the preview's vertical
-                // offset.
-                if (MonoSupport.IsRunningOnMono && !m_IsPrinting) {
-                    g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
-                    g.TranslateClip(0, rect.Y);
-                }
-                else if (!MonoSupport.IsRunningOnMono && !m_IsPrinting) {
+                // spill into the panel. The clip is set in label units, through the transform that
+                // already holds the preview's offset, on Mono as elsewhere.
+                if (!m_IsPrinting) {
                     g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
                 DrawText(g, fMarker, m_Font, componentRect);
@@ -1309,9 +1305,13 @@ namespace oblavia.AmmoniaPipeMarking {
             g.ScaleTransform(destRect.Width / textSize.Width, 1.0f, MatrixOrder.Prepend);
             if (MonoSupport.IsRunningOnMono) {
                 // libgdiplus spaces glyphs by the wrong axis when the two scales differ; the
-                // outlines of a path take the scale as drawn. The em size is in page units.
+                // outlines of a path take the scale as drawn. The em is the font's size in page
+                // units; Mono's print surface (in points) draws strings at their point size
+                // whatever the world scale, so there the path undoes that scale.
                 using (GraphicsPath path = new GraphicsPath()) {
-                    float emSize = font.SizeInPoints * ((g.PageUnit == GraphicsUnit.Point) ? 1f : g.DpiY / 72f);
+                    float[] m = g.Transform.Elements;
+                    float emSize = (g.PageUnit == GraphicsUnit.Point) ?
+                        font.SizeInPoints / (float)Math.Sqrt(m[2] * m[2] + m[3] * m[3]) : font.SizeInPoints * g.DpiY / 72f;
                     path.AddString(text, font.FontFamily, (int)font.Style, emSize, PointF.Empty, StringFormat.GenericDefault);
                     g.FillPath(Brushes.Black, path);
                 }
@@ -1361,11 +1361,8 @@ namespace oblavia.AmmoniaPipeMarking {
                     g.FillRectangle(backColorBrush, new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
 
-                if (MonoSupport.IsRunningOnMono && !m_IsPrinting) {
-                    g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
-                    g.TranslateClip(0, rect.Y);
-                }
-                else if (!MonoSupport.IsRunningOnMono && !m_IsPrinting) {
+                // As in DrawPipeMarker, the clip is set through the transform, on Mono as elsewhere.
+                if (!m_IsPrinting) {
                     g.Clip = new System.Drawing.Region(new Rectangle(0, 0, m_DocWidth, m_DocHeight));
                 }
                 DrawText(g, lbMarkers.Text.ToUpper(), m_Font, textRect);

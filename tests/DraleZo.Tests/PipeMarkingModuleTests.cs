@@ -124,7 +124,7 @@ namespace DraleZo.Tests
             MakeMarker("STEAM");
             // Mono shows the print dialog on a CommonDialog form.
             Answer("DialogForm", dialog => dialog.DialogResult = DialogResult.OK);
-            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), p => p.Words.Contains("STEAM"));
+            PrintedPdf pdf = Printed(() => Click("printToolStripMenuItem_Click"), p => p.Pages.Count == 1 && p.Words.Contains("STEAM"));
             Assert.Equal(new[] { "STEAM" }, pdf.Words);
             Assert.Empty(pdf.Outside);
         }
@@ -151,15 +151,8 @@ namespace DraleZo.Tests
         {
             MakeMarker("STEAM");
             Control<TextBox>("txtHeight").Text = "1";
-            Answer("frmSupplySize", dialog =>
-            {
-                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "MaxLength"));
-                Set(dialog, "NewWidth", 100);
-                Set(dialog, "NewLength", 300);
-                Set(dialog, "NewOverlap", 20);
-                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
-            });
-            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1);
+            AnswerSignInPieces(100, 300, 20);
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Contains("STEAM"));
             // 8 inches in pieces of at most 3 that share 0.2: three pieces of 2.8 inches.
             Assert.Equal(3, pdf.Pages.Count);
             Assert.All(pdf.Pages, p => Assert.Equal(72f, Math.Min(p.Width, p.Height)));
@@ -255,7 +248,7 @@ namespace DraleZo.Tests
                 dialog.Method = frmArrowWrapSign.SignPrintMethod.Letter;
                 Call(dialog, "btnOK_Click", null, EventArgs.Empty);
             });
-            pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1);
+            pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Count == 0 && Math.Abs(p.Pages[0].Width - width * 0.72f) < 1);
             Assert.Equal(count, pdf.Pages.Count);
             Assert.Empty(m_Boxes);
         }
