@@ -140,14 +140,8 @@ namespace DraleZo.Tests
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
             {
-                string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
-                Directory.CreateDirectory(pdfs);
-                DateTime start = DateTime.Now;
-                cb.Click("btnPrint_Click");
-                string pdf = null;
-                Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1))) != null, 30000);
+                string pdf = Shell.PrintedPdf(() => cb.Click("btnPrint_Click"));
                 Assert.NotNull(pdf);
-                Shell.Pump(() => false, 1000);
                 string html = NfpaModuleTests.Run("pdftotext", "-bbox \"" + pdf + "\" -");
                 Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
                 // 4 x 3.5 inches, turned so that the 3.5 x 4 label stands upright on it.

@@ -111,6 +111,7 @@ namespace DraleZo.Tests
         {
             string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
             Directory.CreateDirectory(pdfs);
+            Shell.WaitForPrintQueue();
             DateTime start = DateTime.Now;
             print();
             Dictionary<string, string> printed = new Dictionary<string, string>();

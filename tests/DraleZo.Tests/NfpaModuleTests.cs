@@ -81,14 +81,8 @@ namespace DraleZo.Tests
         [Fact]
         public void QuickPrintPutsTheWholeLabelOnThePage()
         {
-            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
-            Directory.CreateDirectory(pdfs);
-            DateTime start = DateTime.Now;
-            m_Nfpa.Click("btnPrint_Click");
-            string pdf = null;
-            Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1))) != null, 30000);
+            string pdf = Shell.PrintedPdf(() => m_Nfpa.Click("btnPrint_Click"));
             Assert.NotNull(pdf);
-            Shell.Pump(() => false, 1000);
             string html = Run("pdftotext", "-bbox \"" + pdf + "\" -");
             Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
             // The page is 6 x 9 inches, turned so that the 9 x 6 label reads across it.

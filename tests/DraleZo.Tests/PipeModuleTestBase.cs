@@ -125,9 +125,7 @@ namespace DraleZo.Tests
         protected static PrintedPdf Printed(Action print, Func<PrintedPdf, bool> mine)
         {
             Directory.CreateDirectory(Pdfs);
-            // Earlier jobs are let out first, so that their PDFs are not taken for this one.
-            Shell.Pump(() => NfpaModuleTests.Run("lpstat", "-o") == "", 20000);
-            Shell.Pump(() => false, 1000);
+            Shell.WaitForPrintQueue();
             DateTime start = DateTime.Now;
             print();
             PrintedPdf printed = null;

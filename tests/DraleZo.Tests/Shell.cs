@@ -76,6 +76,29 @@ namespace DraleZo.Tests
             }
         }
 
+        /// <summary>Lets the print queue put out every earlier job first, so that a test that prints
+        /// next takes none of their PDFs for its own.</summary>
+        public static void WaitForPrintQueue()
+        {
+            Pump(() => NfpaModuleTests.Run("lpstat", "-o") == "", 20000);
+            Pump(() => false, 1000);
+        }
+
+        /// <summary>Prints, and returns the first new PDF in ~/PDF whose text mine accepts (any, without it).</summary>
+        public static string PrintedPdf(Action print, Func<string, bool> mine = null)
+        {
+            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
+            Directory.CreateDirectory(pdfs);
+            WaitForPrintQueue();
+            DateTime start = DateTime.Now;
+            print();
+            string pdf = null;
+            Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)
+                && (mine == null || mine(NfpaModuleTests.Run("pdftotext", "\"" + f + "\" -"))))) != null, 30000);
+            Pump(() => false, 1000);
+            return pdf;
+        }
+
         /// <summary>Answers the next dialog of type T from inside its modal loop.</summary>
         public static void Answer<T>(Action<T> answer) where T : Form
         {
