@@ -161,22 +161,8 @@ namespace oblavia
 			OdbcCommand cmd = new OdbcCommand();
 			cmd.Connection = conn;
 
-			// Get private method
-			var method = typeof(OdbcCommand).GetMethod
-							("ReAllocStatment", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
-			// Borrows the command's private statement handle so the raw ODBC catalog call fills
-			// the same statement the reader will read.
-			var RetCode_hStmt_tables = (IntPtr) method.Invoke(cmd, null);
-			// Table type "TABLE" with length -3 (null-terminated string) excludes views and system
-			// tables.
-			SQLTables(RetCode_hStmt_tables, null, 0, null, 0, null, 0, "TABLE", -3);
-
-			var types = new Type[] { typeof(OdbcCommand), typeof(CommandBehavior) };
-			var ctor = typeof(OdbcDataReader).GetConstructor(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic, null, types, null);
-			var ctorParams = new object[] { cmd, CommandBehavior.Default };
-			
-			// reader hacking reader
-			var reader = (OdbcDataReader)ctor.Invoke( ctorParams );
+			// Table type "TABLE" excludes views and system tables.
+			var reader = MonoCatalogReader(cmd, "SQLTABLES", null, null, null, "TABLE");
 			
 			var dataTable = new DataTable();
 			dataTable.Columns.Add("TABLE_SCHEM");
@@ -200,20 +186,8 @@ namespace oblavia
 			OdbcCommand cmd = new OdbcCommand();
 			cmd.Connection = conn;
 
-			// Get private method
-			var method = typeof(OdbcCommand).GetMethod
-							("ReAllocStatment", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
-			var RetCode_hStmt_tables = (IntPtr) method.Invoke(cmd, null);
-			// All-null patterns with zero lengths request columns for all catalogs, schemas and
-			// tables.
-			SQLColumns(RetCode_hStmt_tables, null, 0, null, 0, null, 0, null, 0);
-
-			var types = new Type[] { typeof(OdbcCommand), typeof(CommandBehavior) };
-			var ctor = typeof(OdbcDataReader).GetConstructor(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic, null, types, null);
-			var ctorParams = new object[] { cmd, CommandBehavior.Default };
-			
-			// reader hacking reader
-			var reader = (OdbcDataReader)ctor.Invoke( ctorParams );
+			// All-null patterns request columns for all catalogs, schemas and tables.
+			var reader = MonoCatalogReader(cmd, "SQLCOLUMNS", null, null, null, null);
 			
 			var dataTable = new DataTable();
 			dataTable.Columns.Add("TABLE_NAME");
@@ -226,6 +200,18 @@ namespace oblavia
 			}
 			return dataTable;
 		}
+		/// <summary>
+		/// Runs an ODBC catalog function (SQLTables, SQLColumns) on the command's own statement
+		/// through System.Data's internal ExecuteReaderFromSQLMethod, which GetSchema uses where its
+		/// metadata file is shipped; Mono ships none.
+		/// </summary>
+		private static OdbcDataReader MonoCatalogReader(OdbcCommand cmd, string api, params object[] arguments)
+		{
+			Type sqlApi = typeof(OdbcCommand).Assembly.GetType("System.Data.Odbc.ODBC32+SQL_API");
+			var method = typeof(OdbcCommand).GetMethod("ExecuteReaderFromSQLMethod", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+			return (OdbcDataReader)method.Invoke(cmd, new object[] { arguments, Enum.Parse(sqlApi, api) });
+		}
+
 		public new void read()
 		{
 			base.read();
