@@ -2534,8 +2534,8 @@ namespace oblavia
             {
                 dateFormatForm.OriginalDate = DateTime.Now.ToShortDateString();
             }
-            dateFormatForm.DateTimeFormat = m_DateFormat;
             dateFormatForm.DateTimeCulture = m_DateCultureInfo;
+            dateFormatForm.DateTimeFormat = m_DateFormat;
             if (dateFormatForm.ShowDialog() == DialogResult.OK)
             {
                 m_DateFormat = dateFormatForm.DateTimeFormat;

@@ -200,17 +200,22 @@ namespace DraleZo.Tests
         }
 
         [Fact]
-        public void TheImportReadsACsvAndAnXlsxFileRowByRow()
+        public void TheImportReadsACsvAnXlsxAndAnXlsFileRowByRow()
         {
             string csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
             File.WriteAllText(csv, "Equipment,Volts\nMCC-201,480\nPNL-9,208\n");
             string xlsx = Path.ChangeExtension(csv, ".xlsx");
             WriteXlsx(xlsx, new[] { new[] { "Equipment", "Volts" }, new[] { "MCC-201", "480" }, new[] { "PNL-9", "208" } });
+            string xls = Path.ChangeExtension(csv, ".xls");
+            // Debian's python3-xlwt writes the Excel 97-2003 workbook.
+            Process python = Process.Start(new ProcessStartInfo("/usr/bin/python3", "-c \"import sys, xlwt; w = xlwt.Workbook(); s = w.add_sheet('Labels'); "
+                + "[s.write(r, c, v) for r, row in enumerate([['Equipment', 'Volts'], ['MCC-201', '480'], ['PNL-9', '208']]) for c, v in enumerate(row)]; w.save(sys.argv[1])\" \"" + xls + "\"") { UseShellExecute = false });
+            python.WaitForExit();
             try
             {
-                foreach (cDataSource source in new cDataSource[] { new cCSVReader(), new XlsxDataSource() })
+                foreach (cDataSource source in new cDataSource[] { new cCSVReader(), new XlsxDataSource(), new cXLSReader() })
                 {
-                    typeof(cDataSource).GetProperty("DataSource").SetValue(source, source is cCSVReader ? csv : xlsx);
+                    typeof(cDataSource).GetProperty("DataSource").SetValue(source, source is cCSVReader ? csv : source is XlsxDataSource ? xlsx : xls);
                     Assert.True(source.loadData(true));
                     DataTable data = source.Data;
                     Assert.Equal(new[] { "Equipment", "Volts" }, data.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
@@ -221,6 +226,7 @@ namespace DraleZo.Tests
             {
                 File.Delete(csv);
                 File.Delete(xlsx);
+                File.Delete(xls);
             }
         }
 
