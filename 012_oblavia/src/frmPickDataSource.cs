@@ -1942,7 +1942,7 @@ namespace oblavia
         }
 
         /// <summary>
-        /// Stages a renamed copy of each selected conflict under a new ID. The pair leaves the
+        /// Stages a renamed copy of each selected imported row under a new ID. The pair leaves the
         /// conflict list only when a new ID was actually stored.
         /// </summary>
         private void btnRename_Click(object sender, EventArgs e)
@@ -1955,7 +1955,7 @@ namespace oblavia
             new cAccessQueryBuilder();
             List<DataGridViewRow> failedRows = new List<DataGridViewRow>();
             List<DataGridViewRow> renamedRows = new List<DataGridViewRow>();
-            foreach (DataGridViewRow selectedRow in dgvExisting.SelectedRows)
+            foreach (DataGridViewRow selectedRow in dgvImported.SelectedRows)
             {
                 int conflictId = 0;
                 string originalId = string.Empty;
