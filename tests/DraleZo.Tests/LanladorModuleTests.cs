@@ -139,6 +139,20 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void TheSignalWordAndThePpeCategoryViewAreSavedWithTheLabel()
+        {
+            Find("MCC-101");
+            Click("btnEdit_Click");
+            Control<ToolStripMenuItem>("warningToolStripMenuItem").Checked = true;
+            Control<ToolStripMenuItem>("toolStripButtonShowCategory").PerformClick();
+            Assert.Equal("WARNING", Control<Label>("lblDanger").Text);
+            Assert.False(Control<ToolStripMenuItem>("toolStripButtonIncidentEnergy").Checked);
+            Click("btnSave_Click");
+            Assert.Equal("1|1", Sqlite("", "SELECT danger_level, show_category FROM equipment WHERE equipmentid = 'MCC-101'"));
+            Assert.Empty(m_Boxes);
+        }
+
+        [Fact]
         public void NewLabelIsSavedWithItsPpeAndDeleted()
         {
             Click("btnNewLabel_Click");
