@@ -60,7 +60,7 @@ namespace DraleZo.Tests
 
         public string Sqlite(string input, string query = "")
         {
-            return NfpaModuleTests.Run("sqlite3", "\"" + Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
+            return Shell.Run("sqlite3", "\"" + Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
         }
 
         public void Click(string handler)
@@ -142,7 +142,7 @@ namespace DraleZo.Tests
             {
                 string pdf = Shell.PrintedPdf(() => cb.Click("btnPrint_Click"));
                 Assert.NotNull(pdf);
-                string html = NfpaModuleTests.Run("pdftotext", "-bbox \"" + pdf + "\" -");
+                string html = Shell.Run("pdftotext", "-bbox \"" + pdf + "\" -");
                 Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
                 // 4 x 3.5 inches, turned so that the 3.5 x 4 label stands upright on it.
                 Assert.Equal(new[] { "288.000000", "252.000000" }, new[] { page.Groups[1].Value, page.Groups[2].Value });

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -67,18 +66,7 @@ namespace DraleZo.Tests
 
         private string Sqlite(string query)
         {
-            return Run("sqlite3", "\"" + m_Db + "\" \"" + query + "\"");
-        }
-
-        private static string Run(string program, string arguments)
-        {
-            ProcessStartInfo start = new ProcessStartInfo(program, arguments) { UseShellExecute = false, RedirectStandardOutput = true };
-            using (Process p = Process.Start(start))
-            {
-                string output = p.StandardOutput.ReadToEnd().Trim();
-                p.WaitForExit();
-                return output;
-            }
+            return Shell.Run("sqlite3", "\"" + m_Db + "\" \"" + query + "\"");
         }
 
         /// <summary>Saves a basic label of the given categories (ids of the shipped data) and reopens the database.</summary>
@@ -119,7 +107,7 @@ namespace DraleZo.Tests
             {
                 foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
                 {
-                    string text = Run("pdftotext", "\"" + pdf + "\" -");
+                    string text = Shell.Run("pdftotext", "\"" + pdf + "\" -");
                     // The GHS OSHA label's own header tells it from other labels of the same product.
                     if (text.Contains("Signal Word") && products.Any(text.Contains))
                         printed[pdf] = text;
@@ -145,7 +133,7 @@ namespace DraleZo.Tests
         [Fact]
         public void ConnectionStringOpensADatabaseOnAPostgreSqlServer()
         {
-            string cs = Run(Path.Combine(Repo, "tools", "ghs-postgres"), "");
+            string cs = Shell.Run(Path.Combine(Repo, "tools", "ghs-postgres"), "");
             string dir = cs.Split(';').Single(p => p.StartsWith("Servername=")).Substring(11);
             try
             {
@@ -166,7 +154,7 @@ namespace DraleZo.Tests
             }
             finally
             {
-                Run(Path.Combine(Repo, "tools", "ghs-postgres"), "stop " + dir);
+                Shell.Run(Path.Combine(Repo, "tools", "ghs-postgres"), "stop " + dir);
             }
         }
 
@@ -317,7 +305,7 @@ namespace DraleZo.Tests
             Assert.Contains("DANGER", text);
             // The pictograms' red borders are drawn on the page, below the product name.
             string png = Path.Combine(m_Dir, "page");
-            Run("pdftoppm", "-r 20 -png -singlefile \"" + m_Printed + "\" \"" + png + "\"");
+            Shell.Run("pdftoppm", "-r 20 -png -singlefile \"" + m_Printed + "\" \"" + png + "\"");
             using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(png + ".png"))
                 Assert.True(Enumerable.Range(0, page.Height / 3).Count(y => Enumerable.Range(0, page.Width).Any(x => page.GetPixel(x, y).R > 200 && page.GetPixel(x, y).G < 80)) > 5);
             Assert.Contains("Highly flammable liquid and vapour. Causes serious eye irritation.", text.Replace("\n", " "));

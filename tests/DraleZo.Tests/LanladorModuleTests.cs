@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Diagnostics;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
@@ -71,22 +70,7 @@ namespace DraleZo.Tests
 
         private string Sqlite(string input, string query = "")
         {
-            return Run("sqlite3", "\"" + m_Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
-        }
-
-        /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
-        private static string Run(string program, string arguments, string input = "")
-        {
-            ProcessStartInfo start = new ProcessStartInfo(program, arguments)
-            { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
-            using (Process p = Process.Start(start))
-            {
-                p.StandardInput.Write(input);
-                p.StandardInput.Close();
-                string output = p.StandardOutput.ReadToEnd().Trim();
-                p.WaitForExit();
-                return output;
-            }
+            return Shell.Run("sqlite3", "\"" + m_Db + "\"" + (query == "" ? "" : " \"" + query + "\""), input);
         }
 
         private void Click(string handler)
@@ -222,9 +206,8 @@ namespace DraleZo.Tests
             WriteXlsx(xlsx, new[] { new[] { "Equipment", "Volts" }, new[] { "MCC-201", "480" }, new[] { "PNL-9", "208" } });
             string xls = Path.ChangeExtension(csv, ".xls");
             // Debian's python3-xlwt writes the Excel 97-2003 workbook.
-            Process python = Process.Start(new ProcessStartInfo("/usr/bin/python3", "-c \"import sys, xlwt; w = xlwt.Workbook(); s = w.add_sheet('Labels'); "
-                + "[s.write(r, c, v) for r, row in enumerate([['Equipment', 'Volts'], ['MCC-201', '480'], ['PNL-9', '208']]) for c, v in enumerate(row)]; w.save(sys.argv[1])\" \"" + xls + "\"") { UseShellExecute = false });
-            python.WaitForExit();
+            Shell.Run("/usr/bin/python3", "-c \"import sys, xlwt; w = xlwt.Workbook(); s = w.add_sheet('Labels'); "
+                + "[s.write(r, c, v) for r, row in enumerate([['Equipment', 'Volts'], ['MCC-201', '480'], ['PNL-9', '208']]) for c, v in enumerate(row)]; w.save(sys.argv[1])\" \"" + xls + "\"");
             try
             {
                 foreach (cDataSource source in new cDataSource[] { new cCSVReader(), new XlsxDataSource(), new cXLSReader() })
@@ -288,9 +271,9 @@ namespace DraleZo.Tests
             DateTime start = DateTime.Now;
             Click("btnPrint_Click");
             string pdf = null;
-            Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1) && Run("pdftotext", "\"" + f + "\" -").Contains("SWGR-1"))) != null, 30000);
+            Shell.Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1) && Shell.Run("pdftotext", "\"" + f + "\" -").Contains("SWGR-1"))) != null, 30000);
             Assert.NotNull(pdf);
-            string html = Run("pdftotext", "-bbox \"" + pdf + "\" -");
+            string html = Shell.Run("pdftotext", "-bbox \"" + pdf + "\" -");
             Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
             // The page is 6 x 9 inches, turned so that the 9 x 6 label reads across it.
             Assert.Equal(new[] { "432.000000", "648.000000" }, new[] { page.Groups[1].Value, page.Groups[2].Value });

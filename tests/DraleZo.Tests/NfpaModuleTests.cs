@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -20,21 +19,6 @@ namespace DraleZo.Tests
     public class NfpaModuleTests : IDisposable
     {
         private readonly NfpaShell m_Nfpa = new NfpaShell("oblavia.nfpa6x9", "NFPA 6x9");
-
-        /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
-        internal static string Run(string program, string arguments, string input = "")
-        {
-            ProcessStartInfo start = new ProcessStartInfo(program, arguments)
-            { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
-            using (Process p = Process.Start(start))
-            {
-                p.StandardInput.Write(input);
-                p.StandardInput.Close();
-                string output = p.StandardOutput.ReadToEnd().Trim();
-                p.WaitForExit();
-                return output;
-            }
-        }
 
         [Fact]
         public void ModuleOpensItsDatabaseBrowsesAndAsksToSaveOnlyUnsavedEdits()
@@ -83,7 +67,7 @@ namespace DraleZo.Tests
         {
             string pdf = Shell.PrintedPdf(() => m_Nfpa.Click("btnPrint_Click"));
             Assert.NotNull(pdf);
-            string html = Run("pdftotext", "-bbox \"" + pdf + "\" -");
+            string html = Shell.Run("pdftotext", "-bbox \"" + pdf + "\" -");
             Match page = Regex.Match(html, "<page width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
             // The page is 6 x 9 inches, turned so that the 9 x 6 label reads across it.
             Assert.Equal(new[] { "432.000000", "648.000000" }, new[] { page.Groups[1].Value, page.Groups[2].Value });

@@ -156,7 +156,7 @@ namespace DraleZo.Tests
             public PrintedPdf(string file)
             {
                 File = file;
-                string html = NfpaModuleTests.Run("pdftotext", "-bbox \"" + file + "\" -");
+                string html = Shell.Run("pdftotext", "-bbox \"" + file + "\" -");
                 foreach (string page in Regex.Split(html, "<page ").Skip(1))
                 {
                     Match size = Regex.Match(page, "^width=\"([0-9.]+)\" height=\"([0-9.]+)\"");
@@ -183,7 +183,7 @@ namespace DraleZo.Tests
             public Bitmap Render()
             {
                 string png = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
-                NfpaModuleTests.Run("pdftoppm", "-png -r 100 -f 1 -l 1 -singlefile \"" + File + "\" \"" + png + "\"");
+                Shell.Run("pdftoppm", "-png -r 100 -f 1 -l 1 -singlefile \"" + File + "\" \"" + png + "\"");
                 using (Image image = Image.FromFile(png + ".png"))
                 {
                     Bitmap copy = new Bitmap(image);

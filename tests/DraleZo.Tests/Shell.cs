@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -80,7 +81,7 @@ namespace DraleZo.Tests
         /// next takes none of their PDFs for its own.</summary>
         public static void WaitForPrintQueue()
         {
-            Pump(() => NfpaModuleTests.Run("lpstat", "-o") == "", 20000);
+            Pump(() => Shell.Run("lpstat", "-o") == "", 20000);
             Pump(() => false, 1000);
         }
 
@@ -94,7 +95,7 @@ namespace DraleZo.Tests
             print();
             string pdf = null;
             Pump(() => (pdf = Directory.GetFiles(pdfs, "*.pdf").FirstOrDefault(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)
-                && (mine == null || mine(NfpaModuleTests.Run("pdftotext", "\"" + f + "\" -"))))) != null, 30000);
+                && (mine == null || mine(Shell.Run("pdftotext", "\"" + f + "\" -"))))) != null, 30000);
             Pump(() => false, 1000);
             return pdf;
         }
@@ -113,6 +114,21 @@ namespace DraleZo.Tests
                 }
             };
             timer.Start();
+        }
+
+        /// <summary>Runs a program with the input on its standard input and returns what it writes.</summary>
+        public static string Run(string program, string arguments, string input = "")
+        {
+            ProcessStartInfo start = new ProcessStartInfo(program, arguments)
+            { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
+            using (Process p = Process.Start(start))
+            {
+                p.StandardInput.Write(input);
+                p.StandardInput.Close();
+                string output = p.StandardOutput.ReadToEnd().Trim();
+                p.WaitForExit();
+                return output;
+            }
         }
 
         public static object Field(object o, string field)
