@@ -12,8 +12,6 @@ namespace ZalleRel
 
         static void Main(string[] args)
         {
-            // merge, applysql and sql leave command null, so Execute below throws
-            // NullReferenceException, which the catch prints.
             ICommand command = null;
 
             if (args.Length > 0)
@@ -21,8 +19,11 @@ namespace ZalleRel
                 switch (args[0].ToLower())
                 {
                     case "merge":
+                        command = new MergeCommand();
+                        break;
                     case "applysql":
                     case "sql":
+                        command = new ApplySqlCommand();
                         break;
                     case "help":
                         command = new PrintHelpCommand();

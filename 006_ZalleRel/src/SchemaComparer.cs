@@ -355,24 +355,6 @@ namespace ZalleRel
                         adapter.Fill(dataSet, table);
                     }
                 }
-
-                // Runs once for each table. GetFactory throws when no provider is registered as
-                // System.Data.SQLite.
-                DataTable foreignKeys = connection.GetSchema("ForeignKeys");
-
-                DbProviderFactory sqliteProvider = DbProviderFactories.GetFactory("System.Data.SQLite");
-                DataTable factoriesData = DbProviderFactories.GetFactoryClasses();
-                foreach (DataRow row in factoriesData.Rows)
-                {
-                    foreach (DataColumn column in factoriesData.Columns)
-                    {
-                        Console.Write("{0:10} ", row[column]);
-                    }
-
-                    Console.WriteLine();
-                }
-
-                DbCommand sqlCtcCmd = sqliteProvider.CreateCommand();
             }
 
             // Accept schema changes to make the following inserts easier.

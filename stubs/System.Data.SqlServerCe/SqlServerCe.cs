@@ -1,7 +1,8 @@
 // STAND-IN, not the real library: SQL Server Compact (System.Data.SqlServerCe) has no Linux build
 // and no package here. This small replacement hands every call on to System.Data.SQLite, so a
-// ".sdf" file is an SQLite database. Only the members the suite calls (cDBSQLCE, ZalleRel, the GHS
-// core) exist; two SQL CE spellings that cDBSQLCE sends are rewritten to SQLite's. As with SQL CE,
+// ".sdf" file is an SQLite database. Only the members the suite calls (cDBSQLCE, ZalleRel and the
+// provider factory it asks for by name, the GHS core) exist; two SQL CE spellings that cDBSQLCE
+// sends are rewritten to SQLite's. As with SQL CE,
 // opening a file that does not exist fails (SqlCeEngine.CreateDatabase makes one).
 using System.Collections;
 using System.Data.Common;
@@ -211,6 +212,17 @@ namespace System.Data.SqlServerCe
 
     public class SqlCeDataAdapter : DbDataAdapter
     {
+        public SqlCeDataAdapter() { }
         public SqlCeDataAdapter(SqlCeCommand selectCommand) { SelectCommand = selectCommand; }
+    }
+
+    /// <summary>The factory ZalleRel asks DbProviderFactories for under "System.Data.SqlServerCe".</summary>
+    public sealed class SqlCeProviderFactory : DbProviderFactory
+    {
+        public static readonly SqlCeProviderFactory Instance = new SqlCeProviderFactory();
+        public override DbConnection CreateConnection() { return new SqlCeConnection(); }
+        public override DbCommand CreateCommand() { return new SqlCeCommand(); }
+        public override DbParameter CreateParameter() { return new SQLiteParameter(); }
+        public override DbDataAdapter CreateDataAdapter() { return new SqlCeDataAdapter(); }
     }
 }

@@ -24,16 +24,17 @@ namespace ZalleRel.Commands
     {
     }
     /// <summary>
-    /// With no argument the folder holding this executable is used, both to look for databases and
+    /// args[0] is the command word and args[1] the folder. With no folder the one holding this
+    /// executable is used, both to look for databases and
     /// to read the script files.
     /// </summary>
     private void ApplySql(string[] args)
     {
       string inputPath = string.Empty;
       string dbConnString = "Data Source={0};Persist Security Info=False;";
-      if (args.Length > 0)
+      if (args.Length > 1)
       {
-        inputPath = args[0];
+        inputPath = args[1];
       }
       else
       {

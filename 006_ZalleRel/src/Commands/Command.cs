@@ -27,8 +27,10 @@ namespace ZalleRel.Commands
     protected void Search(string basePath)
     {
       // Taking the parent of the parent of My Documents gives the folder that holds every user
-      // profile, so each user's folders get checked.
-      string userHomePath = Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).Parent.FullName;
+      // profile, so each user's folders get checked. Under Mono My Documents is the home folder,
+      // and the parent of /root is "/", which has no parent of its own.
+      DirectoryInfo documentsParent = Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments));
+      string userHomePath = (documentsParent.Parent ?? documentsParent).FullName;
       string[] userFolders = Directory.GetDirectories(userHomePath);
       foreach (string userFolder in userFolders)
       {

@@ -24,13 +24,18 @@ namespace ZalleRel.Commands
     }
 
     /// <summary>
-    /// Expects the database path at args[1]; with fewer arguments indexing throws.
+    /// Expects the database path at args[1]; SetServer prints why a path is not taken.
     /// </summary>
     private void ParseOptions(string[] args)
     {
-      m_Settings.SetServer(args[1]);
+      if (args.Length < 2)
+      {
+        Console.WriteLine(E_SERVER_UNSET);
+        return;
+      }
 
-      IdentifyDatabase(m_Settings);
+      if (m_Settings.SetServer(args[1]))
+        IdentifyDatabase(m_Settings);
     }
 
     /// <summary>

@@ -9,8 +9,7 @@ namespace ZalleRel.Commands
 {
     /// <summary>
     /// Command that copies product data from a client database into one or more server databases
-    /// whose schemas match the client's. Execute returns true without running Merge, ParseSettings
-    /// or anything else.
+    /// whose schemas match the client's.
     /// </summary>
     class MergeCommand : Command, ICommand
     {
@@ -23,6 +22,10 @@ namespace ZalleRel.Commands
 
         public bool Execute(string[] args)
         {
+            ParseSettings(args);
+            // ParseSettings has printed why when either database is missing.
+            if (m_Settings.Server != null && m_Settings.Client != null)
+                Merge();
             return true;
         }
 
