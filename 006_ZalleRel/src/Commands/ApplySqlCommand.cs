@@ -25,8 +25,7 @@ namespace ZalleRel.Commands
     }
     /// <summary>
     /// args[0] is the command word and args[1] the folder. With no folder the one holding this
-    /// executable is used, both to look for databases and
-    /// to read the script files.
+    /// executable is used, both to look for databases and to read the script files.
     /// </summary>
     private void ApplySql(string[] args)
     {
