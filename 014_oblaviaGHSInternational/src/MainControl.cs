@@ -314,9 +314,9 @@ namespace oblavia.GHS.International
         }
 
         /// <summary>
-        /// A value that parses as a connection string is opened as SQLite. Anything else, such as a
-        /// plain file path, makes the builder throw and is handed to GetDatabase as a path. The
-        /// caller treats a null result as no database at that location.
+        /// A value that parses as a connection string opens a PostgreSQL database, as in GHS OSHA.
+        /// Anything else, such as a plain file path, makes the builder throw and is handed to
+        /// GetDatabase as a path. The caller treats a null result as no database at that location.
         /// </summary>
         IGhsDatabase SetupIGhsDatabase(String file)
         {
@@ -325,7 +325,7 @@ namespace oblavia.GHS.International
             {
                 DbConnectionStringBuilder builder = new DbConnectionStringBuilder(true);
                 builder.ConnectionString = file; //This will throw ArgumentException if it's an invalid connection string, which is expected for some cases
-                db = GhsDatabase.GetDatabase(GhsDatabaseType.Sqlite);
+                db = GhsDatabase.GetDatabase(GhsDatabaseType.PostgreSql);
                 return db;
             }
             catch (ArgumentException)
@@ -471,6 +471,9 @@ namespace oblavia.GHS.International
 
 		public virtual string[] DatabaseHistory {
 			get {
+				// No history until the first database opens.
+				if (Properties.Settings.Default.databaseHistory == null)
+					return new string[0];
 				// Returns a copy, so callers cannot reorder or edit the stored history.
 				string[] copyHistory = new string[Properties.Settings.Default.databaseHistory.Count];
 				Properties.Settings.Default.databaseHistory.CopyTo (copyHistory, 0);
@@ -650,7 +653,7 @@ namespace oblavia.GHS.International
 			get { return m_Form.DieSize; }
 		}
 		
-		public virtual EditModule.RecordCollection Records {
+		public virtual RecordCollection Records {
 			get { return m_Form.Records; }
 		}
 

@@ -268,7 +268,7 @@ namespace oblavia.GHS.International
             //This line prevents the label from aligning itself in the center of the screen when launching the GHS app.
             pl.SetEditingSurface();
             pl.Left = -(pl.EditingSurface.Left);
-            pl.Top = -(pl.EditingSurface.Left);
+            pl.Top = -(pl.EditingSurface.Top);
 
             // Borders that the designer shows around text boxes are turned off so the preview
             // looks like the printed label.
@@ -289,7 +289,7 @@ namespace oblavia.GHS.International
 
             Rectangle displayRect = pbLabel.DisplayRectangle;
             Rectangle m_ViewLabelEditingSurface = m_ViewLabel.EditingSurface;
-            displayRect.Offset(m_ViewLabelEditingSurface.Left, m_ViewLabel.EditingSurface.Left);
+            displayRect.Offset(m_ViewLabelEditingSurface.Left, m_ViewLabel.EditingSurface.Top);
 
             ProductIdentifier = (cSwapTextBox)m_ViewLabel.Controls["ProductIdentifier"];
             txtName.Font = ProductIdentifier.PrintFont;
@@ -997,16 +997,12 @@ namespace oblavia.GHS.International
             // along the page's height.
             if (!e.PageSettings.Landscape)
             {
+                // Under Mono, and only when actually printing rather than previewing, the page is
+                // drawn in points (MonoSupport.PrintInPoints), so the label's hundredths of an inch
+                // land at their size.
                 if (MonoSupport.IsRunningOnMono && !m_IsPreview)
-                {
-                    // Under Mono, and only when actually printing rather than previewing,
-                    // translations are scaled by 0.72, which is the ratio of 72 points to 100
-                    // hundredths of an inch. The translation itself goes through MonoSupport.
-                    e.Graphics.SetTranslateFactor(0.72f);
-                    MonoSupport.PrintTranslate(e.Graphics, 0f, e.PageBounds.Height);
-                } else {
-                    e.Graphics.TranslateTransform(0f, e.PageBounds.Height);
-                }
+                    MonoSupport.PrintInPoints(e.Graphics);
+                e.Graphics.TranslateTransform(0f, e.PageBounds.Height);
                 e.Graphics.RotateTransform(-90);
             }
             // The user's X and Y print offsets from MainControl are applied after any rotation, so

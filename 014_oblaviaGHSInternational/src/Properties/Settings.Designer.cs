@@ -75,9 +75,9 @@ namespace oblavia.GHS.International.Properties {
         
         [global::System.Configuration.UserScopedSettingAttribute()]
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-        public oblavia.GHS.International.DatabasePathCollection databaseHistory {
+        public oblavia.DatabasePathCollection databaseHistory {
             get {
-                return ((oblavia.GHS.International.DatabasePathCollection)(this["databaseHistory"]));
+                return ((oblavia.DatabasePathCollection)(this["databaseHistory"]));
             }
             set {
                 this["databaseHistory"] = value;
