@@ -957,10 +957,10 @@ namespace oblavia.GHS.International
             }
             if (!MonoSupport.IsRunningOnMono)
                 m_PrintDocument.DefaultPageSettings.Landscape = true;
-            // PaperSize takes width and then height. PrintHeight and PrintWidth are passed in that
-            // order, so the paper is described in portrait, and Landscape = true turns it to fit
-            // the label.
-            m_PrintDocument.DefaultPageSettings.PaperSize = new System.Drawing.Printing.PaperSize("CUSTOM", m_PrintLabel.PrintHeight, m_PrintLabel.PrintWidth);
+            // PaperSize takes width and then height, in hundredths of an inch: the label's printed
+            // height and width are passed in that order, so the paper is described in portrait,
+            // and Landscape = true turns it to fit the label.
+            m_PrintDocument.DefaultPageSettings.PaperSize = new System.Drawing.Printing.PaperSize("CUSTOM", m_PrintLabel.PrintSize.Height, m_PrintLabel.PrintSize.Width);
             m_PrintDocument.DefaultPageSettings.Margins = new System.Drawing.Printing.Margins(0, 0, 0, 0);
             m_PrintDocument.PrinterSettings.Copies = 1;
             // The PrintDocument is rebuilt on every call, so the handlers are attached again each
