@@ -364,8 +364,8 @@ namespace oblavia.Ghs.Core {
                 m_UNNumber = newLabel.m_UNNumber;
                 m_Language = newLabel.m_Language;
 
-                // Add/remove hazards so they apply
-                for (int i = 0; i < m_HazardCategories.Count; i++) {
+                // Add/remove hazards so they apply; an advanced label's categories cannot change
+                for (int i = 0; !newLabel.Advanced && i < m_HazardCategories.Count; i++) {
                     if (!newLabel.m_HazardCategories.Contains(m_HazardCategories[i])) {
                         newLabel.m_HazardCategories.Add(ghsDatabase.GetHazardCategory(m_HazardCategories[i].Id, language));
                     }
