@@ -120,11 +120,6 @@ namespace DraleZo.Tests
             Shell.Pump(() => false, 300);
         }
 
-        private static void Press(Form dialog, string handler)
-        {
-            dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
-        }
-
         /// <summary>
         /// Runs a print job and returns the text of the new GHS International PDFs that name the given
         /// products (the test products end in "EU"); other programs may print into the same folder.
@@ -256,7 +251,7 @@ namespace DraleZo.Tests
                 ListView list = (ListView)Shell.Field(dialog, "lvHazards");
                 Shell.Pump(() => list.Items.Count == 17);
                 list.Items.Cast<ListViewItem>().Single(i => ((GhsHazardCategory)i.Tag).HazardStatement.Code == "H336").Checked = true;
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             Click("btnEditHazards_Click");
             Assert.Contains("May cause drowsiness or dizziness", Control<TextBox>("txtHazardStatements").Text);
@@ -264,15 +259,15 @@ namespace DraleZo.Tests
             {
                 DataGridView rows = (DataGridView)Shell.Field(dialog, "dgvStatements");
                 rows.CurrentCell = rows.Rows.Cast<DataGridViewRow>().Single(r => r.Cells.Cast<DataGridViewCell>().Any(c => "P210".Equals(c.Value))).Cells[0];
-                Press(dialog, "btnAddStatement_Click");
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "btnAddStatement_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             Click("btnEditPrecaution_Click");
             Shell.Answer<frmSupplierInfo>(dialog =>
             {
                 ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Bremen";
-                Press(dialog, "saveToolStripButton_Click");
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "saveToolStripButton_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             Click("btnEditCompanies_Click");
             Assert.True(Module.SaveRecord());
@@ -295,15 +290,15 @@ namespace DraleZo.Tests
             {
                 ListView list = (ListView)Shell.Field(dialog, "lvHazardStatements");
                 list.Items.Cast<ListViewItem>().Single(i => i.Text == "H336").Checked = true;
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             Click("btnEditHazards_Click");
             Shell.Answer<frmGhsHazardSymbols>(dialog =>
             {
                 ListView available = (ListView)Shell.Field(dialog, "lvAvailable");
                 available.Items.Cast<ListViewItem>().Single(i => i.Text == "Health").Selected = true;
-                Press(dialog, "tsbtnAddSelected_Click");
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "tsbtnAddSelected_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             Click("btnEditSymbols_Click");
             Assert.True(Module.SaveRecord());
@@ -370,29 +365,11 @@ namespace DraleZo.Tests
                 Assert.True(Enumerable.Range(0, page.Height).Count(y => Enumerable.Range(0, page.Width).Any(x => page.GetPixel(x, y).R > 200 && page.GetPixel(x, y).G < 80)) > 5);
         }
 
-        /// <summary>Answers the next common dialog (print, save) that Mono shows as a form of its own.</summary>
-        private static void AnswerCommonDialog(Action<List<Control>> answer)
-        {
-            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
-            timer.Tick += delegate
-            {
-                Form dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == "DialogForm");
-                if (dialog == null)
-                    return;
-                timer.Dispose();
-                List<Control> controls = new List<Control> { dialog };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                answer(controls);
-            };
-            timer.Start();
-        }
-
         [Fact]
         public void PrintThroughThePrintDialogPutsTheLabelOnThePage()
         {
             StartWithProducts();
-            AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+            GhsOshaModuleTests.AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
             Assert.Contains("Highly flammable liquid and vapour.", PrintedText(Module.Print, "Acetone EU"));
         }
 
@@ -433,8 +410,8 @@ namespace DraleZo.Tests
             StartWithProducts(toluene: true);
             Shell.Answer<frmGhsPrintCustom>(dialog =>
             {
-                Press(dialog, "tsbtnAddAll_Click");
-                Press(dialog, "btnOK_Click");
+                GhsOshaModuleTests.Press(dialog, "tsbtnAddAll_Click");
+                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
             });
             string text = PrintedText(Module.PrintCustom, "Acetone EU", "Toluene EU");
             Assert.Contains("Causes serious eye irritation.", text);
@@ -465,7 +442,7 @@ namespace DraleZo.Tests
             StartWithProducts();
             string file = Path.Combine(m_Dir, "acetone.dlpx");
             // Mono's save dialog: the file name box and its Save button.
-            AnswerCommonDialog(controls =>
+            GhsOshaModuleTests.AnswerCommonDialog(controls =>
             {
                 controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = file;
                 controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
