@@ -34,7 +34,12 @@ namespace DraleZo.Tests
             Directory.CreateDirectory(m_Dir);
             Directory.CreateDirectory(Shell.ModulesDir);
             foreach (string dll in Dlls)
-                File.Copy(Path.Combine(Repo, "bin", "modules", dll), Path.Combine(Shell.ModulesDir, dll), true);
+            {
+                // Always a new file: one left there may still be mapped by this process, which a
+                // copy over it would cut short.
+                File.Delete(Path.Combine(Shell.ModulesDir, dll));
+                File.Copy(Path.Combine(Repo, "bin", "modules", dll), Path.Combine(Shell.ModulesDir, dll));
+            }
             // The module opens the database its settings name; there is none yet, so it offers to
             // create it. No database has been opened before.
             Type settings = Assembly.LoadFile(Path.Combine(Shell.ModulesDir, Dlls[0])).GetType("oblavia.GHS.International.Properties.Settings");
