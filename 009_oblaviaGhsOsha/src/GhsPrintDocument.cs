@@ -177,9 +177,9 @@ namespace oblavia.Ghs.Osha {
                 if (MonoSupport.IsRunningOnMono) {
                     this.DefaultPageSettings.Landscape = false;
                     if (m_Template.PrintHeight > m_Template.PrintWidth) {
-                        this.DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintWidth, m_Template.PrintHeight);
+                        this.DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintSize.Width, m_Template.PrintSize.Height);
                     } else {
-                        this.DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintHeight, m_Template.PrintWidth);
+                        this.DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintSize.Height, m_Template.PrintSize.Width);
                     }
                 }
                 else {
@@ -188,11 +188,11 @@ namespace oblavia.Ghs.Osha {
                     // 800x1200 paper in landscape.
                     if (m_Template.PrintHeight > m_Template.PrintWidth) {
                         this.DefaultPageSettings.Landscape = false;
-                        DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintWidth, m_Template.PrintHeight);
+                        DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintSize.Width, m_Template.PrintSize.Height);
                     }
                     else {
                         this.DefaultPageSettings.Landscape = true;
-                        DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintHeight, m_Template.PrintWidth);
+                        DefaultPageSettings.PaperSize = new PaperSize("CUSTOM", m_Template.PrintSize.Height, m_Template.PrintSize.Width);
                     }
                 }
                 // Zero margins let the template, together with PageOffset, decide placement on the

@@ -301,6 +301,8 @@ namespace DraleZo.Tests
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4, 12, 16);
             Reopen(m_Db);
             string text = PrintedText(Module.QuickPrint, "Acetone");
+            // The page is the 4" x 6" label, in points.
+            Assert.Contains("Page size:       288 x 432 pts", Shell.Run("pdfinfo", "\"" + m_Printed + "\""));
             Assert.Contains("Acetone", text);
             Assert.Contains("DANGER", text);
             // The pictograms' red borders are drawn on the page, below the product name.
