@@ -17,91 +17,24 @@ namespace DraleZo.Tests
     /// creation path makes in a temporary folder. Message boxes are noted and answered Yes (or OK),
     /// unless a test answers the offer to create the database itself.
     /// </summary>
-    public class GhsInternationalModuleTests : IDisposable
+    public class GhsInternationalModuleTests : GhsModuleTestBase
     {
-        private static readonly string Repo = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", ".."));
-        private static readonly string[] Dlls = { "oblavia.GHS.International.dll", "Label Designer.dll" };
-        private readonly string m_Dir = Path.Combine(Path.GetTempPath(), "ghs-eu-" + Guid.NewGuid().ToString("N"));
-        private readonly string m_Db;
-        private readonly List<string> m_Boxes = new List<string>();
         private DialogResult m_Create = DialogResult.Yes;
-        private Shell m_Shell;
-        private string m_Printed;
 
         public GhsInternationalModuleTests()
+            : base("oblavia.GHS.International.dll", "GHS International", new GhsSupplier { Name = "EuroChem GmbH", Address1 = "Hafenstrasse 1", City = "Hamburg", Country = "Germany", EmergencyPhone = "+49 40 112" })
         {
-            m_Db = Path.Combine(m_Dir, "chemicals.db");
-            Directory.CreateDirectory(m_Dir);
-            Directory.CreateDirectory(Shell.ModulesDir);
-            foreach (string dll in Dlls)
-            {
-                // Always a new file: one left there may still be mapped by this process, which a
-                // copy over it would cut short.
-                File.Delete(Path.Combine(Shell.ModulesDir, dll));
-                File.Copy(Path.Combine(Repo, "bin", "modules", dll), Path.Combine(Shell.ModulesDir, dll));
-            }
-            // The module opens the database its settings name; there is none yet, so it offers to
-            // create it. No database has been opened before.
-            Type settings = Assembly.LoadFile(Path.Combine(Shell.ModulesDir, Dlls[0])).GetType("oblavia.GHS.International.Properties.Settings");
-            object defaults = settings.GetProperty("Default").GetValue(null);
-            settings.GetProperty("dbPath").SetValue(defaults, m_Db);
-            settings.GetProperty("UpgradeRequired").SetValue(defaults, false);
-            settings.GetProperty("databaseHistory").SetValue(defaults, null);
-            MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) =>
-            {
-                m_Boxes.Add(text);
-                if (text.EndsWith("does not exist. Create it?"))
-                    return m_Create;
-                return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes;
-            };
+            // No database has been opened before.
+            Setting("databaseHistory", null);
         }
 
-        private void Start()
+        protected override DialogResult Answer(string text, MessageBoxButtons buttons)
         {
-            Shell.Answer<frmSplash>(picker =>
-            {
-                ((ListView)Shell.Field(picker, "lvModules")).Items.Cast<ListViewItem>().Single(i => i.Text == "GHS International").Selected = true;
-                picker.DialogResult = DialogResult.OK;
-            });
-            m_Shell = new Shell(new string[0]);
+            return text.EndsWith("does not exist. Create it?") ? m_Create : base.Answer(text, buttons);
         }
-
-        private IMainControl Module { get { return m_Shell.Get<IMainControl>("activeModule"); } }
-
-        private Form Form { get { return Module.MainForm; } }
-
-        private IGhsDatabase Db
-        {
-            get { return (IGhsDatabase)Module.GetType().GetProperty("IGhsDatabase", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Module); }
-        }
-
-        private GhsLabel Label { get { return (GhsLabel)Shell.Field(Form, "m_GhsLabel"); } }
-
-        private T Control<T>(string name) { return (T)Shell.Field(Form, name); }
 
         /// <summary>The text a Label Designer element prints.</summary>
         private static string Text(object element) { return (string)element.GetType().GetProperty("PrintText").GetValue(element); }
-
-        private string Sqlite(string query)
-        {
-            return Shell.Run("sqlite3", "\"" + m_Db + "\" \"" + query + "\"");
-        }
-
-        /// <summary>Saves a basic label of the given categories (ids of the shipped data).</summary>
-        private void Product(IGhsDatabase db, string name, string un, string cas, string ec, params int[] categories)
-        {
-            GhsLanguage english = db.GetLanguages()[0];
-            GhsSupplier supplier = db.GetSuppliers().FirstOrDefault();
-            if (supplier == null)
-            {
-                supplier = new GhsSupplier { Name = "EuroChem GmbH", Address1 = "Hafenstrasse 1", City = "Hamburg", Country = "Germany", EmergencyPhone = "+49 40 112" };
-                supplier.Id = db.SaveSupplier(supplier);
-            }
-            GhsLabel label = new GhsLabel(english) { ProductName = name, UNNumber = un, CASNumber = cas, ECNumber = ec, Supplier = supplier, PrecautionaryMeasures = "Keep container tightly closed." };
-            foreach (int id in categories)
-                label.HazardCategories.Add(db.GetHazardCategory(id, english));
-            Assert.NotEqual(-1, db.SaveLabel(label));
-        }
 
         /// <summary>Starts the shell on a new database holding Acetone EU (and Toluene EU when asked).</summary>
         private void StartWithProducts(bool toluene = false)
@@ -111,45 +44,6 @@ namespace DraleZo.Tests
             if (toluene)
                 Product(Db, "Toluene EU", "1294", "108-88-3", "203-625-9", 5);
             Reopen(m_Db);
-        }
-
-        private void Reopen(string database)
-        {
-            Assert.True(Module.SetDatabaseFile(database));
-            Shell.Pump(() => false, 300);
-        }
-
-        private void Click(string handler)
-        {
-            Form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
-            Shell.Pump(() => false, 300);
-        }
-
-        /// <summary>
-        /// Runs a print job and returns the text of the new GHS International PDFs that name the given
-        /// products (the test products end in "EU"); other programs may print into the same folder.
-        /// </summary>
-        private string PrintedText(Action print, params string[] products)
-        {
-            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
-            Directory.CreateDirectory(pdfs);
-            Shell.WaitForPrintQueue();
-            DateTime start = DateTime.Now;
-            print();
-            Dictionary<string, string> printed = new Dictionary<string, string>();
-            Shell.Pump(() =>
-            {
-                foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
-                {
-                    string text = Shell.Run("pdftotext", "\"" + pdf + "\" -");
-                    if (products.Any(text.Contains))
-                        printed[pdf] = text;
-                }
-                return products.All(p => printed.Values.Any(t => t.Contains(p)));
-            }, 30000);
-            Assert.Equal(products.Length, printed.Count);
-            m_Printed = printed.Keys.First();
-            return string.Join("\n", printed.Values);
         }
 
         [Fact]
@@ -256,7 +150,7 @@ namespace DraleZo.Tests
                 ListView list = (ListView)Shell.Field(dialog, "lvHazards");
                 Shell.Pump(() => list.Items.Count == 17);
                 list.Items.Cast<ListViewItem>().Single(i => ((GhsHazardCategory)i.Tag).HazardStatement.Code == "H336").Checked = true;
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "btnOK_Click");
             });
             Click("btnEditHazards_Click");
             Assert.Contains("May cause drowsiness or dizziness", Control<TextBox>("txtHazardStatements").Text);
@@ -264,15 +158,15 @@ namespace DraleZo.Tests
             {
                 DataGridView rows = (DataGridView)Shell.Field(dialog, "dgvStatements");
                 rows.CurrentCell = rows.Rows.Cast<DataGridViewRow>().Single(r => r.Cells.Cast<DataGridViewCell>().Any(c => "P210".Equals(c.Value))).Cells[0];
-                GhsOshaModuleTests.Press(dialog, "btnAddStatement_Click");
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "btnAddStatement_Click");
+                Press(dialog, "btnOK_Click");
             });
             Click("btnEditPrecaution_Click");
             Shell.Answer<frmSupplierInfo>(dialog =>
             {
                 ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Bremen";
-                GhsOshaModuleTests.Press(dialog, "saveToolStripButton_Click");
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
             });
             Click("btnEditCompanies_Click");
             Assert.True(Module.SaveRecord());
@@ -295,15 +189,15 @@ namespace DraleZo.Tests
             {
                 ListView list = (ListView)Shell.Field(dialog, "lvHazardStatements");
                 list.Items.Cast<ListViewItem>().Single(i => i.Text == "H336").Checked = true;
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "btnOK_Click");
             });
             Click("btnEditHazards_Click");
             Shell.Answer<frmGhsHazardSymbols>(dialog =>
             {
                 ListView available = (ListView)Shell.Field(dialog, "lvAvailable");
                 available.Items.Cast<ListViewItem>().Single(i => i.Text == "Health").Selected = true;
-                GhsOshaModuleTests.Press(dialog, "tsbtnAddSelected_Click");
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "tsbtnAddSelected_Click");
+                Press(dialog, "btnOK_Click");
             });
             Click("btnEditSymbols_Click");
             Assert.True(Module.SaveRecord());
@@ -374,7 +268,7 @@ namespace DraleZo.Tests
         public void PrintThroughThePrintDialogPutsTheLabelOnThePage()
         {
             StartWithProducts();
-            GhsOshaModuleTests.AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+            AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
             Assert.Contains("Highly flammable liquid and vapour.", PrintedText(Module.Print, "Acetone EU"));
         }
 
@@ -415,8 +309,8 @@ namespace DraleZo.Tests
             StartWithProducts(toluene: true);
             Shell.Answer<frmGhsPrintCustom>(dialog =>
             {
-                GhsOshaModuleTests.Press(dialog, "tsbtnAddAll_Click");
-                GhsOshaModuleTests.Press(dialog, "btnOK_Click");
+                Press(dialog, "tsbtnAddAll_Click");
+                Press(dialog, "btnOK_Click");
             });
             string text = PrintedText(Module.PrintCustom, "Acetone EU", "Toluene EU");
             Assert.Contains("Causes serious eye irritation.", text);
@@ -447,7 +341,7 @@ namespace DraleZo.Tests
             StartWithProducts();
             string file = Path.Combine(m_Dir, "acetone.dlpx");
             // Mono's save dialog: the file name box and its Save button.
-            GhsOshaModuleTests.AnswerCommonDialog(controls =>
+            AnswerCommonDialog(controls =>
             {
                 controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = file;
                 controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
@@ -460,20 +354,6 @@ namespace DraleZo.Tests
             Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
             Assert.Equal("EC Number:200-662-2", doc.SelectSingleNode("dlpx/printable_control/text[@name='ECNumber']").InnerText);
             Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol2']"));
-        }
-
-        public void Dispose()
-        {
-            // As the shell does when it leaves the module: the module's form is static until then.
-            if (m_Shell != null)
-            {
-                Module.Close();
-                m_Shell.Dispose();
-            }
-            MessageBoxProxy.Answer = null;
-            foreach (string dll in Dlls)
-                File.Delete(Path.Combine(Shell.ModulesDir, dll));
-            Directory.Delete(m_Dir, true);
         }
     }
 }

@@ -16,107 +16,19 @@ namespace DraleZo.Tests
     /// Label Designer it lays labels out with) on a chemicals.db that the module's own creation
     /// path makes in a temporary folder. Message boxes are noted and answered Yes (or OK).
     /// </summary>
-    public class GhsOshaModuleTests : IDisposable
+    public class GhsOshaModuleTests : GhsModuleTestBase
     {
-        private static readonly string Repo = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", ".."));
-        private readonly string m_Dir = Path.Combine(Path.GetTempPath(), "ghs-" + Guid.NewGuid().ToString("N"));
-        private readonly string m_Db;
-        private readonly List<string> m_Boxes = new List<string>();
-        private readonly Shell m_Shell;
-        private string m_Printed;
-
         public GhsOshaModuleTests()
+            : base("oblavia.Ghs.Osha.dll", "GHS OSHA", new GhsSupplier { Name = "Sample Chemicals Inc.", Address1 = "100 Main Street", City = "Springfield", Country = "USA", EmergencyPhone = "555-0199" })
         {
-            m_Db = Path.Combine(m_Dir, "chemicals.db");
-            Directory.CreateDirectory(m_Dir);
-            Directory.CreateDirectory(Shell.ModulesDir);
-            foreach (string dll in new[] { "oblavia.Ghs.Osha.dll", "Label Designer.dll" })
-                File.Copy(Path.Combine(Repo, "bin", "modules", dll), Path.Combine(Shell.ModulesDir, dll), true);
-            // The module opens the database its settings name; there is none yet, so it offers to create it.
-            Type settings = Assembly.LoadFile(Path.Combine(Shell.ModulesDir, "oblavia.Ghs.Osha.dll")).GetType("oblavia.Ghs.Osha.Properties.Settings");
-            object defaults = settings.GetProperty("Default").GetValue(null);
-            settings.GetProperty("dbPath").SetValue(defaults, m_Db);
-            settings.GetProperty("UpgradeRequired").SetValue(defaults, false);
-            settings.GetProperty("FixedSymbols").SetValue(defaults, false);
-            MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) =>
-            {
-                m_Boxes.Add(text);
-                return buttons == MessageBoxButtons.OK ? DialogResult.OK : DialogResult.Yes;
-            };
-            Shell.Answer<frmSplash>(picker =>
-            {
-                ((ListView)Shell.Field(picker, "lvModules")).Items.Cast<ListViewItem>().Single(i => i.Text == "GHS OSHA").Selected = true;
-                picker.DialogResult = DialogResult.OK;
-            });
-            m_Shell = new Shell(new string[0]);
+            Setting("FixedSymbols", false);
+            Start();
         }
 
-        private IMainControl Module { get { return m_Shell.Get<IMainControl>("activeModule"); } }
-
-        private Form Form { get { return Module.MainForm; } }
-
-        private IGhsDatabase Db
+        /// <summary>The GHS OSHA label's own header tells it from other labels of the same product.</summary>
+        protected override bool IsOwnLabel(string text)
         {
-            get { return (IGhsDatabase)Module.GetType().GetProperty("IGhsDatabase", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Module); }
-        }
-
-        private GhsLabel Label { get { return (GhsLabel)Shell.Field(Form, "m_GhsLabel"); } }
-
-        private T Control<T>(string name) { return (T)Shell.Field(Form, name); }
-
-        private string Sqlite(string query)
-        {
-            return Shell.Run("sqlite3", "\"" + m_Db + "\" \"" + query + "\"");
-        }
-
-        /// <summary>Saves a basic label of the given categories (ids of the shipped data) and reopens the database.</summary>
-        private void Product(IGhsDatabase db, string name, string un, string cas, string ec, params int[] categories)
-        {
-            GhsLanguage english = db.GetLanguages()[0];
-            GhsSupplier supplier = db.GetSuppliers().FirstOrDefault();
-            if (supplier == null)
-            {
-                supplier = new GhsSupplier { Name = "Sample Chemicals Inc.", Address1 = "100 Main Street", City = "Springfield", Country = "USA", EmergencyPhone = "555-0199" };
-                supplier.Id = db.SaveSupplier(supplier);
-            }
-            GhsLabel label = new GhsLabel(english) { ProductName = name, UNNumber = un, CASNumber = cas, ECNumber = ec, Supplier = supplier, PrecautionaryMeasures = "Keep container tightly closed." };
-            foreach (int id in categories)
-                label.HazardCategories.Add(db.GetHazardCategory(id, english));
-            Assert.NotEqual(-1, db.SaveLabel(label));
-        }
-
-        private void Reopen(string database)
-        {
-            Assert.True(Module.SetDatabaseFile(database));
-            Shell.Pump(() => false, 300);
-        }
-
-        /// <summary>
-        /// Runs a print job and returns the text of the new GHS OSHA PDFs (one a label) that name the
-        /// given products; other programs may print into the same folder meanwhile.
-        /// </summary>
-        private string PrintedText(Action print, params string[] products)
-        {
-            string pdfs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF");
-            Directory.CreateDirectory(pdfs);
-            Shell.WaitForPrintQueue();
-            DateTime start = DateTime.Now;
-            print();
-            Dictionary<string, string> printed = new Dictionary<string, string>();
-            Shell.Pump(() =>
-            {
-                foreach (string pdf in Directory.GetFiles(pdfs, "*.pdf").Where(f => File.GetLastWriteTime(f) >= start.AddSeconds(-1)))
-                {
-                    string text = Shell.Run("pdftotext", "\"" + pdf + "\" -");
-                    // The GHS OSHA label's own header tells it from other labels of the same product.
-                    if (text.Contains("Signal Word") && products.Any(text.Contains))
-                        printed[pdf] = text;
-                }
-                return products.All(p => printed.Values.Any(t => t.Contains(p)));
-            }, 30000);
-            Assert.Equal(products.Length, printed.Count);
-            m_Printed = printed.Keys.First();
-            return string.Join("\n", printed.Values);
+            return text.Contains("Signal Word");
         }
 
         [Fact]
@@ -199,17 +111,6 @@ namespace DraleZo.Tests
             Assert.True(Module.DeleteRecord());
             Assert.Contains("Delete \"Methanol\"?", m_Boxes);
             Assert.Equal("Acetone", Sqlite("SELECT ProductName FROM Product"));
-        }
-
-        private void Click(string handler)
-        {
-            Form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
-            Shell.Pump(() => false, 300);
-        }
-
-        internal static void Press(Form dialog, string handler)
-        {
-            dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
         }
 
         [Fact]
@@ -386,24 +287,6 @@ namespace DraleZo.Tests
             }
         }
 
-        /// <summary>Answers the next common dialog (print, save) that Mono shows as a form of its own.</summary>
-        internal static void AnswerCommonDialog(Action<List<Control>> answer)
-        {
-            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
-            timer.Tick += delegate
-            {
-                Form dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == "DialogForm");
-                if (dialog == null)
-                    return;
-                timer.Dispose();
-                List<Control> controls = new List<Control> { dialog };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                answer(controls);
-            };
-            timer.Start();
-        }
-
         [Fact]
         public void PrintThroughThePrintDialogPutsTheLabelOnThePage()
         {
@@ -445,17 +328,6 @@ namespace DraleZo.Tests
             object defaults = settings.GetProperty("Default").GetValue(null);
             Assert.Equal(true, settings.GetProperty("FixedSymbols").GetValue(defaults));
             Assert.Equal(3, settings.GetProperty("FixedSymbolsCount").GetValue(defaults));
-        }
-
-        public void Dispose()
-        {
-            // As the shell does when it leaves the module: the module's form is static until then.
-            Module.Close();
-            MessageBoxProxy.Answer = null;
-            m_Shell.Dispose();
-            foreach (string dll in new[] { "oblavia.Ghs.Osha.dll", "Label Designer.dll" })
-                File.Delete(Path.Combine(Shell.ModulesDir, dll));
-            Directory.Delete(m_Dir, true);
         }
     }
 }
