@@ -79,7 +79,7 @@ namespace oblavia.DraleZo {
         #endregion
 
         #region Data Members
-        private frmLoadScreen m_LoadScreen;
+        private volatile frmLoadScreen m_LoadScreen;
         private frmLoadScreen.ProgressMessageDelegate m_LoadScreenMessage;
         /// <summary>
         /// Starts true so the splash loop keeps running from the moment it starts; it is cleared in
@@ -136,9 +136,9 @@ namespace oblavia.DraleZo {
             // through Invoke.
             ThreadPool.QueueUserWorkItem(x => {
                 using (frmLoadScreen splash = new frmLoadScreen()) {
-                    m_LoadScreen = splash;
-                    m_LoadScreenMessage = new frmLoadScreen.ProgressMessageDelegate(m_LoadScreen.SetProgressMessage);
                     splash.Show();
+                    m_LoadScreenMessage = new frmLoadScreen.ProgressMessageDelegate(splash.SetProgressMessage);
+                    m_LoadScreen = splash;
                     splash.BringToFront();
                     // This busy loop keeps the splash responsive and ends only when m_IsLoading
                     // goes false.
@@ -204,9 +204,9 @@ namespace oblavia.DraleZo {
 
             ThreadPool.QueueUserWorkItem(x => {
                 using (frmLoadScreen splash = new frmLoadScreen()) {
-                    m_LoadScreen = splash;
-                    m_LoadScreenMessage = new frmLoadScreen.ProgressMessageDelegate(m_LoadScreen.SetProgressMessage);
                     splash.Show();
+                    m_LoadScreenMessage = new frmLoadScreen.ProgressMessageDelegate(splash.SetProgressMessage);
+                    m_LoadScreen = splash;
                     splash.BringToFront();
                     while (m_IsLoading) {
                         Application.DoEvents();
@@ -339,6 +339,8 @@ namespace oblavia.DraleZo {
         /// </summary>
         void loadModules()
         {
+            // The splash is shown on its own thread; wait until it can take messages.
+            while (m_LoadScreen == null) Thread.Sleep(10);
             m_LoadScreen.Invoke(m_LoadScreenMessage, new Object[] { "Searching for modules to load" });
 
             // Modules are the .dll files in the modules folder under the startup path.
