@@ -1,13 +1,14 @@
 // STAND-IN, not the real library: SQL Server Compact (System.Data.SqlServerCe) has no Linux build
 // and no package here. This small replacement hands every call on to System.Data.SQLite, so a
 // ".sdf" file is an SQLite database. Only the members the suite calls (cDBSQLCE, ZalleRel and the
-// provider factory it asks for by name, the GHS core) exist; two SQL CE spellings that cDBSQLCE
-// sends are rewritten to SQLite's. As with SQL CE,
+// provider factory it asks for by name, the GHS core) exist; the SQL CE spellings that cDBSQLCE
+// and ZalleRel's merge send are rewritten to SQLite's. As with SQL CE,
 // opening a file that does not exist fails (SqlCeEngine.CreateDatabase makes one).
 using System.Collections;
 using System.Data.Common;
 using System.Data.SQLite;
 using System.IO;
+using System.Text.RegularExpressions;
 
 namespace System.Data.SqlServerCe
 {
@@ -124,15 +125,21 @@ namespace System.Data.SqlServerCe
         public SqlCeCommand(string commandText, SqlCeConnection connection) : this(commandText) { Connection = connection; }
         public SqlCeCommand(string commandText, SqlCeConnection connection, SqlCeTransaction transaction) : this(commandText, connection) { Transaction = transaction; }
 
-        /// <summary>SQL CE spellings rewritten to SQLite's: the last identity and the table list.</summary>
+        /// <summary>
+        /// SQL CE spellings rewritten to SQLite's: the last identity, the table list, and ZalleRel
+        /// merge's identity statements (SQLite takes explicit keys anyway; an identity column is an
+        /// AUTOINCREMENT key, whose next key follows sqlite_sequence).
+        /// </summary>
         public override string CommandText
         {
             get { return m_Inner.CommandText; }
             set
             {
-                m_Inner.CommandText = value == null ? null : value
+                m_Inner.CommandText = value == null ? null : Regex.Replace(Regex.Replace(value
                     .Replace("@@IDENTITY", "last_insert_rowid()")
-                    .Replace("INFORMATION_SCHEMA.TABLES", "(SELECT name AS TABLE_NAME, type AS TABLE_TYPE FROM sqlite_master WHERE type = 'table')");
+                    .Replace("INFORMATION_SCHEMA.TABLES", "(SELECT name AS TABLE_NAME, type AS TABLE_TYPE FROM sqlite_master WHERE type = 'table')"),
+                    @"^SET IDENTITY_INSERT \w+ (ON|OFF)$", "SELECT 0"),
+                    @"^ALTER TABLE (\w+) ALTER COLUMN \w+ IDENTITY\((\d+), 1\)$", "UPDATE sqlite_sequence SET seq = $2 - 1 WHERE name = '$1'");
             }
         }
 
@@ -200,7 +207,13 @@ namespace System.Data.SqlServerCe
         public override long GetInt64(int ordinal) { return m_Inner.GetInt64(ordinal); }
         public override string GetName(int ordinal) { return m_Inner.GetName(ordinal); }
         public override int GetOrdinal(string name) { return m_Inner.GetOrdinal(name); }
-        public override DataTable GetSchemaTable() { return m_Inner.GetSchemaTable(); }
+        /// <summary>SQLite's schema table, with SQL CE's IsIdentity: an AUTOINCREMENT key.</summary>
+        public override DataTable GetSchemaTable()
+        {
+            DataTable table = m_Inner.GetSchemaTable();
+            table.Columns.Add("IsIdentity", typeof(bool), "IsAutoIncrement");
+            return table;
+        }
         public override string GetString(int ordinal) { return m_Inner.GetString(ordinal); }
         public override object GetValue(int ordinal) { return m_Inner.GetValue(ordinal); }
         public override int GetValues(object[] values) { return m_Inner.GetValues(values); }

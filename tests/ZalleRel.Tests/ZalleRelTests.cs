@@ -194,6 +194,20 @@ namespace ZalleRel.Tests
             Assert.Equal("Error: No client specified.", ZalleRel("merge", "-v", "1.5.5.3", "-s", server).Trim());
         }
 
+        /// <summary>merge on two .sdf files of the product tables, each with an identity key first: the server ends with both sets of rows.</summary>
+        [Fact]
+        public void MergeAddsTheClientsRowsToTheServer()
+        {
+            var layout = new StringBuilder();
+            foreach (string t in new[] { "Supplier", "SpecificHazard", "OshaHazard", "TargetOrgan", "Product", "ProductT", "Alias", "Product_Alias",
+                "Product_HazardStatement", "Product_HazardSymbol", "Product_SignalWord", "Product_PrecautionaryStatement", "Product_OshaHazard", "Product_TargetOrgan" })
+                layout.AppendFormat("CREATE TABLE {0} ({0}Id INTEGER PRIMARY KEY AUTOINCREMENT, Name nvarchar(255)); INSERT INTO {0} (Name) VALUES ('client {0}');", t);
+            string client = Db("client.sdf", layout.ToString());
+            string server = Db("server.sdf", layout.Replace("client", "server") + "INSERT INTO Product (Name) VALUES ('Benzene');");
+            Assert.Equal("", ZalleRel("merge", "-v", "1.5.5.3", "-c", client, "-s", server).Trim());
+            Assert.Equal("1 server Product, 2 Benzene, 3 client Product", Sqlite(server, "SELECT group_concat(ProductId || ' ' || Name, ', ') FROM Product;"));
+        }
+
         [Fact]
         public void SqlAppliesScriptsToTheDatabasesInAFolder()
         {

@@ -264,8 +264,9 @@ namespace ZalleRel.Commands
             foreach (DataRow column in schemaTable.Rows)
             {
                 DbParameter param = factory.CreateParameter();
-                param.DbType = (DbType)column["DataType"];
+                param.DbType = (DbType)Enum.Parse(typeof(DbType), Type.GetTypeCode((Type)column["DataType"]).ToString());
                 param.ParameterName = string.Format("@{0}", column["ColumnName"]);
+                param.SourceColumn = column["ColumnName"].ToString();
                 param.Direction = ParameterDirection.Input;
                 insertWithIdentityCmd.Parameters.Add(param);
             }
@@ -340,7 +341,7 @@ namespace ZalleRel.Commands
 
                 foreach (DataRow row in server.Tables[tableName].Rows)
                 {
-                    int pkVal = (int)row[pkOrdinal];
+                    int pkVal = Convert.ToInt32(row[pkOrdinal]);
                     curPK = Math.Max(curPK, pkVal);
                 }
 
@@ -372,7 +373,7 @@ namespace ZalleRel.Commands
                 // the server range cannot hit a client row that was left in place.
                 foreach (DataRow row in client.Tables[tableName].Rows)
                 {
-                    int pkVal = (int)row[pkOrdinal];
+                    int pkVal = Convert.ToInt32(row[pkOrdinal]);
                     curPK = Math.Max(curPK, pkVal);
                 }
 
