@@ -56,6 +56,33 @@ Public Class Jobs
         Assert.Equal({" Error|Could not start program explorer.exe /e, ::{450d8fba-ad25-11d0-98a8-0800361b1103}\DLP Templates and Symbols\1 Inch"}, seen)
     End Sub
 
+    Private Declare Function dup Lib "libc" (ByVal fd As Integer) As Integer
+    Private Declare Function dup2 Lib "libc" (ByVal fd As Integer, ByVal fd2 As Integer) As Integer
+
+    <Fact>
+    Sub PrinterPropertiesListsTheDefaultQueueAndTheBarStays()
+        ' As start-tallania: the rundll32 stand-in first on PATH. It writes to the bar's standard
+        ' output, a file while the menu item runs.
+        Dim stub As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../stubs/rundll32"))
+        Environment.SetEnvironmentVariable("PATH", stub & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim output As String = Path.GetTempFileName()
+        Dim stdout As Integer = dup(1)
+        Using f As New FileStream(output, FileMode.Open)
+            dup2(CInt(f.SafeFileHandle.DangerousGetHandle()), 1)
+            Try
+                Click("ToolStripMenuItem10")
+                Dim waited As Integer = 0
+                Do While f.Length = 0 AndAlso waited < 100
+                    Threading.Thread.Sleep(100) : waited += 1
+                Loop
+            Finally
+                dup2(stdout, 1)
+            End Try
+        End Using
+        Assert.False(Bar().IsDisposed)
+        Assert.StartsWith("printer " & TallaNia.TaltaLix.DefaultPrinterName() & " is ", File.ReadAllText(output))
+    End Sub
+
     <Fact>
     Sub UsersAreAddedChangedAndDeleted()
         Dim b = Bar()
