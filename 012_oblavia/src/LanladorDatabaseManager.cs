@@ -328,8 +328,7 @@ namespace oblavia
 		}
 
 		/// <summary>
-		/// Delete and Update match equipmentid with "like", so wildcard characters in criteria can
-		/// match more than one row. Insert and Update return parameter names in the same order as
+		/// Delete and Update match equipmentid exactly ("equals"). Insert and Update return parameter names in the same order as
 		/// the values built here, and callers must pass values in that order. Any other query type
 		/// returns null.
 		/// </summary>
@@ -347,7 +346,7 @@ namespace oblavia
 				cQueryExpressionNode val = new cQueryExpressionNode ();
 				val.Symbol.Value = criteria;
 				val.Symbol.Type = ExpressionType.String;
-				qx.Root = qx.BuildOperatorNode (cQueryBuilder.GetOperator ("like"), col, val);
+				qx.Root = qx.BuildOperatorNode (cQueryBuilder.GetOperator ("equals"), col, val);
 
 				m_QueryBuilder.AddWhere ("and", qx);
 				query = (m_QueryBuilder).ToString ();
@@ -432,7 +431,7 @@ namespace oblavia
 					cQueryExpressionNode val = new cQueryExpressionNode ();
 					val.Symbol.Value = criteria;
 					val.Symbol.Type = ExpressionType.String;
-					qx.Root = qx.BuildOperatorNode (cQueryBuilder.GetOperator ("like"), col, val);
+					qx.Root = qx.BuildOperatorNode (cQueryBuilder.GetOperator ("equals"), col, val);
 					m_QueryBuilder.AddWhere ("and", qx);
 					m_QueryBuilder.AddParameterizedUpdate (equipment, columns.ToArray ());
 					query = (m_QueryBuilder).ToString ();

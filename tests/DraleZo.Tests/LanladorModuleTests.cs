@@ -287,6 +287,22 @@ namespace DraleZo.Tests
             Assert.Contains("4160", words);
         }
 
+        [Fact]
+        public void SavingAndDeletingAnIdWithAWildcardTouchesOnlyThatLabel()
+        {
+            Sqlite("INSERT INTO equipment (equipmentid, hazard_risk_category) VALUES ('MCC-H2-X1', '1'), ('MCC-H2-X2', '1');");
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "MCC-H2-X_";
+            Click("btnSave_Click");
+            Click("btnEdit_Click");
+            Control<TextBox>("txtCategory").Text = "3";
+            Click("btnSave_Click");
+            Assert.Equal("MCC-H2-X1 1,MCC-H2-X2 1,MCC-H2-X_ 3", Sqlite("", "SELECT group_concat(equipmentid || ' ' || hazard_risk_category) FROM equipment WHERE equipmentid LIKE 'MCC-H2-%'"));
+            m_Answer = DialogResult.Yes;
+            Click("btnDelete_Click");
+            Assert.Equal("MCC-H2-X1 1,MCC-H2-X2 1", Sqlite("", "SELECT group_concat(equipmentid || ' ' || hazard_risk_category) FROM equipment WHERE equipmentid LIKE 'MCC-H2-%'"));
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
