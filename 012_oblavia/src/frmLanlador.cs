@@ -1539,6 +1539,7 @@ namespace oblavia
             txtCondition.Clear();
             txtLimited.Clear();
             txtRestricted.Clear();
+            lblVacShock.Text = string.Empty;
 
             // Relies on the index alignment of listViewPPE.Items and ppeItemList.
             for (int i = 0; i < listViewPPE.Items.Count; i++)

@@ -1295,45 +1295,12 @@ namespace oblavia
                     setRecordCount(m_EquipmentIds.DefaultView.Count, i);
                     return true;
                 }
-                // This point is reached only when the view is empty. The code below then filters
-                // the view by the numeric id column, so a different table of records becomes
-                // visible.
-                while (m_IndexThread.ThreadState != ThreadState.Stopped)
-                {
-                    Thread.Sleep(10);
-                }
-                if (i >= 0 && i < m_EquipmentIds.Rows.Count)
-                {
-                    var record = lanlador.getBlank();
-                    lock (this)
-                    {
-                        m_EquipmentIds.DefaultView.RowFilter = string.Format(CultureInfo.InvariantCulture, "{0} = {1}",
-                                                                             m_LanladorDataManager.equipment_id, i);
-                    }
-                    if (m_EquipmentIds.DefaultView.Count > 0)
-                    {
-                        Hashtable record_ht = m_LanladorDataManager.SingleRowQueryHT(m_LanladorDataManager.equipment, m_LanladorDataManager.equipment_id, "equals",
-                                                                         m_EquipmentIds.DefaultView[0][m_LanladorDataManager.equipment_id]);
-                        if (record_ht != null)
-                        {
-                            fillLabelData(record, record_ht);
-                        }
-                    }
-                    else
-                    {
-                        return false;
-                    }
-
-                    m_Form.setRecord(record);
-                    setRecordCount(m_EquipmentIds.DefaultView.Count, i);
-                    return true;
-                }
-                // An index past the end of an empty view shows a blank label with a count of zero.
-                // Otherwise the last record is shown.
+                // An empty view (a search without matches) shows the blank label with a count of
+                // zero, as a search without matches does. Otherwise the last record is shown.
                 if (m_EquipmentIds.DefaultView.Count <= 0)
                 {
                     setRecordCount(0, 0);
-                    m_Form.setRecord(lanlador.getBlank());
+                    m_Form.setRecord(null);
                 }
                 else if (i >= 0)
                 {

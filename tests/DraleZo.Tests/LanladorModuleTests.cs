@@ -303,6 +303,17 @@ namespace DraleZo.Tests
             Assert.Equal("MCC-H2-X1 1,MCC-H2-X2 1", Sqlite("", "SELECT group_concat(equipmentid || ' ' || hazard_risk_category) FROM equipment WHERE equipmentid LIKE 'MCC-H2-%'"));
         }
 
+        [Fact]
+        public void DeletingASearchsOnlyMatchLeavesTheBlankLabel()
+        {
+            Find("PNL-2A");
+            m_Answer = DialogResult.Yes;
+            Click("btnDelete_Click");
+            Assert.Equal("No results found.", m_Shell.Status);
+            Assert.Equal("", Shown);
+            Assert.Equal("", Control<Label>("lblVacShock").Text);
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
