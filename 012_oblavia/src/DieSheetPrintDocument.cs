@@ -95,6 +95,9 @@ namespace oblavia
                     e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX * e.Graphics.GetTranslateFactor(), -e.PageSettings.HardMarginY * e.Graphics.GetTranslateFactor());
                 }
 
+                // The page handler decides whether more pages follow; a page whose cells are all
+                // disabled never calls it and goes on to the next page (ToPage still ends the job).
+                e.HasMorePages = true;
                 do
                 {
                     // Cell indexes run across pages; a disabled cell prints nothing and shifts

@@ -314,6 +314,22 @@ namespace DraleZo.Tests
             Assert.Equal("", Control<Label>("lblVacShock").Text);
         }
 
+        [Fact]
+        public void ADisabledCellOnAOneLabelSheetPrintsEachCopyOnTheNextPages()
+        {
+            Shell.Answer<frmPrintSheet>(sheet =>
+            {
+                ((DieSheetPrintPreviewControl)Shell.Field(sheet, "ppcPreview")).DisabledCells = new[] { 0 };
+                ((NumericUpDown)Shell.Field(sheet, "nudSingle")).Value = 2;
+                GhsModuleTestBase.AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+                ((Button)Shell.Field(sheet, "btnPrint")).PerformClick();
+                sheet.Close();
+            });
+            string pdf = Shell.PrintedPdf(() => Click("printDieCutSheetsToolStripMenuItem_Click"), text => text.Contains("MCC-101"));
+            Assert.NotNull(pdf);
+            Assert.Equal(2, Regex.Matches(Shell.Run("pdftotext", "\"" + pdf + "\" -"), "MCC-101").Count);
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
