@@ -2249,7 +2249,8 @@ namespace oblavia
                 }
                 else
                 {
-                    listViewPPE.BackColor = SystemColors.Window;
+                    // Display mode under Mono greys the list, as setPPEItems does.
+                    listViewPPE.BackColor = MonoSupport.IsRunningOnMono && currentMode == DisplayMode.Display ? Color.DarkGray : SystemColors.Window;
                 }
                 toolTip1.SetToolTip(listViewPPE, string.Empty);
             }
