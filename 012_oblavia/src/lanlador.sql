@@ -114,7 +114,7 @@ INSERT INTO equipment (equipmentid, hazard_risk_category, incident_energy, arc_f
   working_distance, date_of_assessment, danger_level, show_category) VALUES
   ('MCC-101', '2', '5.6', '48 in', '480', 'cover is removed', '42 in', '12 in', '1 in', 'Main motor control centre', 'Plant North', 1, 1, '8 cal/cm2', '18 in', '2024-03-12 00:00:00', 0, 0),
   ('PNL-2A', '1', '1.9', '22 in', '208', 'door is open', '42 in', '12 in', '1 in', '', 'Plant North', 1, 1, '4 cal/cm2', '18 in', '2024-03-12 00:00:00', 1, 0),
-  ('SWGR-1', '4', '31.5', '180 in', '4160', 'racking breakers', '60 in', '26 in', '7 in', 'Medium voltage switchgear', 'Substation East', 1, 1, '40 cal/cm2', '36 in', '2024-05-02 00:00:00', 0, 1),
+  ('SWGR-1', '4', '31.5', '180 in', '4160', 'racking breakers', '60 in', '26 in', '7 in', 'Medium voltage switchgear', 'Substation East', 1, 1, '4', '36 in', '2024-05-02 00:00:00', 0, 1),
   ('UPS-DC1', '2', '4.2', '36 in', '125', 'terminals are exposed', '42 in', '12 in', '1 in', 'Battery system', 'Substation East', 1, 0, '8 cal/cm2', '18 in', '2024-05-02 00:00:00', 2, 0),
   ('XFMR-3', '3', '12.0', '96 in', '600', 'cover is removed', '42 in', '12 in', '1 in', '', '', 1, 1, '25 cal/cm2', '24 in', '2024-06-20 00:00:00', 0, 0);
 INSERT INTO equipment_ppe (equipment_id, ppe_id) VALUES

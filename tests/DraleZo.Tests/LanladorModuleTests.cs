@@ -330,6 +330,13 @@ namespace DraleZo.Tests
             Assert.Equal(2, Regex.Matches(Shell.Run("pdftotext", "\"" + pdf + "\" -"), "MCC-101").Count);
         }
 
+        [Fact]
+        public void TheSeedSwitchgearShowsItsPpeCategory()
+        {
+            Find("SWGR-1");
+            Assert.Equal("4", Control<Label>("lblPPECategory").Text);
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
