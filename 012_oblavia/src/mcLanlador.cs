@@ -301,16 +301,18 @@ namespace oblavia
             if (saveSuccess && response != DialogResult.Cancel)
             {
                 // Leaving an edit for Display reloads the current record, so the form drops any
-                // unsaved field values.
-                if (dm == DisplayMode.Display && m_Form.CurrentMode != DisplayMode.Display)
-                {
-                    getRecord(m_RecordNumber);
-                }
+                // unsaved field values. The form's project filter first follows the label (the saved
+                // one after a save), so the reload reads the record in the view it shows.
+                bool reload = dm == DisplayMode.Display && m_Form.CurrentMode != DisplayMode.Display;
                 if (dm != DisplayMode.Display)
                 {
                     m_Saved = false;
                 }
                 m_Form.setMode(dm);
+                if (reload)
+                {
+                    getRecord(m_RecordNumber);
+                }
                 return true;
             }
             return false;
@@ -1073,14 +1075,15 @@ namespace oblavia
                 //Update the project list
                 m_Form.setProjectNames(Projects);
 
+                // UPDATE THE FORM WITH THE LANLADOR RECORD, also when the project filter hides it, so
+                // that the filter can follow it. the PPE record would not have been affected by the
+                // insert or update at this point
+                m_Form.setRecord(lbl);
                 //Set the position of the current database to be viewed
                 for (var i = 0; i < m_EquipmentIds.DefaultView.Count; i++)
                 {
                     if (m_EquipmentIds.DefaultView[i][m_LanladorDataManager.equipmentid].ToString() == lbl.EquipmentID)
                     {
-                        // UPDATE THE FORM WITH THE LANLADOR RECORD. the PPE record would not have been affected by the insert or
-                        // update at this point
-                        m_Form.setRecord(lbl);
                         m_RecordNumber = i;
                         break;
                     }

@@ -337,6 +337,20 @@ namespace DraleZo.Tests
             Assert.Equal("4", Control<Label>("lblPPECategory").Text);
         }
 
+        [Fact]
+        public void ANewLabelSavedUnderAProjectFilterIsShownAndTheFilterFollowsIt()
+        {
+            ToolStripComboBox projects = Control<ToolStripComboBox>("cboProjects");
+            projects.SelectedItem = "Substation East";
+            Shell.Pump(() => false, 300);
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "MCC-H2-01";
+            Control<ToolStripComboBox>("cboPrj").Text = "H2 Proj";
+            Click("btnSave_Click");
+            Assert.Equal("MCC-H2-01", Shown);
+            Assert.Equal("H2 Proj", projects.SelectedItem);
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
