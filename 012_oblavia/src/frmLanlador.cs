@@ -1539,6 +1539,7 @@ namespace oblavia
             txtCondition.Clear();
             txtLimited.Clear();
             txtRestricted.Clear();
+            lblVacShock.Text = string.Empty;
 
             // Relies on the index alignment of listViewPPE.Items and ppeItemList.
             for (int i = 0; i < listViewPPE.Items.Count; i++)
@@ -2248,7 +2249,8 @@ namespace oblavia
                 }
                 else
                 {
-                    listViewPPE.BackColor = SystemColors.Window;
+                    // Display mode under Mono greys the list, as setPPEItems does.
+                    listViewPPE.BackColor = MonoSupport.IsRunningOnMono && currentMode == DisplayMode.Display ? Color.DarkGray : SystemColors.Window;
                 }
                 toolTip1.SetToolTip(listViewPPE, string.Empty);
             }

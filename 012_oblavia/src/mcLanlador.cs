@@ -301,16 +301,18 @@ namespace oblavia
             if (saveSuccess && response != DialogResult.Cancel)
             {
                 // Leaving an edit for Display reloads the current record, so the form drops any
-                // unsaved field values.
-                if (dm == DisplayMode.Display && m_Form.CurrentMode != DisplayMode.Display)
-                {
-                    getRecord(m_RecordNumber);
-                }
+                // unsaved field values. The form's project filter first follows the label (the saved
+                // one after a save), so the reload reads the record in the view it shows.
+                bool reload = dm == DisplayMode.Display && m_Form.CurrentMode != DisplayMode.Display;
                 if (dm != DisplayMode.Display)
                 {
                     m_Saved = false;
                 }
                 m_Form.setMode(dm);
+                if (reload)
+                {
+                    getRecord(m_RecordNumber);
+                }
                 return true;
             }
             return false;
@@ -1073,14 +1075,15 @@ namespace oblavia
                 //Update the project list
                 m_Form.setProjectNames(Projects);
 
+                // UPDATE THE FORM WITH THE LANLADOR RECORD, also when the project filter hides it, so
+                // that the filter can follow it. the PPE record would not have been affected by the
+                // insert or update at this point
+                m_Form.setRecord(lbl);
                 //Set the position of the current database to be viewed
                 for (var i = 0; i < m_EquipmentIds.DefaultView.Count; i++)
                 {
                     if (m_EquipmentIds.DefaultView[i][m_LanladorDataManager.equipmentid].ToString() == lbl.EquipmentID)
                     {
-                        // UPDATE THE FORM WITH THE LANLADOR RECORD. the PPE record would not have been affected by the insert or
-                        // update at this point
-                        m_Form.setRecord(lbl);
                         m_RecordNumber = i;
                         break;
                     }
@@ -1295,45 +1298,12 @@ namespace oblavia
                     setRecordCount(m_EquipmentIds.DefaultView.Count, i);
                     return true;
                 }
-                // This point is reached only when the view is empty. The code below then filters
-                // the view by the numeric id column, so a different table of records becomes
-                // visible.
-                while (m_IndexThread.ThreadState != ThreadState.Stopped)
-                {
-                    Thread.Sleep(10);
-                }
-                if (i >= 0 && i < m_EquipmentIds.Rows.Count)
-                {
-                    var record = lanlador.getBlank();
-                    lock (this)
-                    {
-                        m_EquipmentIds.DefaultView.RowFilter = string.Format(CultureInfo.InvariantCulture, "{0} = {1}",
-                                                                             m_LanladorDataManager.equipment_id, i);
-                    }
-                    if (m_EquipmentIds.DefaultView.Count > 0)
-                    {
-                        Hashtable record_ht = m_LanladorDataManager.SingleRowQueryHT(m_LanladorDataManager.equipment, m_LanladorDataManager.equipment_id, "equals",
-                                                                         m_EquipmentIds.DefaultView[0][m_LanladorDataManager.equipment_id]);
-                        if (record_ht != null)
-                        {
-                            fillLabelData(record, record_ht);
-                        }
-                    }
-                    else
-                    {
-                        return false;
-                    }
-
-                    m_Form.setRecord(record);
-                    setRecordCount(m_EquipmentIds.DefaultView.Count, i);
-                    return true;
-                }
-                // An index past the end of an empty view shows a blank label with a count of zero.
-                // Otherwise the last record is shown.
+                // An empty view (a search without matches) shows the blank label with a count of
+                // zero, as a search without matches does. Otherwise the last record is shown.
                 if (m_EquipmentIds.DefaultView.Count <= 0)
                 {
                     setRecordCount(0, 0);
-                    m_Form.setRecord(lanlador.getBlank());
+                    m_Form.setRecord(null);
                 }
                 else if (i >= 0)
                 {

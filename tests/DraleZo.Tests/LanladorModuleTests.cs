@@ -287,6 +287,70 @@ namespace DraleZo.Tests
             Assert.Contains("4160", words);
         }
 
+        [Fact]
+        public void SavingAndDeletingAnIdWithAWildcardTouchesOnlyThatLabel()
+        {
+            Sqlite("INSERT INTO equipment (equipmentid, hazard_risk_category) VALUES ('MCC-H2-X1', '1'), ('MCC-H2-X2', '1');");
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "MCC-H2-X_";
+            Click("btnSave_Click");
+            Click("btnEdit_Click");
+            Control<TextBox>("txtCategory").Text = "3";
+            Click("btnSave_Click");
+            Assert.Equal("MCC-H2-X1 1,MCC-H2-X2 1,MCC-H2-X_ 3", Sqlite("", "SELECT group_concat(equipmentid || ' ' || hazard_risk_category) FROM equipment WHERE equipmentid LIKE 'MCC-H2-%'"));
+            m_Answer = DialogResult.Yes;
+            Click("btnDelete_Click");
+            Assert.Equal("MCC-H2-X1 1,MCC-H2-X2 1", Sqlite("", "SELECT group_concat(equipmentid || ' ' || hazard_risk_category) FROM equipment WHERE equipmentid LIKE 'MCC-H2-%'"));
+        }
+
+        [Fact]
+        public void DeletingASearchsOnlyMatchLeavesTheBlankLabel()
+        {
+            Find("PNL-2A");
+            m_Answer = DialogResult.Yes;
+            Click("btnDelete_Click");
+            Assert.Equal("No results found.", m_Shell.Status);
+            Assert.Equal("", Shown);
+            Assert.Equal("", Control<Label>("lblVacShock").Text);
+        }
+
+        [Fact]
+        public void ADisabledCellOnAOneLabelSheetPrintsEachCopyOnTheNextPages()
+        {
+            Shell.Answer<frmPrintSheet>(sheet =>
+            {
+                ((DieSheetPrintPreviewControl)Shell.Field(sheet, "ppcPreview")).DisabledCells = new[] { 0 };
+                ((NumericUpDown)Shell.Field(sheet, "nudSingle")).Value = 2;
+                GhsModuleTestBase.AnswerCommonDialog(controls => controls.OfType<Button>().First(b => b.Text == "OK").PerformClick());
+                ((Button)Shell.Field(sheet, "btnPrint")).PerformClick();
+                sheet.Close();
+            });
+            string pdf = Shell.PrintedPdf(() => Click("printDieCutSheetsToolStripMenuItem_Click"), text => text.Contains("MCC-101"));
+            Assert.NotNull(pdf);
+            Assert.Equal(2, Regex.Matches(Shell.Run("pdftotext", "\"" + pdf + "\" -"), "MCC-101").Count);
+        }
+
+        [Fact]
+        public void TheSeedSwitchgearShowsItsPpeCategory()
+        {
+            Find("SWGR-1");
+            Assert.Equal("4", Control<Label>("lblPPECategory").Text);
+        }
+
+        [Fact]
+        public void ANewLabelSavedUnderAProjectFilterIsShownAndTheFilterFollowsIt()
+        {
+            ToolStripComboBox projects = Control<ToolStripComboBox>("cboProjects");
+            projects.SelectedItem = "Substation East";
+            Shell.Pump(() => false, 300);
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "MCC-H2-01";
+            Control<ToolStripComboBox>("cboPrj").Text = "H2 Proj";
+            Click("btnSave_Click");
+            Assert.Equal("MCC-H2-01", Shown);
+            Assert.Equal("H2 Proj", projects.SelectedItem);
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
