@@ -559,6 +559,9 @@ namespace oblavia.PipeMarking
                 e.Graphics.RotateTransform(-90, MatrixOrder.Prepend);
             }
             e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset);
+            // Mono's print surface draws fonts at 96/100 of their size, so there the font is
+            // sized from m_FontSize / 96 inches, as on screen and on the sign pages.
+            double fontUnits = (MonoSupport.IsRunningOnMono && !m_IsPreview) ? 96 : 100;
             if (this.rbLandscape.Checked)
             {
                 // The page is drawn with a font sized from m_FontSize / 100 inches on the printer
@@ -566,7 +569,7 @@ namespace oblavia.PipeMarking
                 // preview is unaffected.
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, Convert.ToDouble(this.m_FontSize / 100), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, Convert.ToDouble(this.m_FontSize / fontUnits), ref m_VerticalFontOffset);
                 DrawLabelLandscape(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;
@@ -575,7 +578,7 @@ namespace oblavia.PipeMarking
             {
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, Convert.ToDouble(m_FontSize / 100), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, Convert.ToDouble(m_FontSize / fontUnits), ref m_VerticalFontOffset);
                 DrawLabelPortrait(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;

@@ -100,7 +100,7 @@ namespace DraleZo.Tests
             using (Bitmap bitmap = pdf.Render())
             {
                 Rectangle ink = Ink(bitmap);
-                Assert.InRange(Math.Min(ink.Width, ink.Height), 71, 79);
+                Assert.InRange(Math.Min(ink.Width, ink.Height), 74, 76);
             }
         }
 
