@@ -524,10 +524,14 @@ namespace oblavia.PipeMarking
                     }
                 }
                 // A page of zero size shows a message instead of the dialog.
+                // The preview swaps in its own print controller (Mono keeps it), so the one that
+                // prints is put back for the signs printed on this document after the preview.
+                PrintController printController = ppPreview.Document.PrintController;
                 if (ppPreview.Document.DefaultPageSettings.Bounds.Width > 0 && ppPreview.Document.DefaultPageSettings.Bounds.Height > 0)
                     ppPreview.ShowDialog();
                 else
                     MessageBox.Show(Localizable.NothingToPrint, oblavia.Localizable.PrintPreviewError);
+                ppPreview.Document.PrintController = printController;
             }
             else if (tcPipeMarking.SelectedIndex == 1)
             {

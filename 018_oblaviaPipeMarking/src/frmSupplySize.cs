@@ -573,7 +573,13 @@ namespace oblavia.PipeMarking
                 ppdlg.PrintPreviewControl.Rows = rows;
                 // show the form
                 if (ppdlg.Document != null)
+                {
+                    // The preview's print controller stays on the module's document under Mono,
+                    // so the one that prints is put back.
+                    PrintController printController = ppdlg.Document.PrintController;
                     ppdlg.ShowDialog();
+                    ppdlg.Document.PrintController = printController;
+                }
             }
             else
                 MessageBox.Show(oblavia.Localizable.WidthHeightTooSmallError, oblavia.Localizable.PrintPreviewError, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);

@@ -164,6 +164,18 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void PrintSignAfterAPreviewPrints()
+        {
+            MakeMarker("STEAM");
+            Control<TextBox>("txtHeight").Text = "1";
+            Shell.Answer<frmPrintPreview>(preview => preview.Close());
+            Click("printPreviewToolStripMenuItem_Click");
+            AnswerSignInPieces(100, 300, 20);
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Contains("STEAM"));
+            Assert.Equal(3, pdf.Pages.Count);
+        }
+
+        [Fact]
         public void SignSplitRules()
         {
             MakeMarker("STEAM");
