@@ -862,7 +862,7 @@ namespace oblavia.PipeMarking
                 // adjacent pieces repeat m_PrintSignOverlap of the label. The ExtendedPrint
                 // rounding error is taken off the piece length before stepping.
                 e.Graphics.TranslateTransform(-1 * ((pieceLength - (float)roundingError) * this.m_CurrentPrintCol - this.m_PrintSignOverlap * this.m_CurrentPrintCol),
-                    -1 * (this.m_SupplyWidth * this.m_CurrentPrintRow * 2));
+                    -1 * (this.m_SupplyWidth * this.m_CurrentPrintRow));
                 DrawLabelLandscape(e.Graphics, 1);
             }
             else

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
@@ -173,6 +174,29 @@ namespace DraleZo.Tests
             AnswerSignInPieces(100, 300, 20);
             PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Contains("STEAM"));
             Assert.Equal(3, pdf.Pages.Count);
+        }
+
+        [Fact]
+        public void SignInPiecesPrintsEveryRowOfTheMarker()
+        {
+            Control<TextBox>("txtText").Text = "HFOUR AIR";
+            Control<ComboBox>("cbDiameter").SelectedIndex = 4;
+            Shell.Pump(() => false, 300);
+            // A 5 inch marker with 2 1/2 inch letters on 3 inch supply: each row is its own job,
+            // and the letters run across both rows.
+            AnswerSignInPieces(300, 1200, 50);
+            List<string> rows = new List<string>();
+            Printed(() => Click("printSignToolStripMenuItem_Click"), p =>
+            {
+                if (Math.Min(p.Pages[0].Width, p.Pages[0].Height) == 216f && !rows.Contains(p.File))
+                    rows.Add(p.File);
+                return rows.Count == 2;
+            });
+            foreach (string row in rows)
+                using (Bitmap bitmap = new PrintedPdf(row).Render())
+                {
+                    Assert.True(Ink(bitmap).Width > 0, row);
+                }
         }
 
         [Fact]
