@@ -945,6 +945,12 @@ namespace oblavia.PipeMarking
                     this.m_LetterSize = curSize;
                 }
             }
+            if (MonoSupport.IsRunningOnMono)
+            {
+                // The factors below allow for the 1/6 em that GDI+ measures at either end of a
+                // letter; Mono measures without it, so it is added and the letter fits its page.
+                this.m_LetterSize.Width += this.m_Font.SizeInPoints * 96f / 72f / 3f;
+            }
             // Text containing a W gets the larger factor 0.8, otherwise 0.7. The factor sets both
             // the landscape page length and the centring shift in PrintLetterPart.
             if (!txtText.Text.Contains("W"))
@@ -1066,6 +1072,8 @@ namespace oblavia.PipeMarking
         /// <param name="e">Event arguments for print page event. Contains needed graphics context.</param>
         public void PrintLetterPart(object sender, PrintPageEventArgs e)
         {
+            // Mono hands every page the same Graphics, so its state is put back after each letter.
+            GraphicsState sRestore = e.Graphics.Save();
             if (MonoSupport.IsRunningOnMono && !m_IsPreview)
             {
                 MonoSupport.PrintInPoints(e.Graphics);
@@ -1136,6 +1144,7 @@ namespace oblavia.PipeMarking
                     e.Graphics.DrawString(Convert.ToString(this.txtText.Text[this.txtText.Text.Length - m_LetterIndex]), this.m_Font, Brushes.Black, printBounds, sf);
                 }
             }
+            e.Graphics.Restore(sRestore);
         }
 
         #region Events

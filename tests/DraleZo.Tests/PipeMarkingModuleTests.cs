@@ -200,6 +200,28 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void SignPerLetterPrintsEachLetterWholeAtItsHeight()
+        {
+            MakeMarker("AIR");
+            Answer("frmSupplySize", dialog =>
+            {
+                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "Letter"));
+                Set(dialog, "NewWidth", 150);
+                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
+            });
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count == 3);
+            // Each page (drawn turned, as the PDF asks) holds its whole letter upright, 3/4 inch
+            // high across the supply.
+            for (int page = 1; page <= 3; page++)
+                using (Bitmap bitmap = pdf.Render(page))
+                {
+                    Rectangle ink = Ink(bitmap);
+                    Assert.InRange(ink.Height, 74, 76);
+                    Assert.True(ink.Left > 0 && ink.Right < bitmap.Width, page + ": " + ink + " on " + bitmap.Size);
+                }
+        }
+
+        [Fact]
         public void SignSplitRules()
         {
             MakeMarker("STEAM");

@@ -179,11 +179,11 @@ namespace DraleZo.Tests
             /// <summary>Words that reach past the edge of their page.</summary>
             public readonly List<string> Outside = new List<string>();
 
-            /// <summary>Page 1 drawn at 100 dpi, so that a pixel is 1/100 inch.</summary>
-            public Bitmap Render()
+            /// <summary>A page (the first unless told) drawn at 100 dpi, so that a pixel is 1/100 inch.</summary>
+            public Bitmap Render(int page = 1)
             {
                 string png = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
-                Shell.Run("pdftoppm", "-png -r 100 -f 1 -l 1 -singlefile \"" + File + "\" \"" + png + "\"");
+                Shell.Run("pdftoppm", "-png -r 100 -f " + page + " -l " + page + " -singlefile \"" + File + "\" \"" + png + "\"");
                 using (Image image = Image.FromFile(png + ".png"))
                 {
                     Bitmap copy = new Bitmap(image);
