@@ -1313,6 +1313,10 @@ namespace oblavia.AmmoniaPipeMarking {
                     float emSize = (g.PageUnit == GraphicsUnit.Point) ?
                         font.SizeInPoints / (float)Math.Sqrt(m[2] * m[2] + m[3] * m[3]) : font.SizeInPoints * g.DpiY / 72f;
                     path.AddString(text, font.FontFamily, (int)font.Style, emSize, PointF.Empty, StringFormat.GenericDefault);
+                    // MeasureString took the em as the font's size at 96 per inch; where the
+                    // path's em is larger (the print surface) the stretch is eased by as much, so
+                    // the text keeps inside its box.
+                    g.ScaleTransform(font.SizeInPoints * 96f / 72f / emSize, 1.0f, MatrixOrder.Prepend);
                     g.FillPath(Brushes.Black, path);
                 }
             }

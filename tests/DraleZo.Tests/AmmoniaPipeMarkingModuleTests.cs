@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
@@ -94,6 +95,35 @@ namespace DraleZo.Tests
             {
                 AssertInside(bitmap);
                 Assert.InRange(LetterHeight(bitmap), 70, 80);
+            }
+        }
+
+        [Fact]
+        public void LegendKeepsClearOfTheBands()
+        {
+            MakeBaseLabel();
+            PrintedPdf pdf = Printed(() => Click("btnPrint_Click"), p => IsLabel(p) && p.Pages.Count == 1);
+            using (Bitmap bitmap = pdf.Render())
+            {
+                // The dark pixels of each line across the marker; a band's two edges are lines
+                // dark nearly all the way across.
+                bool across = bitmap.Width > bitmap.Height;
+                int length = across ? bitmap.Width : bitmap.Height, height = across ? bitmap.Height : bitmap.Width;
+                int[] dark = Enumerable.Range(0, length).Select(i => Enumerable.Range(0, height)
+                    .Count(j => (across ? bitmap.GetPixel(i, j) : bitmap.GetPixel(j, i)).GetBrightness() < 0.5f)).ToArray();
+                List<int[]> edges = new List<int[]>();
+                for (int i = 0; i < length; i++)
+                    if (dark[i] > height * 4 / 5)
+                    {
+                        if (edges.Count > 0 && edges[edges.Count - 1][1] == i - 1)
+                            edges[edges.Count - 1][1] = i;
+                        else
+                            edges.Add(new[] { i, i });
+                    }
+                // The state band and the pressure band, with blank paper outside each.
+                Assert.Equal(4, edges.Count);
+                for (int band = 0; band < edges.Count; band += 2)
+                    Assert.Equal(new[] { 0, 0 }, new[] { dark[edges[band][0] - 1], dark[edges[band + 1][1] + 1] });
             }
         }
 
