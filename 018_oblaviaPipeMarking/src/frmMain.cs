@@ -524,10 +524,14 @@ namespace oblavia.PipeMarking
                     }
                 }
                 // A page of zero size shows a message instead of the dialog.
+                // The preview swaps in its own print controller (Mono keeps it), so the one that
+                // prints is put back for the signs printed on this document after the preview.
+                PrintController printController = ppPreview.Document.PrintController;
                 if (ppPreview.Document.DefaultPageSettings.Bounds.Width > 0 && ppPreview.Document.DefaultPageSettings.Bounds.Height > 0)
                     ppPreview.ShowDialog();
                 else
                     MessageBox.Show(Localizable.NothingToPrint, oblavia.Localizable.PrintPreviewError);
+                ppPreview.Document.PrintController = printController;
             }
             else if (tcPipeMarking.SelectedIndex == 1)
             {
@@ -559,6 +563,9 @@ namespace oblavia.PipeMarking
                 e.Graphics.RotateTransform(-90, MatrixOrder.Prepend);
             }
             e.Graphics.TranslateTransform(m_Main.XOffset, m_Main.YOffset);
+            // Mono's print surface draws fonts at 96/100 of their size, so there the font is
+            // sized from m_FontSize / 96 inches, as on screen and on the sign pages.
+            double fontUnits = (MonoSupport.IsRunningOnMono && !m_IsPreview) ? 96 : 100;
             if (this.rbLandscape.Checked)
             {
                 // The page is drawn with a font sized from m_FontSize / 100 inches on the printer
@@ -566,7 +573,7 @@ namespace oblavia.PipeMarking
                 // preview is unaffected.
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, Convert.ToDouble(this.m_FontSize / 100), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, Convert.ToDouble(this.m_FontSize / fontUnits), ref m_VerticalFontOffset);
                 DrawLabelLandscape(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;
@@ -575,7 +582,7 @@ namespace oblavia.PipeMarking
             {
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, Convert.ToDouble(m_FontSize / 100), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, Convert.ToDouble(m_FontSize / fontUnits), ref m_VerticalFontOffset);
                 DrawLabelPortrait(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;
@@ -855,7 +862,7 @@ namespace oblavia.PipeMarking
                 // adjacent pieces repeat m_PrintSignOverlap of the label. The ExtendedPrint
                 // rounding error is taken off the piece length before stepping.
                 e.Graphics.TranslateTransform(-1 * ((pieceLength - (float)roundingError) * this.m_CurrentPrintCol - this.m_PrintSignOverlap * this.m_CurrentPrintCol),
-                    -1 * (this.m_SupplyWidth * this.m_CurrentPrintRow * 2));
+                    -1 * (this.m_SupplyWidth * this.m_CurrentPrintRow));
                 DrawLabelLandscape(e.Graphics, 1);
             }
             else
@@ -937,6 +944,12 @@ namespace oblavia.PipeMarking
                 {
                     this.m_LetterSize = curSize;
                 }
+            }
+            if (MonoSupport.IsRunningOnMono)
+            {
+                // The factors below allow for the 1/6 em that GDI+ measures at either end of a
+                // letter; Mono measures without it, so it is added and the letter fits its page.
+                this.m_LetterSize.Width += this.m_Font.SizeInPoints * 96f / 72f / 3f;
             }
             // Text containing a W gets the larger factor 0.8, otherwise 0.7. The factor sets both
             // the landscape page length and the centring shift in PrintLetterPart.
@@ -1059,6 +1072,8 @@ namespace oblavia.PipeMarking
         /// <param name="e">Event arguments for print page event. Contains needed graphics context.</param>
         public void PrintLetterPart(object sender, PrintPageEventArgs e)
         {
+            // Mono hands every page the same Graphics, so its state is put back after each letter.
+            GraphicsState sRestore = e.Graphics.Save();
             if (MonoSupport.IsRunningOnMono && !m_IsPreview)
             {
                 MonoSupport.PrintInPoints(e.Graphics);
@@ -1129,6 +1144,7 @@ namespace oblavia.PipeMarking
                     e.Graphics.DrawString(Convert.ToString(this.txtText.Text[this.txtText.Text.Length - m_LetterIndex]), this.m_Font, Brushes.Black, printBounds, sf);
                 }
             }
+            e.Graphics.Restore(sRestore);
         }
 
         #region Events

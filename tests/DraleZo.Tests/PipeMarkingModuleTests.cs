@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
@@ -100,7 +101,7 @@ namespace DraleZo.Tests
             using (Bitmap bitmap = pdf.Render())
             {
                 Rectangle ink = Ink(bitmap);
-                Assert.InRange(Math.Min(ink.Width, ink.Height), 71, 79);
+                Assert.InRange(Math.Min(ink.Width, ink.Height), 74, 76);
             }
         }
 
@@ -161,6 +162,63 @@ namespace DraleZo.Tests
             // it runs over the piece edges.
             Assert.Equal(new[] { "S", "STEAM", "M" }, pdf.Words);
             Assert.Empty(m_Boxes);
+        }
+
+        [Fact]
+        public void PrintSignAfterAPreviewPrints()
+        {
+            MakeMarker("STEAM");
+            Control<TextBox>("txtHeight").Text = "1";
+            Shell.Answer<frmPrintPreview>(preview => preview.Close());
+            Click("printPreviewToolStripMenuItem_Click");
+            AnswerSignInPieces(100, 300, 20);
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Contains("STEAM"));
+            Assert.Equal(3, pdf.Pages.Count);
+        }
+
+        [Fact]
+        public void SignInPiecesPrintsEveryRowOfTheMarker()
+        {
+            Control<TextBox>("txtText").Text = "HFOUR AIR";
+            Control<ComboBox>("cbDiameter").SelectedIndex = 4;
+            Shell.Pump(() => false, 300);
+            // A 5 inch marker with 2 1/2 inch letters on 3 inch supply: each row is its own job,
+            // and the letters run across both rows.
+            AnswerSignInPieces(300, 1200, 50);
+            List<string> rows = new List<string>();
+            Printed(() => Click("printSignToolStripMenuItem_Click"), p =>
+            {
+                if (Math.Min(p.Pages[0].Width, p.Pages[0].Height) == 216f && !rows.Contains(p.File))
+                    rows.Add(p.File);
+                return rows.Count == 2;
+            });
+            foreach (string row in rows)
+                using (Bitmap bitmap = new PrintedPdf(row).Render())
+                {
+                    Assert.True(Ink(bitmap).Width > 0, row);
+                }
+        }
+
+        [Fact]
+        public void SignPerLetterPrintsEachLetterWholeAtItsHeight()
+        {
+            MakeMarker("AIR");
+            Answer("frmSupplySize", dialog =>
+            {
+                Set(dialog, "Method", Enum.Parse(dialog.GetType().GetNestedType("SignPrintMethod"), "Letter"));
+                Set(dialog, "NewWidth", 150);
+                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
+            });
+            PrintedPdf pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count == 3);
+            // Each page (drawn turned, as the PDF asks) holds its whole letter upright, 3/4 inch
+            // high across the supply.
+            for (int page = 1; page <= 3; page++)
+                using (Bitmap bitmap = pdf.Render(page))
+                {
+                    Rectangle ink = Ink(bitmap);
+                    Assert.InRange(ink.Height, 74, 76);
+                    Assert.True(ink.Left > 0 && ink.Right < bitmap.Width, page + ": " + ink + " on " + bitmap.Size);
+                }
         }
 
         [Fact]
