@@ -2827,7 +2827,7 @@ namespace oblavia.Ghs.Osha
                 {
                     // Deleting the last visible row moves the index back by one. Deleting the only
                     // row leaves -1, which starts a new label.
-                    m_ProductIds.DefaultView.Delete(m_RecordIndex);
+                    m_ProductIds.Rows.Remove(m_ProductIds.DefaultView[m_RecordIndex].Row);
 
                     if (m_RecordIndex > m_ProductIds.DefaultView.Count - 1)
                     {

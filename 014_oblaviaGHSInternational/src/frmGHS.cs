@@ -1511,7 +1511,7 @@ namespace oblavia.GHS.International
                     // After a deletion the index stays on the same position, which is now the next
                     // product. When the last row was deleted it steps back one, and on an empty
                     // list it becomes -1 and a blank label is made.
-                    m_ProductIds.DefaultView.Delete(m_RecordIndex);
+                    m_ProductIds.Rows.Remove(m_ProductIds.DefaultView[m_RecordIndex].Row);
                     if (m_RecordIndex > m_ProductIds.DefaultView.Count - 1)
                         m_RecordIndex--;
                     if (m_RecordIndex != -1)

@@ -296,6 +296,16 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void ADeletedProductIsNeitherCountedNorPrinted()
+        {
+            StartWithProducts(toluene: true);
+            Assert.True(Module.DeleteRecord());
+            Assert.Equal(new[] { "Toluene EU" }, ((IPrintDieCutSheets)Module).Records.Cast<GhsDataRecord>().Select(r => r.Name));
+            PrintedText(Module.PrintAll, "Toluene EU");
+            Assert.Contains("Print all 1 labels?", m_Boxes);
+        }
+
+        [Fact]
         public void PrintSelectionPrintsTheSearchResults()
         {
             StartWithProducts(toluene: true);

@@ -229,6 +229,18 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void ADeletedProductIsNeitherCountedNorPrinted()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Assert.True(Module.DeleteRecord());
+            Assert.Equal(new[] { "Toluene" }, ((IPrintDieCutSheets)Module).Records.Cast<GhsDataRecord>().Select(r => r.Name));
+            PrintedText(Module.PrintAll, "Toluene");
+            Assert.Contains("Print all 1 labels?", m_Boxes);
+        }
+
+        [Fact]
         public void PrintSelectionPrintsTheSearchResults()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
