@@ -226,6 +226,7 @@ namespace oblavia.Ghs.Core {
         ((GhsSupplier) lbSuppliers.Items[index]).Id = id;
 
         this.m_Suppliers.ResetBindings();
+        this.lbSuppliers.SelectedIndex = index;
         this.m_IsSaved = true;
       }
       // Shown whenever the record still counts as unsaved after the attempt.

@@ -151,6 +151,26 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void TheSupplierDialogSavesASecondEditOfANewSupplier()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Db.SaveSupplier(new GhsSupplier { Name = "Second Supplier Ltd.", City = "Ogdenville" });
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                Press(dialog, "newToolStripButton_Click");
+                ((TextBox)Shell.Field(dialog, "txtSupplierName")).Text = "Third Supplier Co.";
+                Press(dialog, "saveToolStripButton_Click");
+                ((TextBox)Shell.Field(dialog, "txtTelephone")).Text = "555-0123";
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.Equal("555-0123", Sqlite("SELECT Telephone FROM Supplier WHERE SupplierName = 'Third Supplier Co.'"));
+        }
+
+        [Fact]
         public void AnAdvancedLabelTakesTheSignalWordStatementsAndSymbolsChosenForIt()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
