@@ -16,10 +16,11 @@ namespace EditModule
 	/// <code>
 	/// &lt;dlpx&gt;&lt;printable_control&gt;&lt;name&gt;OSHA-4x6-2.dlpx&lt;/name&gt;&lt;width&gt;400&lt;/width&gt;&lt;height&gt;600&lt;/height&gt;
 	///   &lt;text name="ProductIdentifier" x="10" y="10" width="380" height="50" font="Arial" size="16" bold="true" align="Center" border="false"&gt;text&lt;/text&gt;
-	///   &lt;picture name="HazardSymbol1" x="10" y="70" width="100" height="100" /&gt;
+	///   &lt;picture name="HazardSymbol1" x="10" y="70" width="100" height="100"&gt;image&lt;/picture&gt;
 	/// &lt;/printable_control&gt;&lt;/dlpx&gt;
 	/// </code>
-	/// Positions and sizes are in pixels of 1/96 inch, font sizes in points.
+	/// Positions and sizes are in pixels of 1/96 inch, font sizes in points. A picture holds its
+	/// PrintImage (SVG, or the bitmap in its own format) in base64; one without an image is empty.
 	/// </summary>
 	public class cPanel : Panel, iPrintableControl, ICloneable, IXmlSerializable
 	{
@@ -172,7 +173,7 @@ namespace EditModule
 				Control element;
 				if (e.Name == "picture")
 				{
-					element = new cPictureBox { ActualPosition = position };
+					element = new cPictureBox { ActualPosition = position, PrintImage = e.InnerText.Length == 0 ? null : new oblavia.SvgImage(Convert.FromBase64String(e.InnerText)) };
 				}
 				else
 				{
@@ -219,6 +220,12 @@ namespace EditModule
 					writer.WriteAttributeString("align", text.Alignment.ToString());
 					writer.WriteAttributeString("border", text.BorderVisible ? "true" : "false");
 					writer.WriteString(text.PrintText);
+				}
+				else if (picture.PrintImage != null)
+				{
+					MemoryStream image = new MemoryStream();
+					picture.PrintImage.Save(image, picture.PrintImage.RawFormat);
+					writer.WriteString(Convert.ToBase64String(image.ToArray()));
 				}
 				writer.WriteEndElement();
 			}

@@ -346,7 +346,18 @@ namespace DraleZo.Tests
             Assert.Equal("acetone.dlpx", doc.SelectSingleNode("dlpx/printable_control/name").InnerText);
             Assert.Equal("Acetone", doc.SelectSingleNode("dlpx/printable_control/text[@name='ProductIdentifier']").InnerText);
             Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
-            Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']"));
+            Assert.NotEqual("", doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']").InnerText);
+            // A label loaded from the file prints the Flammable pictogram's red border.
+            Type panel = Shell.Field(Form, "m_PrintLabel").GetType();
+            using (StreamReader reader = new StreamReader(file))
+            using (Control label = (Control)new System.Xml.Serialization.XmlSerializer(panel, new System.Xml.Serialization.XmlRootAttribute("dlpx")).Deserialize(reader))
+            using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(400, 600))
+            using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(page))
+            {
+                g.Clear(System.Drawing.Color.White);
+                panel.GetMethod("Print").Invoke(label, new object[] { g });
+                Assert.Contains(Enumerable.Range(0, 600 * 400).Select(i => page.GetPixel(i % 400, i / 400)), c => c.R > 200 && c.G < 80);
+            }
         }
 
         [Fact]
