@@ -255,7 +255,9 @@ namespace DraleZo.Tests
             Assert.Contains("DANGER", text);
             Assert.Contains("Highly flammable liquid and vapour. Causes serious eye irritation.", text.Replace("\n", " "));
             Assert.Contains("Keep container tightly closed.", text);
-            Assert.Contains("EC Number:200-662-2", text);
+            Assert.Contains("EC Number: 200-662-2", text);
+            Assert.Contains("UN Number: 1090", text);
+            Assert.Contains("CAS Number: 67-64-1", text);
             Assert.Contains("Read the Safety Data Sheet before use.", text);
             // The pictograms' red borders are drawn on the page.
             string png = Path.Combine(m_Dir, "page");
@@ -362,7 +364,7 @@ namespace DraleZo.Tests
             Assert.Equal("acetone.dlpx", doc.SelectSingleNode("dlpx/printable_control/name").InnerText);
             Assert.Equal("Acetone EU", doc.SelectSingleNode("dlpx/printable_control/text[@name='ProductIdentifier']").InnerText);
             Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
-            Assert.Equal("EC Number:200-662-2", doc.SelectSingleNode("dlpx/printable_control/text[@name='ECNumber']").InnerText);
+            Assert.Equal("EC Number: 200-662-2", doc.SelectSingleNode("dlpx/printable_control/text[@name='ECNumber']").InnerText);
             Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol2']"));
         }
     }

@@ -169,9 +169,9 @@ INSERT INTO String (StringId, StringName) VALUES (8, 'SupplementalInfoHeaderText
 INSERT INTO String (StringId, StringName) VALUES (9, 'SupplierIdentificationHeaderText');
 INSERT INTO String (StringId, StringName) VALUES (10, 'EmergencyPhoneHeaderText');
 INSERT INTO String (StringId, StringName) VALUES (11, 'DisclaimerText');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (1, 1, 1, 'UN Number:');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (2, 2, 1, 'CAS Number:');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (3, 3, 1, 'EC Number:');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (1, 1, 1, 'UN Number: ');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (2, 2, 1, 'CAS Number: ');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (3, 3, 1, 'EC Number: ');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (4, 4, 1, 'Product Identifier');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (5, 5, 1, 'Signal Word');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (6, 6, 1, 'Hazard Statements');
@@ -180,9 +180,9 @@ INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (8, 8, 1, 'Su
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (9, 9, 1, 'Supplier Identification');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (10, 10, 1, 'Emergency Phone:');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (11, 11, 1, 'Read the Safety Data Sheet before use.');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (101, 1, 2, 'Número ONU:');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (102, 2, 2, 'Número CAS:');
-INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (103, 3, 2, 'Número CE:');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (101, 1, 2, 'Número ONU: ');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (102, 2, 2, 'Número CAS: ');
+INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (103, 3, 2, 'Número CE: ');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (104, 4, 2, 'Identificador del producto');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (105, 5, 2, 'Palabra de advertencia');
 INSERT INTO StringT (StringTId, StringId, LanguageId, Text) VALUES (106, 6, 2, 'Indicaciones de peligro');
