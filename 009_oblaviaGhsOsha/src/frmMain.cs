@@ -243,14 +243,15 @@ namespace oblavia.Ghs.Osha
         /// </summary>
         private void ShowEmptyDbMessage()
         {
-            // Hides every printable element except the disclaimer, so an empty database shows only
-            // the new-record prompt.
+            // Hides every printable element except the disclaimer and the signal word, which stays
+            // on the label (an empty label has none), so an empty database shows only the
+            // new-record prompt.
             pnlNewMessage.Show();
             if (m_ViewLabel != null)
             {
                 foreach (Control control in m_ViewLabel.Controls)
                 {
-                    if (control.Name != "Disclaimer")
+                    if (control.Name != "Disclaimer" && control.Name != "SignalWord")
                     {
                         iPrintableControl printable = control as iPrintableControl;
                         if (printable != null)
