@@ -1732,7 +1732,7 @@ namespace oblavia.Ghs.Osha
                     s.PrintText,
                     s.Font,
                     s.ActualPosition,
-                    0) ?? s.PrintFont;
+                    Math.Ceiling(s.ActualPosition.Width * 0.07), 0) ?? s.PrintFont;
                 s.Font = s.PrintFont;
             }
 
