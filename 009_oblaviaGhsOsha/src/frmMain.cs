@@ -243,14 +243,15 @@ namespace oblavia.Ghs.Osha
         /// </summary>
         private void ShowEmptyDbMessage()
         {
-            // Hides every printable element except the disclaimer, so an empty database shows only
-            // the new-record prompt.
+            // Hides every printable element except the disclaimer and the signal word, which stays
+            // on the label (an empty label has none), so an empty database shows only the
+            // new-record prompt.
             pnlNewMessage.Show();
             if (m_ViewLabel != null)
             {
                 foreach (Control control in m_ViewLabel.Controls)
                 {
-                    if (control.Name != "Disclaimer")
+                    if (control.Name != "Disclaimer" && control.Name != "SignalWord")
                     {
                         iPrintableControl printable = control as iPrintableControl;
                         if (printable != null)
@@ -1731,7 +1732,7 @@ namespace oblavia.Ghs.Osha
                     s.PrintText,
                     s.Font,
                     s.ActualPosition,
-                    0) ?? s.PrintFont;
+                    Math.Ceiling(s.ActualPosition.Width * 0.07), 0) ?? s.PrintFont;
                 s.Font = s.PrintFont;
             }
 
@@ -2827,7 +2828,7 @@ namespace oblavia.Ghs.Osha
                 {
                     // Deleting the last visible row moves the index back by one. Deleting the only
                     // row leaves -1, which starts a new label.
-                    m_ProductIds.DefaultView.Delete(m_RecordIndex);
+                    m_ProductIds.Rows.Remove(m_ProductIds.DefaultView[m_RecordIndex].Row);
 
                     if (m_RecordIndex > m_ProductIds.DefaultView.Count - 1)
                     {

@@ -151,6 +151,26 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void TheSupplierDialogSavesASecondEditOfANewSupplier()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Db.SaveSupplier(new GhsSupplier { Name = "Second Supplier Ltd.", City = "Ogdenville" });
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                Press(dialog, "newToolStripButton_Click");
+                ((TextBox)Shell.Field(dialog, "txtSupplierName")).Text = "Third Supplier Co.";
+                Press(dialog, "saveToolStripButton_Click");
+                ((TextBox)Shell.Field(dialog, "txtTelephone")).Text = "555-0123";
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.Equal("555-0123", Sqlite("SELECT Telephone FROM Supplier WHERE SupplierName = 'Third Supplier Co.'"));
+        }
+
+        [Fact]
         public void AnAdvancedLabelTakesTheSignalWordStatementsAndSymbolsChosenForIt()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
@@ -226,6 +246,18 @@ namespace DraleZo.Tests
             Assert.Contains("Print all 2 labels?", m_Boxes);
             Assert.Contains("Acetone", text);
             Assert.Contains("Toluene", text);
+        }
+
+        [Fact]
+        public void ADeletedProductIsNeitherCountedNorPrinted()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Product(Db, "Toluene", "1294", "108-88-3", "203-625-9", 5);
+            Reopen(m_Db);
+            Assert.True(Module.DeleteRecord());
+            Assert.Equal(new[] { "Toluene" }, ((IPrintDieCutSheets)Module).Records.Cast<GhsDataRecord>().Select(r => r.Name));
+            PrintedText(Module.PrintAll, "Toluene");
+            Assert.Contains("Print all 1 labels?", m_Boxes);
         }
 
         [Fact]
@@ -314,7 +346,18 @@ namespace DraleZo.Tests
             Assert.Equal("acetone.dlpx", doc.SelectSingleNode("dlpx/printable_control/name").InnerText);
             Assert.Equal("Acetone", doc.SelectSingleNode("dlpx/printable_control/text[@name='ProductIdentifier']").InnerText);
             Assert.Equal("DANGER", doc.SelectSingleNode("dlpx/printable_control/text[@name='SignalWord']").InnerText);
-            Assert.NotNull(doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']"));
+            Assert.NotEqual("", doc.SelectSingleNode("dlpx/printable_control/picture[@name='HazardSymbol1']").InnerText);
+            // A label loaded from the file prints the Flammable pictogram's red border.
+            Type panel = Shell.Field(Form, "m_PrintLabel").GetType();
+            using (StreamReader reader = new StreamReader(file))
+            using (Control label = (Control)new System.Xml.Serialization.XmlSerializer(panel, new System.Xml.Serialization.XmlRootAttribute("dlpx")).Deserialize(reader))
+            using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(400, 600))
+            using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(page))
+            {
+                g.Clear(System.Drawing.Color.White);
+                panel.GetMethod("Print").Invoke(label, new object[] { g });
+                Assert.Contains(Enumerable.Range(0, 600 * 400).Select(i => page.GetPixel(i % 400, i / 400)), c => c.R > 200 && c.G < 80);
+            }
         }
 
         [Fact]
