@@ -1382,10 +1382,18 @@ namespace oblavia
 			{
 				currentLabel.Symbols = frmPick.Selection;
 				setSymbols(currentLabel.Symbols);
-				
-				if (frmPick.NewSymbols != null && frmPick.NewSymbols.Length>0)
+				addNewSymbols(frmPick.NewSymbols);
+			}
+			
+			frmPick.Dispose();
+		}
+		
+		/// <summary>Stores each symbol imported in the picker as a new symbols row.</summary>
+		protected void addNewSymbols(Symbol[] newSymbols)
+		{
+				if (newSymbols != null && newSymbols.Length>0)
 				{
-					foreach (Symbol sym in frmPick.NewSymbols)
+					foreach (Symbol sym in newSymbols)
 					{
 						// Cleared per symbol so each insert holds only that symbol's fields.
 						// GetLastIdentity must follow its own insert to key the cache entry.
@@ -1411,9 +1419,6 @@ namespace oblavia
 						mc.AddSymbolToCache(LastId, sym);
 					}
 				}
-			}
-			
-			frmPick.Dispose();
 		}
 		
 		public string SymbolDir

@@ -70,6 +70,7 @@ namespace oblavia.cb9x8
 				// Only OK replaces the symbols; any other result leaves the label unchanged.
 				currentLabel.Symbols = pkb.Selection;
 				setSymbols(currentLabel.Symbols);
+				addNewSymbols(pkb.NewSymbols);
 			}
 			// A form shown with ShowDialog is not disposed when it closes, so it is released here.
 			pkb.Dispose();

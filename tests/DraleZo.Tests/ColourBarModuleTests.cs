@@ -260,6 +260,45 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void EightByEightSavesANewLabelWithAnImportedPictogram()
+        {
+            string svg = Path.Combine(Path.GetTempPath(), "honeycomb-" + Guid.NewGuid().ToString("N") + ".svg");
+            File.WriteAllText(svg, "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"100\" height=\"100\"><circle cx=\"50\" cy=\"50\" r=\"40\" fill=\"red\"/></svg>");
+            try
+            {
+                using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar"))
+                {
+                    cb.Click("btnNewLabel_Click");
+                    cb.Get<TextBox>("txtName").Text = "Honeycomb Theta";
+                    Shell.Answer<frmImagePickBox>(picker =>
+                    {
+                        // Mono's open dialog: the file name box and its Open button.
+                        GhsModuleTestBase.AnswerCommonDialog(controls =>
+                        {
+                            controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = svg;
+                            controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                        });
+                        GhsModuleTestBase.Press(picker, "btnImport_Click");
+                        foreach (ListViewItem item in ((ListView)Shell.Field(picker, "lvAvailable")).Items)
+                            item.Selected = item.Text == "Flame" || item.Text == Path.GetFileNameWithoutExtension(svg);
+                        GhsModuleTestBase.Press(picker, "btnAddSelected_Click");
+                        picker.DialogResult = DialogResult.OK;
+                    });
+                    cb.Get<Button>("btnEditImages").PerformClick();
+                    cb.Click("btnSave_Click");
+                    Assert.Empty(cb.Boxes);
+                    Assert.Equal("flame.svg\n" + Path.GetFileName(svg), cb.Sqlite("", "SELECT symbol_filename FROM chemicals JOIN chemicals_symbols USING (chemical_id) " +
+                        "JOIN symbols USING (symbol_id) WHERE chem_name = 'Honeycomb Theta' ORDER BY symbol_id"));
+                }
+            }
+            finally
+            {
+                File.Delete(svg);
+                File.Delete(Path.Combine(Application.StartupPath, "nfpasymbols", Path.GetFileName(svg)));
+            }
+        }
+
+        [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))

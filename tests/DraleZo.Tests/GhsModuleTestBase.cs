@@ -127,7 +127,7 @@ namespace DraleZo.Tests
             Shell.Pump(() => false, 300);
         }
 
-        protected static void Press(Form dialog, string handler)
+        internal static void Press(Form dialog, string handler)
         {
             dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
         }
@@ -167,7 +167,7 @@ namespace DraleZo.Tests
         }
 
         /// <summary>Answers the next common dialog (print, save) that Mono shows as a form of its own.</summary>
-        protected static void AnswerCommonDialog(Action<List<Control>> answer)
+        internal static void AnswerCommonDialog(Action<List<Control>> answer)
         {
             System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
             timer.Tick += delegate
