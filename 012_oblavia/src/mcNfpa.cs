@@ -907,8 +907,13 @@ namespace oblavia
 			}
 			// Disposed only on the OK path. A cancel returns before this line.
 			frm.Dispose();
-			if (m_Form.CurrentLabel == null)
+			// The module's own label check (name length, signal word) runs in every mode; a
+			// refused name is taken back from the shown label, which prints as before.
+			if (!m_Form.testData() || m_Form.CurrentLabel == null)
+			{
+				m_Form.currentLabel.ChemicalName = startName;
 				return false;
+			}
 			// The name is looked up once the user has given it.
 			DataRow[] dr = m_ChemicalIds.Select(
 				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",

@@ -299,6 +299,23 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void SaveAsRefusesAnEmptyNameForTheShownRecord()
+        {
+            using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+            {
+                Shell.Answer<frmSaveRecordAs>(dialog =>
+                {
+                    dialog.RecordName = "";
+                    dialog.DialogResult = DialogResult.OK;
+                });
+                cb.Click("saveAsToolStripMenuItem_Click");
+                Assert.Equal(new[] { "OK2 x 2 RTK Color Bar" }, cb.Boxes);
+                Assert.Equal("8", cb.Sqlite("", "SELECT count(*) FROM chemicals"));
+                Assert.Equal("Acetone", cb.Module.RecordName);
+            }
+        }
+
+        [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
