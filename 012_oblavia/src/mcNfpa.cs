@@ -823,8 +823,9 @@ namespace oblavia
 
 				//To fix a NullReferenceException, In the case of deleting the
 				//last record, we then need to load the last record
-				//instead of trying to access the record we just deleted
-				if (!this.getRecord(this.m_RecordNumber))
+				//instead of trying to access the record we just deleted.
+				//With no record left in the view, getRecord(-1) shows a blank label.
+				if (!this.getRecord(this.m_ChemicalIds.DefaultView.Count > 0 ? this.m_RecordNumber : -1))
 					this.getRecord("Prev");
 			}
 			return sus;

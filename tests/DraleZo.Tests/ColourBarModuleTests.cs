@@ -316,6 +316,28 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void DeletingTheOnlyMatchOfASearchLeavesABlankLabel()
+        {
+            string sql = "INSERT INTO chemicals (chem_name, cas_number, signal_word, health_rating, fire_rating, reactivity_rating) VALUES ('Honeyol G', '1-2-3', 1, 1, 1, 1);";
+            using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
+            {
+                cb.Find("Honeyol G");
+                MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) => DialogResult.Yes;
+                try
+                {
+                    cb.Click("btnDelete_Click");
+                }
+                finally
+                {
+                    MessageBoxProxy.Answer = null;
+                }
+                Assert.Equal("0", cb.Sqlite("", "SELECT count(*) FROM chemicals WHERE chem_name = 'Honeyol G'"));
+                Assert.Null(cb.Module.RecordName);
+                Assert.Equal(new[] { "No results found.", "" }, new[] { cb.Shell.Status, cb.Shell.RecordText });
+            }
+        }
+
+        [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
