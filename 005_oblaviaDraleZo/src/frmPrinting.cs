@@ -1213,9 +1213,10 @@ namespace oblavia.DraleZo {
                                         btnTogglePics.Checked = false;
                                         btnTogglePics.ToolTipText = Localizable.SymbolsDisabled;
                                     } else {
-                                        btnTogglePics.Checked = true;
+                                        // Pressed means the symbols are shown.
+                                        btnTogglePics.Checked = !(activeModule is ImcNfpa) || ((ImcNfpa)activeModule).DisplaySymbols;
                                         btnTogglePics.Enabled = true;
-                                        btnTogglePics.ToolTipText = Localizable.SymbolsEnabled;
+                                        btnTogglePics.ToolTipText = btnTogglePics.Checked ? Localizable.SymbolsEnabled : Localizable.SymbolsDisabled;
                                     }
 
                                     // This replaces the whole title, including any version added

@@ -338,6 +338,29 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void SymbolsHiddenBeforeARestartLeaveTheToggleUnpressed()
+        {
+            oblavia.Properties.Settings.Default.nfpaShowSymbols = true;
+            try
+            {
+                using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+                    cb.Click("btnTogglePics_Click");
+                using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+                {
+                    ToolStripButton toggle = (ToolStripButton)cb.Shell.Item("btnTogglePics");
+                    Assert.Equal("False View on-screen symbols", toggle.Checked + " " + toggle.ToolTipText);
+                    // One click shows them.
+                    cb.Click("btnTogglePics_Click");
+                    Assert.True(cb.Get<Control>("pnlSymbols").Visible);
+                }
+            }
+            finally
+            {
+                oblavia.Properties.Settings.Default.nfpaShowSymbols = true;
+            }
+        }
+
+        [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
