@@ -823,8 +823,9 @@ namespace oblavia
 
 				//To fix a NullReferenceException, In the case of deleting the
 				//last record, we then need to load the last record
-				//instead of trying to access the record we just deleted
-				if (!this.getRecord(this.m_RecordNumber))
+				//instead of trying to access the record we just deleted.
+				//With no record left in the view, getRecord(-1) shows a blank label.
+				if (!this.getRecord(this.m_ChemicalIds.DefaultView.Count > 0 ? this.m_RecordNumber : -1))
 					this.getRecord("Prev");
 			}
 			return sus;
@@ -907,8 +908,13 @@ namespace oblavia
 			}
 			// Disposed only on the OK path. A cancel returns before this line.
 			frm.Dispose();
-			if (m_Form.CurrentLabel == null)
+			// The module's own label check (name length, signal word) runs in every mode; a
+			// refused name is taken back from the shown label, which prints as before.
+			if (!m_Form.testData() || m_Form.CurrentLabel == null)
+			{
+				m_Form.currentLabel.ChemicalName = startName;
 				return false;
+			}
 			// The name is looked up once the user has given it.
 			DataRow[] dr = m_ChemicalIds.Select(
 				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",

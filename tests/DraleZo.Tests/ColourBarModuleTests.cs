@@ -260,6 +260,107 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void EightByEightSavesANewLabelWithAnImportedPictogram()
+        {
+            string svg = Path.Combine(Path.GetTempPath(), "honeycomb-" + Guid.NewGuid().ToString("N") + ".svg");
+            File.WriteAllText(svg, "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"100\" height=\"100\"><circle cx=\"50\" cy=\"50\" r=\"40\" fill=\"red\"/></svg>");
+            try
+            {
+                using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar"))
+                {
+                    cb.Click("btnNewLabel_Click");
+                    cb.Get<TextBox>("txtName").Text = "Honeycomb Theta";
+                    Shell.Answer<frmImagePickBox>(picker =>
+                    {
+                        // Mono's open dialog: the file name box and its Open button.
+                        GhsModuleTestBase.AnswerCommonDialog(controls =>
+                        {
+                            controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = svg;
+                            controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                        });
+                        GhsModuleTestBase.Press(picker, "btnImport_Click");
+                        foreach (ListViewItem item in ((ListView)Shell.Field(picker, "lvAvailable")).Items)
+                            item.Selected = item.Text == "Flame" || item.Text == Path.GetFileNameWithoutExtension(svg);
+                        GhsModuleTestBase.Press(picker, "btnAddSelected_Click");
+                        picker.DialogResult = DialogResult.OK;
+                    });
+                    cb.Get<Button>("btnEditImages").PerformClick();
+                    cb.Click("btnSave_Click");
+                    Assert.Empty(cb.Boxes);
+                    Assert.Equal("flame.svg\n" + Path.GetFileName(svg), cb.Sqlite("", "SELECT symbol_filename FROM chemicals JOIN chemicals_symbols USING (chemical_id) " +
+                        "JOIN symbols USING (symbol_id) WHERE chem_name = 'Honeycomb Theta' ORDER BY symbol_id"));
+                }
+            }
+            finally
+            {
+                File.Delete(svg);
+                File.Delete(Path.Combine(Application.StartupPath, "nfpasymbols", Path.GetFileName(svg)));
+            }
+        }
+
+        [Fact]
+        public void SaveAsRefusesAnEmptyNameForTheShownRecord()
+        {
+            using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+            {
+                Shell.Answer<frmSaveRecordAs>(dialog =>
+                {
+                    dialog.RecordName = "";
+                    dialog.DialogResult = DialogResult.OK;
+                });
+                cb.Click("saveAsToolStripMenuItem_Click");
+                Assert.Equal(new[] { "OK2 x 2 RTK Color Bar" }, cb.Boxes);
+                Assert.Equal("8", cb.Sqlite("", "SELECT count(*) FROM chemicals"));
+                Assert.Equal("Acetone", cb.Module.RecordName);
+            }
+        }
+
+        [Fact]
+        public void DeletingTheOnlyMatchOfASearchLeavesABlankLabel()
+        {
+            string sql = "INSERT INTO chemicals (chem_name, cas_number, signal_word, health_rating, fire_rating, reactivity_rating) VALUES ('Honeyol G', '1-2-3', 1, 1, 1, 1);";
+            using (NfpaShell cb = new NfpaShell("oblavia.cb9x8", "8.8 x 8 RTK Color Bar", sql))
+            {
+                cb.Find("Honeyol G");
+                MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) => DialogResult.Yes;
+                try
+                {
+                    cb.Click("btnDelete_Click");
+                }
+                finally
+                {
+                    MessageBoxProxy.Answer = null;
+                }
+                Assert.Equal("0", cb.Sqlite("", "SELECT count(*) FROM chemicals WHERE chem_name = 'Honeyol G'"));
+                Assert.Null(cb.Module.RecordName);
+                Assert.Equal(new[] { "No results found.", "" }, new[] { cb.Shell.Status, cb.Shell.RecordText });
+            }
+        }
+
+        [Fact]
+        public void SymbolsHiddenBeforeARestartLeaveTheToggleUnpressed()
+        {
+            oblavia.Properties.Settings.Default.nfpaShowSymbols = true;
+            try
+            {
+                using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+                    cb.Click("btnTogglePics_Click");
+                using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))
+                {
+                    ToolStripButton toggle = (ToolStripButton)cb.Shell.Item("btnTogglePics");
+                    Assert.Equal("False View on-screen symbols", toggle.Checked + " " + toggle.ToolTipText);
+                    // One click shows them.
+                    cb.Click("btnTogglePics_Click");
+                    Assert.True(cb.Get<Control>("pnlSymbols").Visible);
+                }
+            }
+            finally
+            {
+                oblavia.Properties.Settings.Default.nfpaShowSymbols = true;
+            }
+        }
+
+        [Fact]
         public void TheDieCutSheetPreviewOpensFittedAndShowsThePictograms()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb2x2", "2 x 2 RTK Color Bar"))

@@ -127,7 +127,7 @@ namespace DraleZo.Tests
             Shell.Pump(() => false, 300);
         }
 
-        protected static void Press(Form dialog, string handler)
+        internal static void Press(Form dialog, string handler)
         {
             dialog.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
         }
