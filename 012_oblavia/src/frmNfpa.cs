@@ -1391,34 +1391,34 @@ namespace oblavia
 		/// <summary>Stores each symbol imported in the picker as a new symbols row.</summary>
 		protected void addNewSymbols(Symbol[] newSymbols)
 		{
-				if (newSymbols != null && newSymbols.Length>0)
+			if (newSymbols != null && newSymbols.Length>0)
+			{
+				foreach (Symbol sym in newSymbols)
 				{
-					foreach (Symbol sym in newSymbols)
-					{
-						// Cleared per symbol so each insert holds only that symbol's fields.
-						// GetLastIdentity must follow its own insert to key the cache entry.
-						mc.QueryBuilder.Clear();
-						mc.QueryBuilder.AddInsertField(
-							mc.NfpaDataSource.RetrieveString("Symbols"),
-							mc.NfpaDataSource.RetrieveString("SymbolName"),
-							sym.Name);
+					// Cleared per symbol so each insert holds only that symbol's fields.
+					// GetLastIdentity must follow its own insert to key the cache entry.
+					mc.QueryBuilder.Clear();
+					mc.QueryBuilder.AddInsertField(
+						mc.NfpaDataSource.RetrieveString("Symbols"),
+						mc.NfpaDataSource.RetrieveString("SymbolName"),
+						sym.Name);
 
-						mc.QueryBuilder.AddInsertField(
-							mc.NfpaDataSource.RetrieveString("Symbols"),
-							mc.NfpaDataSource.RetrieveString("FileName"),
-							Path.GetFileName(sym.Filename));
+					mc.QueryBuilder.AddInsertField(
+						mc.NfpaDataSource.RetrieveString("Symbols"),
+						mc.NfpaDataSource.RetrieveString("FileName"),
+						Path.GetFileName(sym.Filename));
 
-						mc.QueryBuilder.AddInsertField(
-							mc.NfpaDataSource.RetrieveString("Symbols"),
-							mc.NfpaDataSource.RetrieveString("OldFileName"),
-							sym.Name);
+					mc.QueryBuilder.AddInsertField(
+						mc.NfpaDataSource.RetrieveString("Symbols"),
+						mc.NfpaDataSource.RetrieveString("OldFileName"),
+						sym.Name);
 
-						mc.NfpaDataSource.PerformNonQuery(mc.QueryBuilder.ToString());
-						int LastId = mc.NfpaDataSource.GetLastIdentity();
-						
-						mc.AddSymbolToCache(LastId, sym);
-					}
+					mc.NfpaDataSource.PerformNonQuery(mc.QueryBuilder.ToString());
+					int LastId = mc.NfpaDataSource.GetLastIdentity();
+					
+					mc.AddSymbolToCache(LastId, sym);
 				}
+			}
 		}
 		
 		public string SymbolDir
