@@ -48,8 +48,10 @@ namespace oblavia {
             // Picking a different culture fires SelectedIndexChanged, which clears
             // m_DateTimeFormats and checks only that culture's first pattern, so set this before
             // DateTimeFormat or the formats are lost.
+            // The list holds specific cultures only, so a neutral one (Mono's
+            // Application.CurrentCulture is the UI culture, "en") selects its specific culture.
             set {
-                cmbCultureInfos.SelectedItem = value;
+                cmbCultureInfos.SelectedItem = CultureInfo.CreateSpecificCulture(value.Name);
                 UpdateCheckedStatus();
             } // set
         } // DateTimeCulture

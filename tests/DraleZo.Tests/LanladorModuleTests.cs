@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Globalization;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
@@ -225,6 +226,26 @@ namespace DraleZo.Tests
                 File.Delete(xlsx);
                 File.Delete(xls);
             }
+        }
+
+        [Fact]
+        public void TheImportDateFormatDialogOpensOnTheCultureTheWizardPasses()
+        {
+            // Under an English LANG DraleZo sets the UI culture "en", which Mono's
+            // Application.CurrentCulture (the wizard's date culture) answers with.
+            CultureInfo ui = System.Threading.Thread.CurrentThread.CurrentUICulture;
+            System.Threading.Thread.CurrentThread.CurrentUICulture = new CultureInfo("en");
+            string shown = null;
+            try
+            {
+                Shell.Answer<frmImportDateFormat>(dialog => { shown = dialog.DateTimeCulture.Name; dialog.DialogResult = DialogResult.Cancel; });
+                GhsModuleTestBase.Press(new frmPickDataSource(), "btnDateFormat_Click");
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentUICulture = ui;
+            }
+            Assert.Equal("en-US", shown);
         }
 
         /// <summary>The smallest workbook a reader opens: one sheet of inline strings.</summary>
