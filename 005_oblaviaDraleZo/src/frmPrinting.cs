@@ -1306,6 +1306,9 @@ namespace oblavia.DraleZo {
             try {
                 if (activeModule != null) {
                     activeModule.DeleteRecord();
+                    // As after a search with no match, Edit is offered only while a record is left.
+                    if (activeModule.RecordTotal == 0)
+                        btnEdit.Enabled = editModeToolStripMenuItem.Enabled = false;
                 }
             } catch (Exception ex) {
                 setStatusText(lblRecordNumber, String.Empty);

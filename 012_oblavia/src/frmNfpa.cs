@@ -693,8 +693,8 @@ namespace oblavia
 		
 		protected virtual void  PrintPage(object sender, System.Drawing.Printing.PrintPageEventArgs e)
 		{
-			// The counter starts at -1, so the first page of a job is page 0, and pDoc_EndPrint
-			// resets it. Only pages after the first get the 6-unit shift on the special label
+			// The counter starts at -1, so the first page of a job is page 0; pDoc_BeginPrint
+			// resets it, as Mono raises no EndPrint after a page that throws. Only pages after the first get the 6-unit shift on the special label
 			// printers below.
 			m_CurrentPrintPage++;
 			
@@ -1082,6 +1082,7 @@ namespace oblavia
 		public void pDoc_BeginPrint (object sender, System.Drawing.Printing.PrintEventArgs e)
 		{
 			m_IsPrinting = true;
+			m_CurrentPrintPage = -1;
 		}
 
 		public void pDoc_EndPrint (Object sender, System.Drawing.Printing.PrintEventArgs e)

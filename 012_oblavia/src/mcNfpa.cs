@@ -824,8 +824,13 @@ namespace oblavia
 				//To fix a NullReferenceException, In the case of deleting the
 				//last record, we then need to load the last record
 				//instead of trying to access the record we just deleted.
-				//With no record left in the view, getRecord(-1) shows a blank label.
-				if (!this.getRecord(this.m_ChemicalIds.DefaultView.Count > 0 ? this.m_RecordNumber : -1))
+				//With no record left in the view, the form is cleared as after a search with no match.
+				if (this.m_ChemicalIds.DefaultView.Count == 0)
+				{
+					m_Form.setRecord(null);
+					setRecordCount(0, 0);
+				}
+				else if (!this.getRecord(this.m_RecordNumber))
 					this.getRecord("Prev");
 			}
 			return sus;
@@ -912,7 +917,7 @@ namespace oblavia
 			// refused name is taken back from the shown label, which prints as before.
 			if (!m_Form.testData() || m_Form.CurrentLabel == null)
 			{
-				m_Form.currentLabel.ChemicalName = startName;
+				m_Form.txtName.Text = m_Form.currentLabel.ChemicalName = startName;
 				return false;
 			}
 			// The name is looked up once the user has given it.

@@ -162,6 +162,23 @@ namespace DraleZo.Tests
     public class NfpaSlipTests
     {
         [Fact]
+        public void APrintAfterAFailedOneComesOutAsTheFirstPageOfItsJob()
+        {
+            using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
+            {
+                Func<string> cas = () => Regex.Match(Shell.Run("pdftotext", "-bbox \"" + Shell.PrintedPdf(() => cb.Click("btnPrint_Click")) + "\" -"), "<word xMin=\"([0-9.-]+)\"[^>]*>67-64-1<").Groups[1].Value;
+                string first = cas();
+                // A search with no match leaves nothing to print: that print fails.
+                SearchBox searchBox = cb.Shell.Get<SearchBox>("searchBox");
+                searchBox.Text = "Zzz";
+                cb.Shell.Call("searchBox_SearchTextChanged", searchBox, EventArgs.Empty);
+                cb.Click("btnPrint_Click");
+                cb.Find("Acetone");
+                Assert.Equal(first, cas());
+            }
+        }
+
+        [Fact]
         public void OverwritingAnotherChemicalByNameWritesThatChemicalsRelations()
         {
             using (NfpaShell cb = new NfpaShell("oblavia.cb4x3", "4 x 3.5 RTK Color Bar"))
@@ -334,6 +351,9 @@ namespace DraleZo.Tests
                 Assert.Equal("0", cb.Sqlite("", "SELECT count(*) FROM chemicals WHERE chem_name = 'Honeyol G'"));
                 Assert.Null(cb.Module.RecordName);
                 Assert.Equal(new[] { "No results found.", "" }, new[] { cb.Shell.Status, cb.Shell.RecordText });
+                // As after a search with no match: ratings 0 and no Edit.
+                Assert.Equal(new[] { "0", "0", "0" }, new[] { "lblHealth", "lblFire", "lblReactivity" }.Select(l => cb.Get<Label>(l).Text));
+                Assert.False(cb.Shell.Item("btnEdit").Enabled);
             }
         }
 
