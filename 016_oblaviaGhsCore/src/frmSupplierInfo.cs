@@ -225,8 +225,9 @@ namespace oblavia.Ghs.Core {
       if (id != -1) {
         ((GhsSupplier) lbSuppliers.Items[index]).Id = id;
 
+        int selectedIndex = lbSuppliers.SelectedIndex;
         this.m_Suppliers.ResetBindings();
-        this.lbSuppliers.SelectedIndex = index;
+        this.lbSuppliers.SelectedIndex = selectedIndex;
         this.m_IsSaved = true;
       }
       // Shown whenever the record still counts as unsaved after the attempt.

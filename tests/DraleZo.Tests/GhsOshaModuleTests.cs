@@ -171,6 +171,27 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void TheSupplierDialogSavesAnEditOnLeavingASupplierAndShowsTheOneClicked()
+        {
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Db.SaveSupplier(new GhsSupplier { Name = "Second Supplier Ltd.", City = "Ogdenville" });
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            string city = null;
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Shelbyville";
+                ((ListBox)Shell.Field(dialog, "lbSuppliers")).SelectedIndex = 1;
+                city = ((TextBox)Shell.Field(dialog, "txtCity")).Text;
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.Equal("Shelbyville", Sqlite("SELECT City FROM Supplier WHERE SupplierName = 'Sample Chemicals Inc.'"));
+            Assert.Equal("Second Supplier Ltd.", Label.Supplier.Name);
+            Assert.Equal("Ogdenville", city);
+        }
+
+        [Fact]
         public void AnAdvancedLabelTakesTheSignalWordStatementsAndSymbolsChosenForIt()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
