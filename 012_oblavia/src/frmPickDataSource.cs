@@ -2048,7 +2048,7 @@ namespace oblavia
                     Type = ExpressionType.STRING
                 }
             };
-            expression.Root = expression.BuildOperatorNode(cQueryBuilder.GetOperator("like"), expression.BuildTableNode("equipment", "equipmentid"), node);
+            expression.Root = expression.BuildOperatorNode(cQueryBuilder.GetOperator("equals"), expression.BuildTableNode("equipment", "equipmentid"), node);
             queryBuilder.Clear();
             queryBuilder.AddColumn("equipment", "equipment_id");
             queryBuilder.AddWhere("and", expression);
@@ -2479,7 +2479,7 @@ namespace oblavia
                             Type = ExpressionType.STRING
                         }
                     };
-                    expression.Root = expression.BuildOperatorNode(cQueryBuilder.GetOperator("like"), expression.BuildTableNode("equipment", "equipmentid"), node);
+                    expression.Root = expression.BuildOperatorNode(cQueryBuilder.GetOperator("equals"), expression.BuildTableNode("equipment", "equipmentid"), node);
                     queryBuilder.Clear();
                     queryBuilder.AddDelete("equipment");
                     queryBuilder.AddWhere("and", expression);

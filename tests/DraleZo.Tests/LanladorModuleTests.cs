@@ -372,6 +372,60 @@ namespace DraleZo.Tests
             Assert.Equal("H2 Proj", projects.SelectedItem);
         }
 
+        /// <summary>
+        /// Runs the import wizard from the toolbar on a CSV with the given text: picks the file,
+        /// maps its Equipment column to the equipment ID, goes on to the Review page and leaves
+        /// the rest to review.
+        /// </summary>
+        private void Import(string text, Action<frmPickDataSource> review)
+        {
+            string csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
+            File.WriteAllText(csv, text);
+            m_Answer = DialogResult.Yes;
+            Shell.Answer<frmPickDataSource>(wizard =>
+            {
+                GhsModuleTestBase.AnswerCommonDialog(controls =>
+                {
+                    controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = csv;
+                    controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                });
+                ((ListView)Shell.Field(wizard, "lvDataTypes")).Items.Cast<ListViewItem>().Single(i => i.Text == "CSV").Selected = true;
+                GhsModuleTestBase.Press(wizard, "lvDataTypes_Click");
+                // The wizard turns to the Columns page once the file is read.
+                Shell.Pump(() => ((ListBox)Shell.Field(wizard, "lbColumns")).Items.Count > 0);
+                ((TextBox)Shell.Field(wizard, "txtEquipmentid")).Text = "[Equipment]";
+                GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
+                review(wizard);
+            });
+            try
+            {
+                typeof(frmLanlador).GetMethod("btnImportData_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Form, new object[] { null, EventArgs.Empty });
+            }
+            finally
+            {
+                File.Delete(csv);
+            }
+        }
+
+        [Fact]
+        public void ImportOverwriteReplacesOnlyTheLabelWithThatId()
+        {
+            Sqlite("INSERT INTO equipment (equipmentid) VALUES ('HB19-1A'), ('HB19-1B'), ('HB19-1_');");
+            Import("Equipment\nHB19-1_\n", wizard =>
+            {
+                // Every imported row needs a hard hat.
+                ((Panel)Shell.Field(wizard, "pPPE")).Controls["txthard_hat"].Text = "x";
+                GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
+                DataGridView imported = (DataGridView)Shell.Field(wizard, "dgvImported");
+                Shell.Pump(() => imported.Rows.Count > 0);
+                imported.Rows[0].Selected = true;
+                GhsModuleTestBase.Press(wizard, "btnOverwrite_Click");
+                ((Button)Shell.Field(wizard, "btnFinish")).PerformClick();
+                Shell.Pump(() => !wizard.Visible);
+            });
+            Assert.Equal("HB19-1A -,HB19-1B -,HB19-1_ hard_hat", Sqlite("", "SELECT group_concat(equipmentid || ' ' || ifnull(ppe_name, '-')) FROM equipment LEFT JOIN equipment_ppe USING (equipment_id) LEFT JOIN ppe USING (ppe_id) WHERE equipmentid LIKE 'HB19-%'"));
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
