@@ -2261,7 +2261,7 @@ namespace oblavia
             btnRename.Enabled = dgvImported.Rows.Count > 0;
             btnOverwrite.Enabled = dgvImported.Rows.Count > 0;
             btnIgnore.Enabled = dgvImported.Rows.Count > 0;
-            if (m_LanladorDatabaseConflicts.Rows.Count > 0)
+            if (m_LanladorDatabaseConflicts != null && m_LanladorDatabaseConflicts.Rows.Count > 0)
             {
                 tsslSteps.Text = string.Format(CultureInfo.CurrentCulture, Localizable.DataImportStep3Formatted, m_LanladorDatabaseConflicts.Rows.Count);
                 tspbConflict.Value = (int)((float)(m_ConflictCount - 2555 - m_InputDataConflicts.Rows.Count) / (float)(m_ConflictCount - 2555) * (float)tspbConflict.Maximum);

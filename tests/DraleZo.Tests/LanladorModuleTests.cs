@@ -426,6 +426,22 @@ namespace DraleZo.Tests
             Assert.Equal("HB19-1A -,HB19-1B -,HB19-1_ hard_hat", Sqlite("", "SELECT group_concat(equipmentid || ' ' || ifnull(ppe_name, '-')) FROM equipment LEFT JOIN equipment_ppe USING (equipment_id) LEFT JOIN ppe USING (ppe_id) WHERE equipmentid LIKE 'HB19-%'"));
         }
 
+        [Fact]
+        public void FinishOnTheImportReviewPageLeavesLaterSavesReachingTheFile()
+        {
+            Import("Equipment\nGEN-9\n", wizard =>
+            {
+                ((Button)Shell.Field(wizard, "btnFinish")).PerformClick();
+                Shell.Pump(() => false, 1000);
+                GhsModuleTestBase.Press(wizard, "btnCancel_Click");
+            });
+            Find("MCC-101");
+            Click("btnEdit_Click");
+            Control<TextBox>("txtRating").Text = "5.9";
+            Click("btnSave_Click");
+            Assert.Equal("5.9|0", Sqlite("", "SELECT incident_energy, (SELECT count(*) FROM equipment WHERE equipmentid = 'GEN-9') FROM equipment WHERE equipmentid = 'MCC-101'"));
+        }
+
         public void Dispose()
         {
             // A test that fails in Edit mode leaves a save question for the closing shell.
