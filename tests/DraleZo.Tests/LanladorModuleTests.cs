@@ -356,6 +356,8 @@ namespace DraleZo.Tests
         {
             Find("SWGR-1");
             Assert.Equal("4", Control<Label>("lblPPECategory").Text);
+            // Only the text: the drop-down over it is for editing ("44" on screen).
+            Assert.False(Control<ComboBox>("cmbPPECategory").Visible);
         }
 
         [Fact]
