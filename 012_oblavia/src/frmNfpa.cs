@@ -694,8 +694,8 @@ namespace oblavia
 		protected virtual void  PrintPage(object sender, System.Drawing.Printing.PrintPageEventArgs e)
 		{
 			// The counter starts at -1, so the first page of a job is page 0; pDoc_BeginPrint
-			// resets it, as Mono raises no EndPrint after a page that throws. Only pages after the first get the 6-unit shift on the special label
-			// printers below.
+			// resets it, as Mono raises no EndPrint after a page that throws. Only pages after
+			// the first get the 6-unit shift on the special label printers below.
 			m_CurrentPrintPage++;
 			
 			m_IsPreview = ((PrintDocument) sender).PrintController.IsPreview;
