@@ -1567,7 +1567,7 @@ namespace oblavia.DraleZo {
 
         private void deleteToolStripMenuItem_Click(object sender, EventArgs e) {
             if (activeModule != null) {
-                activeModule.DeleteRecord();
+                btnDelete_Click(sender, e);
             }
         }
 

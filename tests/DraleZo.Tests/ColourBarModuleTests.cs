@@ -342,7 +342,7 @@ namespace DraleZo.Tests
                 MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) => DialogResult.Yes;
                 try
                 {
-                    cb.Click("btnDelete_Click");
+                    cb.Click("deleteToolStripMenuItem_Click");
                 }
                 finally
                 {
@@ -353,7 +353,7 @@ namespace DraleZo.Tests
                 Assert.Equal(new[] { "No results found.", "" }, new[] { cb.Shell.Status, cb.Shell.RecordText });
                 // As after a search with no match: ratings 0 and no Edit.
                 Assert.Equal(new[] { "0", "0", "0" }, new[] { "lblHealth", "lblFire", "lblReactivity" }.Select(l => cb.Get<Label>(l).Text));
-                Assert.False(cb.Shell.Item("btnEdit").Enabled);
+                Assert.False(cb.Shell.Item("btnEdit").Enabled || cb.Shell.Item("editModeToolStripMenuItem").Enabled);
             }
         }
 

@@ -93,6 +93,8 @@ namespace DraleZo.Tests
         {
             Assert.Equal("Found 5 records", m_Shell.Status);
             Assert.Equal("MCC-101", Shown);
+            // Its incident-energy view shows neither the PPE heading nor a category.
+            Assert.False(Control<Label>("lblPPEChecks").Visible || Control<Label>("lblPPECategory").Visible);
             Click("btnNextRecord_Click");
             Assert.Equal("PNL-2A", Shown);
             // "*" searches inside the ID, not only at its start.
@@ -358,6 +360,7 @@ namespace DraleZo.Tests
             Assert.Equal("4", Control<Label>("lblPPECategory").Text);
             // Only the text: the drop-down over it is for editing ("44" on screen).
             Assert.False(Control<ComboBox>("cmbPPECategory").Visible);
+            Assert.True(Control<Label>("lblPPEChecks").Visible && Control<Label>("lblPPECategory").Visible);
         }
 
         [Fact]
