@@ -281,9 +281,6 @@ namespace oblavia {
             PrinterChangeAllWaitHandle pcwh = new PrinterChangeAllWaitHandle(sphPrinter);
             ServiceController ctrl = new ServiceController("Spooler");
             ServiceControllerStatus status = ctrl.Status;
-            // Created on this thread, so Stop called before this line runs finds no event to set.
-            m_StopThreadEvent = new ManualResetEvent(false);
-
             WaitHandle[] objs;
 
             // Check the print spooler status
@@ -318,12 +315,10 @@ namespace oblavia {
                         // reopened and a new notification registered.
                         if (ctrl.Status == ServiceControllerStatus.Running)
                         {
-                            // This array still holds the old wait handle; pcwh is replaced below,
-                            // so waits keep using the closed one until the next status change.
-                            objs = new WaitHandle[] { m_StopThreadEvent, pcwh };
                             WinSpool.OpenPrinter(m_PrinterName, out sphPrinter, WinSpool.PrinterAllAccess);
                             GetLatestPrinterData(false, sphPrinter, ref lastSupplyId, ref lastMileage);
                             pcwh = new PrinterChangeAllWaitHandle(sphPrinter);
+                            objs = new WaitHandle[] { m_StopThreadEvent, pcwh };
                         }
                         else
                         {
@@ -396,6 +391,8 @@ namespace oblavia {
             {
                 throw new InvalidOperationException();
             }
+            // Made before the thread runs, so Stop right after Start finds an event to set.
+            if (m_StopThreadEvent == null) m_StopThreadEvent = new ManualResetEvent(false);
             // A Thread can run only once, so Start after Stop throws ThreadStateException.
             this.m_MonitorThread.Start();
         }
