@@ -28,7 +28,7 @@ namespace DraleZo.Tests
 
         public NfpaShell(string assembly, string name, string sql = "")
         {
-            Sqlite(File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "nfpa.sql")) + sql);
+            Sqlite(File.ReadAllText(Path.Combine(Repo, "oblavia", "src", "nfpa.sql")) + sql);
             m_Module = Path.Combine(Shell.ModulesDir, assembly + ".dll");
             Directory.CreateDirectory(Shell.ModulesDir);
             File.Copy(Path.Combine(Repo, "bin", "modules", assembly + ".dll"), m_Module, true);

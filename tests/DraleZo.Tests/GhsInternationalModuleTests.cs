@@ -335,7 +335,7 @@ namespace DraleZo.Tests
             StartWithProducts();
             IPrintDieCutSheets dies = (IPrintDieCutSheets)Module;
             Assert.Equal(new System.Drawing.Size(600, 400), dies.DieSize);
-            Assert.Contains("Width=\"600\" Height=\"400\"", File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "DieCutSheets", "JallaVo.xml")));
+            Assert.Contains("Width=\"600\" Height=\"400\"", File.ReadAllText(Path.Combine(Repo, "oblavia", "src", "DieCutSheets", "JallaVo.xml")));
             DataRecord record = dies.Records.Cast<DataRecord>().Single();
             using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(600, 400))
             using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(page))

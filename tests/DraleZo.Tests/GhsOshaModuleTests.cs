@@ -328,7 +328,7 @@ namespace DraleZo.Tests
             Reopen(m_Db);
             IPrintDieCutSheets dies = (IPrintDieCutSheets)Module;
             Assert.Equal(new System.Drawing.Size(400, 600), dies.DieSize);
-            Assert.Contains("Width=\"400\" Height=\"600\"", File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "DieCutSheets", "JallaVo.xml")));
+            Assert.Contains("Width=\"400\" Height=\"600\"", File.ReadAllText(Path.Combine(Repo, "oblavia", "src", "DieCutSheets", "JallaVo.xml")));
             DataRecord record = dies.Records.Cast<DataRecord>().Single();
             using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(400, 600))
             using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(page))

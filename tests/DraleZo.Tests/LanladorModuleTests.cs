@@ -33,7 +33,7 @@ namespace DraleZo.Tests
 
         public LanladorModuleTests()
         {
-            Sqlite(File.ReadAllText(Path.Combine(Repo, "012_oblavia", "src", "lanlador.sql")));
+            Sqlite(File.ReadAllText(Path.Combine(Repo, "oblavia", "src", "lanlador.sql")));
             Directory.CreateDirectory(Shell.ModulesDir);
             File.Copy(Path.Combine(Repo, "bin", "modules", "oblavia.lanlador6x9.dll"), m_Module, true);
             // The module opens the database its settings name; the shell loads the same file.

@@ -14,7 +14,7 @@ namespace ZalleRel.Tests
     public class ZalleRelTests : IDisposable
     {
         private static readonly string Repo = FindRepo();
-        private static readonly string GhsSql = Path.Combine(Repo, "016_oblaviaGhsCore", "src", "Resources", "SQL");
+        private static readonly string GhsSql = Path.Combine(Repo, "oblavia.Ghs.Core", "src", "Resources", "SQL");
         private readonly string m_Dir = Path.Combine(Path.GetTempPath(), "zr-" + Guid.NewGuid().ToString("N"));
 
         public ZalleRelTests() { Directory.CreateDirectory(m_Dir); }
@@ -71,9 +71,9 @@ namespace ZalleRel.Tests
             return db;
         }
 
-        private string Nfpa(string name = "nfpa.db", string extra = "") { return Db(name, extra, Path.Combine(Repo, "012_oblavia", "src", "nfpa.sql")); }
+        private string Nfpa(string name = "nfpa.db", string extra = "") { return Db(name, extra, Path.Combine(Repo, "oblavia", "src", "nfpa.sql")); }
 
-        private string Lanlador(string extra = "") { return Db("lanlador.db", extra, Path.Combine(Repo, "012_oblavia", "src", "lanlador.sql")); }
+        private string Lanlador(string extra = "") { return Db("lanlador.db", extra, Path.Combine(Repo, "oblavia", "src", "lanlador.sql")); }
 
         private string Ghs(string name = "chemicals.db", string extra = "")
         {

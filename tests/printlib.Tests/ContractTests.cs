@@ -8,7 +8,7 @@ namespace printlib.Tests
     public class ContractTests
     {
         /// <summary>
-        /// The shell switches modules with Normal/Edit/New, 012's forms and the modules test their
+        /// The shell switches modules with Normal/Edit/New, printlib's forms and the modules test their
         /// own names; a form's mode field starts at 0, which must be the view mode.
         /// </summary>
         [Fact]
