@@ -189,7 +189,7 @@ namespace RulerUI
                     // inserted (unitWidth - totalWidth - remainder, which is 0 on the first pass),
                     // so labels stay on whole multiples of m_DivisionScale. Example: at 96 px per
                     // division with scale 2, position 192 reads 4.
-                    double number = (currentpos + m_OriginOffset - (int)(unitWidth - totalWidth - remainder)) * m_DivisionScale / ZoomedScaledPixelsPerDivision;
+                    double number = (currentpos + m_OriginOffset - (unitWidth - totalWidth - remainder)) * m_DivisionScale / ZoomedScaledPixelsPerDivision;
 
                     // Extra pixels go only to divisions whose label lies inside [0, RealWidth).
                     // Each one gets the remainder divided by the number of major divisions left
@@ -205,7 +205,7 @@ namespace RulerUI
                     
                     // Minor ticks use the same rounded split as ScaleDivisions, widened by this
                     // division's extra pixels.
-                    for (int n = 0; n < (int)m_DivisionsCount - 1; n++)
+                    for (int n = 0; n < m_DivisionsCount - 1; n++)
                     {
                         int divisionWidth = Convert.ToInt32(Math.Round(Convert.ToDouble((ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval + extraDivisionPixelWidth - configuredExtraDivisionPixelWidth)) / (m_DivisionsCount - n)));
 
@@ -378,7 +378,7 @@ namespace RulerUI
         /// </summary>
         public bool PreFilterMessage(ref Message m)
         {
-            int msg = (int)m.Msg;
+            int msg = m.Msg;
             if (msg == (int)WinMessageEvents.WM_MOUSEMOVE)
             {
                 if (m_Orientation == RulerOrientation.Horizontal)
@@ -625,7 +625,7 @@ namespace RulerUI
             {
                 // Units from the ruler origin: (cursor + offset) / (PixelsPerUnit × zoom).
                 // Example: cursor 150, offset 42, 96 px and zoom 1 give 2.
-                return (double)(m_CursorPosition + m_OriginOffset) / ((double)m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
+                return (double)(m_CursorPosition + m_OriginOffset) / (m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
             }
         }
         [Browsable(false)]
@@ -739,7 +739,7 @@ namespace RulerUI
                 // OriginOffset is not added here because ArtifactOrigin is already in ruler
                 // pixels; drawing subtracts the offset. Example: origin 192, 96 px and zoom 2 give
                 // 1.
-                return (double)m_ArtifactOrigin / ((double)m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
+                return (double)m_ArtifactOrigin / (m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
             }
         }
         [Browsable(false)]
@@ -748,7 +748,7 @@ namespace RulerUI
         {
             get
             {
-                return (double)m_ArtifactSize / ((double)m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
+                return (double)m_ArtifactSize / (m_RulerUnit.PixelsPerUnit * m_ZoomLevel);
             }
         }
 
