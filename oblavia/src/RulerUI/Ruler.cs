@@ -166,10 +166,10 @@ namespace RulerUI
                 //Range of the ruler
                 int end = m_Orientation == RulerOrientation.Horizontal ? Width : Height;
                 int majorDivisionCount = m_OriginOffset / (ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval);
-                int m_DrawableOriginOffset = -m_OriginOffset - Math.Abs(majorDivisionCount * ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval);
+                int drawableOriginOffset = -m_OriginOffset - Math.Abs(majorDivisionCount * ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval);
                 // Starts before the visible edge so the partly scrolled-off major division there
                 // is still drawn.
-                int pos = m_DrawableOriginOffset - (ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval);
+                int pos = drawableOriginOffset - (ZoomedScaledPixelsPerDivision * m_MajorDivisionInterval);
                 // Pixels lost to integer truncation between the true length and the total of the
                 // scaled divisions. Example: 4 units at 96 px, zoom 0.33 and scale 1 give
                 // unitWidth 126, a division width of 31 and totalWidth 124, so remainder is 2.
