@@ -50,7 +50,7 @@ namespace oblavia.Odbc
 				ret = ODBC.SQLAllocHandle(SqlHandleType.Env, IntPtr.Zero, out env);
 				// Any non-zero handle is freed even on a non-success code so the probe never leaks
 				// it.
-				if (ret == 0 || env != IntPtr.Zero)
+				if (ret == SqlReturnType.Success || env != IntPtr.Zero)
 				{
 					ODBC.SQLFreeHandle(SqlHandleType.Env, env);
 				}
@@ -150,7 +150,7 @@ namespace oblavia.Odbc
 
 				ret = ODBC.SQLAllocHandle(SqlHandleType.Env, IntPtr.Zero, out m_hEnv);
 
-				if (ret != 0) // SQL_SUCCESS
+				if (ret != SqlReturnType.Success)
 				{
 					return null; // Unable to acquire environment handle
 				}
@@ -158,7 +158,7 @@ namespace oblavia.Odbc
 				ret = ODBC.SQLSetEnvAttr(m_hEnv, SqlAttributeType.OdbcVersion,
 					new IntPtr(2), 0);
 
-				if (ret != 0) // SQL_SUCCESS
+				if (ret != SqlReturnType.Success)
 				{
 					return null; // Unable to set the
 				}				 // ODBC version attribute
@@ -169,7 +169,7 @@ namespace oblavia.Odbc
 						dr, (short)dr.Capacity, out pcb2);
 
 				// Stops at SQL_NO_DATA after the last source, or on any error.
-				while (ret == 0 || ret == SqlReturnType.SuccessWithInfo)
+				while (ret == SqlReturnType.Success || ret == SqlReturnType.SuccessWithInfo)
 				{
 					/* append the most recent DSN to the list */
 					list.Add(dsn.ToString());
