@@ -135,7 +135,7 @@ namespace oblavia.Odbc
 			{
 				// Must run under .NET 2.0 for these odbc32.dll P\Invoke to work.
 				SqlReturnType ret = SqlReturnType.Success;
-				IntPtr m_hEnv = IntPtr.Zero;
+				IntPtr hEnv = IntPtr.Zero;
 				StringCollection list = new StringCollection();
 
 				// Buffers hold 32 characters; longer DSN names come back truncated but still
@@ -148,14 +148,14 @@ namespace oblavia.Odbc
 
 				pcb1 = pcb2 = 0;
 
-				ret = ODBC.SQLAllocHandle(SqlHandleType.Env, IntPtr.Zero, out m_hEnv);
+				ret = ODBC.SQLAllocHandle(SqlHandleType.Env, IntPtr.Zero, out hEnv);
 
 				if (ret != SqlReturnType.Success)
 				{
 					return null; // Unable to acquire environment handle
 				}
 
-				ret = ODBC.SQLSetEnvAttr(m_hEnv, SqlAttributeType.OdbcVersion,
+				ret = ODBC.SQLSetEnvAttr(hEnv, SqlAttributeType.OdbcVersion,
 					new IntPtr(2), 0);
 
 				if (ret != SqlReturnType.Success)
@@ -164,7 +164,7 @@ namespace oblavia.Odbc
 				}				 // ODBC version attribute
 
 
-				ret = ODBC.SQLDataSources(m_hEnv,
+				ret = ODBC.SQLDataSources(hEnv,
 						SqlFetchType.First, dsn, (short)dsn.Capacity, out pcb1,
 						dr, (short)dr.Capacity, out pcb2);
 
@@ -177,7 +177,7 @@ namespace oblavia.Odbc
 					/* Loop through DSNs until we get to the end */
 					dsn = new StringBuilder(32);
 
-					ret = ODBC.SQLDataSources(m_hEnv,
+					ret = ODBC.SQLDataSources(hEnv,
 						SqlFetchType.Next, dsn, (short)dsn.Capacity, out pcb1,
 						dr, (short)dr.Capacity, out pcb2);
 				}
