@@ -149,7 +149,7 @@ namespace oblavia
                 {
                     // dest is a managed copy, so advancing dest.options below leaves the native
                     // pointer that cupsFreeDests frees untouched.
-                    options = (CUPS_OPTIONS)Marshal.PtrToStructure((IntPtr)dest.options, typeof(CUPS_OPTIONS));
+                    options = (CUPS_OPTIONS)Marshal.PtrToStructure(dest.options, typeof(CUPS_OPTIONS));
                     strName = Marshal.PtrToStringAnsi(options.name);
                     strValue = Marshal.PtrToStringAnsi(options.val);
                     // NameValueCollection joins repeated names with commas, and such a joined
