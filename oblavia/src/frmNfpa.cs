@@ -582,8 +582,8 @@ namespace oblavia
 							{
 								g.DrawString(strText, 
 								                c.Font, Brushes.Black, 
-								                (float)(c.Location.X + c.Margin.Left + (c.Width - g.MeasureString(strText, c.Font).Width) / 2),
-								                (float)(c.Location.Y + (lineCount * size.Height) + 2)); // updated to fetch the actual client sizes
+								                c.Location.X + c.Margin.Left + (c.Width - g.MeasureString(strText, c.Font).Width) / 2,
+								                c.Location.Y + (lineCount * size.Height) + 2); // updated to fetch the actual client sizes
 							}
 							else if (c.GetType() == typeof (TextBox))
 							{
@@ -609,8 +609,8 @@ namespace oblavia
 						{
 							g.DrawString(strText,
 							                c.Font, Brushes.Black,
-							                (float)(c.Location.X + c.Margin.Left + (c.Width - g.MeasureString(strText, c.Font).Width) / 2),
-							                (float)(c.Location.Y + (lineCount * size.Height) + 2));
+							                c.Location.X + c.Margin.Left + (c.Width - g.MeasureString(strText, c.Font).Width) / 2,
+							                c.Location.Y + (lineCount * size.Height) + 2);
 						}
 						else if (c.GetType() == typeof (TextBox))
 						{
@@ -1209,7 +1209,7 @@ namespace oblavia
 					}
 					// Keeps the page's aspect ratio: a 300 x 600 page with a window height of 500
 					// gives a width of 250.
-					pp.Width = Convert.ToInt32((float) (pDoc.DefaultPageSettings.Bounds.Width / (float) pDoc.DefaultPageSettings.Bounds.Height) * pp.Height);
+					pp.Width = Convert.ToInt32((pDoc.DefaultPageSettings.Bounds.Width / (float) pDoc.DefaultPageSettings.Bounds.Height) * pp.Height);
 				}
 			}
 			
