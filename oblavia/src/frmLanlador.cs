@@ -620,10 +620,10 @@ namespace oblavia
             grfx.DrawString(firstString, firstFont, Brushes.Black, x, y2, sf);
             grfx.DrawString(secondString, secondFont, Brushes.Black, x + tabStops[0], y, sf);
 
-            SizeF secondString1 = grfx.MeasureString(secondString, secondFont, new PointF(x + tabStops[0], y), sf);
+            SizeF secondStringSize = grfx.MeasureString(secondString, secondFont, new PointF(x + tabStops[0], y), sf);
             // Returns the right edge of the second string so a caller can place more text after
             // it, as the incident energy unit does.
-            return x + tabStops[0] + secondString1.Width;
+            return x + tabStops[0] + secondStringSize.Width;
         }
 
         protected virtual void PrintStringsSameRowMultiRow(Graphics grfx, PointF startLocation, Font firstFont, string firstString, int widthFirst, Font secondFont, string secondString, int widthSecond, StringFormat sf)
@@ -643,10 +643,10 @@ namespace oblavia
             float floatCount;
             float[] tabStops = sf.GetTabStops(out floatCount);
 
-            RectangleF Ret1 = new RectangleF(startLocation, new Size(widthFirst + widthSecond, (int)sizeFirst.Height * intNumbersColumns));
-            grfx.DrawText(firstString, firstFont, Brushes.Black, Ret1, sf);
-            RectangleF Ret2 = new RectangleF(new PointF(startLocation.X + tabStops[0], startLocation.Y + yTempOffset), new Size(widthFirst + widthSecond, (int)sizeFirst.Height * intNumbersColumns));
-            grfx.DrawText(secondString, secondFont, Brushes.Black, Ret2, sf);
+            RectangleF firstRect = new RectangleF(startLocation, new Size(widthFirst + widthSecond, (int)sizeFirst.Height * intNumbersColumns));
+            grfx.DrawText(firstString, firstFont, Brushes.Black, firstRect, sf);
+            RectangleF secondRect = new RectangleF(new PointF(startLocation.X + tabStops[0], startLocation.Y + yTempOffset), new Size(widthFirst + widthSecond, (int)sizeFirst.Height * intNumbersColumns));
+            grfx.DrawText(secondString, secondFont, Brushes.Black, secondRect, sf);
         }
         
         protected virtual void PrintStringsSameRowMultiRow(Graphics grfx, Control ctrl1, Control ctrl2, string text1, string text2)
