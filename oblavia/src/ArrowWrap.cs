@@ -1006,11 +1006,11 @@ namespace oblavia
             float perArrowHeight = (float)m_WrapLength / (float)m_ArrowCount;
             float unALignedTop = (perArrowHeight - arrowHeight) / 2;
 
-            Brush blitz = new SolidBrush(m_WrapBackColor);
+            Brush backgroundBrush = new SolidBrush(m_WrapBackColor);
 
             if (!m_IsPrinting || Properties.Settings.Default.PrintFullColor)
             {
-                g.FillRectangle(blitz, new Rectangle(0, 0, m_WrapWidth, m_WrapLength));
+                g.FillRectangle(backgroundBrush, new Rectangle(0, 0, m_WrapWidth, m_WrapLength));
             }
 
             // The last arrow is drawn separately, anchored to the band end at m_WrapLength -
@@ -1025,7 +1025,7 @@ namespace oblavia
             RectangleF destRect2 = new RectangleF(unALignedLeft, m_WrapLength - perArrowHeight + unALignedTop, arrowWidth, arrowHeight);
             g.DrawImage(m_CurrentArrow, destRect2, colorMap);
 
-            blitz.Dispose();
+            backgroundBrush.Dispose();
             g.Restore(state);
         }
 
