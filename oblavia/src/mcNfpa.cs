@@ -809,7 +809,7 @@ namespace oblavia
 
 		public bool DeleteRecord()
 		{
-			bool sus = false;
+			bool success = false;
 			DialogResult result = MessageBox.Show(string.Format(CultureInfo.CurrentCulture,
 				Localizable.DeleteRecordConfirmFormatted,
 				RecordName),
@@ -817,8 +817,8 @@ namespace oblavia
 
 			if (result == DialogResult.Yes)
 			{
-				sus = this.deleteRecord(m_Form.ChemicalName);
-				if (sus)
+				success = this.deleteRecord(m_Form.ChemicalName);
+				if (success)
 					this.m_ChemicalIds.DefaultView.Delete(this.m_RecordNumber);
 
 				//To fix a NullReferenceException, In the case of deleting the
@@ -833,7 +833,7 @@ namespace oblavia
 				else if (!this.getRecord(this.m_RecordNumber))
 					this.getRecord("Prev");
 			}
-			return sus;
+			return success;
 		}
 
 		public bool SaveRecord()
@@ -853,7 +853,7 @@ namespace oblavia
 			DataRow[] dr = m_ChemicalIds.Select(
 				string.Format(m_DataSource.RetrieveString("ChemName") + " = '{0}'",
 				MonoSupport.IsRunningOnMono ? MonoSupport.EscapeCharsForRowFilter(newName) : newName.Replace("'", "''")));
-			bool sus = false;
+			bool success = false;
 
 
 			if (m_Form.CurrentMode == DisplayMode.New)
@@ -863,10 +863,10 @@ namespace oblavia
 					if (MessageBox.Show(Localizable.OverwriteExistingRecordPrompt,
 						"Confirm Save", MessageBoxButtons.YesNo,
 						MessageBoxIcon.Warning) == DialogResult.Yes)
-						sus = this.saveRecord(newName, m_Form.getLabel()); //overwrite?
+						success = this.saveRecord(newName, m_Form.getLabel()); //overwrite?
 				}
 				else
-					sus = this.saveRecord(null, m_Form.getLabel()); //Insert new
+					success = this.saveRecord(null, m_Form.getLabel()); //Insert new
 			}
 			else if (m_Form.CurrentMode == DisplayMode.Edit)
 			{
@@ -876,26 +876,26 @@ namespace oblavia
 					// another record asks first, then saves under the new name and deletes the old
 					// record.
 					if (startName == newName) //name not changed?
-						sus = this.saveRecord(startName, m_Form.getLabel()); //Update
+						success = this.saveRecord(startName, m_Form.getLabel()); //Update
 					else if (MessageBox.Show(Localizable.OverwriteExistingRecordPrompt, "Confirm Save", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
 					{
-						sus = this.saveRecord(newName, m_Form.getLabel());
+						success = this.saveRecord(newName, m_Form.getLabel());
 						// The delete result is ignored, so the save is reported as successful even
 						// if the old row stays.
 						this.deleteRecord(startName);
 					}
 				}
 				else
-					sus = this.saveRecord(startName, m_Form.getLabel()); //Save with new name
+					success = this.saveRecord(startName, m_Form.getLabel()); //Save with new name
 			}
 
-			m_Saved = sus;
-			return sus;
+			m_Saved = success;
+			return success;
 		}
 
 		public bool SaveRecordAs()
 		{
-			bool sus = false;
+			bool success = false;
 			string startName = m_Form.ChemicalName;
 			string newName = m_Form.txtName.Text;
 			//added frmSaveRecordAs for new chemical name
@@ -937,13 +937,13 @@ namespace oblavia
 				if (MessageBox.Show(Localizable.OverwriteExistingRecordPrompt,
 					"Confirm Save As", MessageBoxButtons.YesNo,
 					MessageBoxIcon.Warning) == DialogResult.Yes)
-					sus = this.saveRecord(newName, tlbl); //overwrite?
+					success = this.saveRecord(newName, tlbl); //overwrite?
 			}
 			else
-				sus = this.saveRecord(null, tlbl); //Insert new           
+				success = this.saveRecord(null, tlbl); //Insert new           
 
-			m_Saved = sus;
-			return sus;
+			m_Saved = success;
+			return success;
 		}
 
 		public virtual bool OpenRecord()
