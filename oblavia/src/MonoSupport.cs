@@ -77,7 +77,7 @@ namespace oblavia
 		/// <param name="str">String to escape.</param>
 		public static string EscapeCharsForRowFilter(string str)
 		{
-			System.Text.StringBuilder str2 = new System.Text.StringBuilder();
+			System.Text.StringBuilder escaped = new System.Text.StringBuilder();
 			// A null str throws NullReferenceException.
 			for(int i = 0; i < str.Length; ++i)
 			{
@@ -86,27 +86,27 @@ namespace oblavia
 					// Brackets make the wildcard literal in RowFilter LIKE patterns. "50%" becomes
 					// "50[%]" and "]" becomes "[]]".
 					case '%': case '*': case '[': case ']':
-						str2.Append("[").Append(str[i]).Append("]"); // Escape % symbol.
+						escaped.Append("[").Append(str[i]).Append("]"); // Escape % symbol.
 						break;
 					case '\\':
 						// The backslash is doubled. "a\b" becomes "a\\b".
-						str2.Append("\\").Append(str[i]);
+						escaped.Append("\\").Append(str[i]);
 						break;
 					case '\'':
                         // The quote is doubled inside a quoted literal. "O'Neil" becomes
                         // "O''Neil".
-                        str2.Append("''");
+                        escaped.Append("''");
 						break;
                     case '&':
-                        str2.Append(str[i]);
+                        escaped.Append(str[i]);
                         break;
 					default:
-						str2.Append(str[i]);
+						escaped.Append(str[i]);
 						break;
 				}
 			}
 
-			return str2.ToString();
+			return escaped.ToString();
 		}
 
         /// <summary>
