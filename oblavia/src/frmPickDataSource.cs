@@ -1663,8 +1663,7 @@ namespace oblavia
                     string prompt = Localizable.DateOfAssessmentPrompt;
                     if (m_DateFormat != null && m_DateFormat.GetLength(0) > 0)
                     {
-                        string[] dateFormat = m_DateFormat;
-                        foreach (string format in dateFormat)
+                        foreach (string format in m_DateFormat)
                         {
                             // Each format is appended followed by ": ". For { "dd.MM.yyyy" } the
                             // prompt ends in "dd.MM.yyyy: ".
