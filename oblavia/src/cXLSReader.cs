@@ -22,8 +22,7 @@ namespace oblavia
                 // Each table holds one non-empty sheet, in workbook order and named after the
                 // sheet.
                 m_Data                                  =   new List<DataTable>();
-                String xlsOpenFile                      =   DataSource;
-                workbook                                =   NExcel.Workbook.getWorkbook(new FileInfo(xlsOpenFile));
+                workbook                                =   NExcel.Workbook.getWorkbook(new FileInfo(DataSource));
 
                 foreach (NExcel.Sheet sheet in workbook.Sheets)
                 {
