@@ -253,8 +253,7 @@ namespace oblavia
             fd.Multiselect = true;
             if (fd.ShowDialog() == DialogResult.OK)
             {
-                String[] fnames = fd.FileNames;
-                foreach (String f in fnames)
+                foreach (String f in fd.FileNames)
                 {
                     // Keyed by base name, so a second file differing only in extension is skipped.
                     String name = Path.GetFileNameWithoutExtension(f);
