@@ -1234,11 +1234,11 @@ namespace oblavia.Ghs.Core
                     }
                 }
 
-                using (SqlCeCommand validProductHArgetSymbolCmd = new SqlCeCommand(global::oblavia.Ghs.Core.Properties.Resources.SelectProduct_HazardSymbol, m_Connection))
+                using (SqlCeCommand validProductHazardSymbolCmd = new SqlCeCommand(global::oblavia.Ghs.Core.Properties.Resources.SelectProduct_HazardSymbol, m_Connection))
                 {
-                    validProductHArgetSymbolCmd.Parameters.Add("@ProductId", label.ProductId);
+                    validProductHazardSymbolCmd.Parameters.Add("@ProductId", label.ProductId);
 
-                    using (SqlCeDataReader hsReader = validProductHArgetSymbolCmd.ExecuteReader())
+                    using (SqlCeDataReader hsReader = validProductHazardSymbolCmd.ExecuteReader())
                     {
                         while (hsReader.Read())
                         {
