@@ -170,9 +170,8 @@ namespace oblavia.Ghs.Core
         /// </summary>
         private static void ExecuteSQL(string sql, SqlCeConnection connection)
         {
-            string text = sql as string;
             // remove comments
-            List<string> list = new List<string>(text.Split(new string[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries));
+            List<string> list = new List<string>(sql.Split(new string[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries));
             for (int i = list.Count - 1; i >= 0; i--)
             {
                 if (list[i].StartsWith("--", StringComparison.OrdinalIgnoreCase))
