@@ -179,9 +179,9 @@ namespace oblavia.Ghs.Core
                     list.RemoveAt(i);
                 }
             }
-            string temp = String.Join(Environment.NewLine, list.ToArray());
+            string noCommentSql = String.Join(Environment.NewLine, list.ToArray());
             // Break into distinct statements
-            string[] statements = temp.Split(new string[] { ";" + Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
+            string[] statements = noCommentSql.Split(new string[] { ";" + Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
 
             SqlCeCommand cmd = new SqlCeCommand();
             cmd.Connection = connection;
