@@ -2040,7 +2040,7 @@ namespace oblavia.Ghs.Core
                 }
                 else if (image.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Wmf))
                 {
-                    // Use GetMetaFilBitsEx to get all the bits in the metafile and save them to the buffer
+                    // Use GetMetaFileBitsEx to get all the bits in the metafile and save them to the buffer
                     cBytes = GetMetaFileBitsEx(hEmf, 0, null);
                     buffer = new byte[(int)cBytes];
                     GetMetaFileBitsEx(hEmf, cBytes, buffer);
