@@ -474,10 +474,10 @@ namespace oblavia.Ghs.Core
 						
 						tx.Commit();
 					}
-					catch(OdbcException sce)
+					catch(OdbcException ex)
 					{
-						Console.WriteLine(sce.Message);
-						Console.WriteLine(sce.StackTrace);
+						Console.WriteLine(ex.Message);
+						Console.WriteLine(ex.StackTrace);
 						tx.Rollback();
 					}
 				}
@@ -675,10 +675,10 @@ namespace oblavia.Ghs.Core
 						
 						tx.Commit();
 					}
-					catch(OdbcException sce)
+					catch(OdbcException ex)
 					{
-						Console.WriteLine(sce.Message);
-						Console.WriteLine(sce.StackTrace);
+						Console.WriteLine(ex.Message);
+						Console.WriteLine(ex.StackTrace);
 						
 						tx.Rollback();
 					}
