@@ -133,11 +133,9 @@ namespace oblavia.Ghs.Core
 		private static void ExecuteSQL(string sql, OdbcConnection connection)
 		{
 			//Split the script up into SQL statements
-			string multiSql = sql;
-			
 			// Lines are split on Environment.NewLine, and empty lines are dropped. A script using
 			// a different line ending stays a single line.
-			List<string> list = new List<string>(multiSql.Split(new string[] { System.Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries));
+			List<string> list = new List<string>(sql.Split(new string[] { System.Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries));
 			// Only lines that begin with "--" in the first column are dropped. An indented comment
 			// line stays in the statement.
 			for (int i = list.Count - 1; i >= 0; i--)
