@@ -99,7 +99,7 @@ namespace oblavia.Ghs.Core
 				{
 					// Each symbol is a square with side Bounds.Height, placed at X + Height * i.
 					// For example, a height of 20 puts symbols at X, X + 20 and X + 40.
-					e.Graphics.DrawImage(((GhsHazardSymbolCollection)lvwSubItemHazardSymbols.Tag)[i].ViewSymbol, lvwSubItemHazardSymbols.Bounds.X + lvwSubItemHazardSymbols.Bounds.Height * i, lvwSubItemHazardSymbols.Bounds.Y, lvwSubItemHazardSymbols.Bounds.Height, lvwSubItemHazardSymbols.Bounds.Height);
+					e.Graphics.DrawImage(symbolCollection[i].ViewSymbol, lvwSubItemHazardSymbols.Bounds.X + lvwSubItemHazardSymbols.Bounds.Height * i, lvwSubItemHazardSymbols.Bounds.Y, lvwSubItemHazardSymbols.Bounds.Height, lvwSubItemHazardSymbols.Bounds.Height);
 				}
 				e.Graphics.ResetClip();
 			}
