@@ -99,16 +99,16 @@ namespace oblavia.Ghs.Core {
     /// <summary>
     /// Constructs a frmSupplierInfo form.
     /// </summary>
-    /// <param name="ghsDatabse">
+    /// <param name="ghsDatabase">
     /// The <see cref="IGhsDatabase"/> to persist the Supplier data in.
     /// </param>
     /// <param name="suppliers">
     /// The <see cref="GhsSupplierCollection"/> associated with the <see cref="GhsSdsProduct"/>.
     /// </param>
-    public frmSupplierInfo(IGhsDatabase ghsDatabse, GhsSupplierCollection suppliers) {
+    public frmSupplierInfo(IGhsDatabase ghsDatabase, GhsSupplierCollection suppliers) {
       InitializeComponent();
 
-      this.m_GhsDatabase = ghsDatabse;
+      this.m_GhsDatabase = ghsDatabase;
 
       this.m_Suppliers = new BindingList<GhsSupplier>(suppliers);
       this.lbSuppliers.DataSource = this.m_Suppliers;
