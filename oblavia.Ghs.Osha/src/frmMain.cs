@@ -1488,8 +1488,8 @@ namespace oblavia.Ghs.Osha
                 }
                 else if (invalidObject is GhsSignalWord)
                 {
-                    GhsSignalWord invSworld = invalidObject as GhsSignalWord;
-                    lbInvalids.Items.Add(string.Format(CultureInfo.CurrentCulture, Core.Localizable.InvalidSignalWordFormatted, invSworld.SignalWord));
+                    GhsSignalWord invSignalWord = invalidObject as GhsSignalWord;
+                    lbInvalids.Items.Add(string.Format(CultureInfo.CurrentCulture, Core.Localizable.InvalidSignalWordFormatted, invSignalWord.SignalWord));
                 }
             }
 
