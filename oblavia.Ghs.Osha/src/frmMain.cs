@@ -66,7 +66,7 @@ namespace oblavia.Ghs.Osha
         /// </summary>
         public System.Drawing.Size DieSize
         {
-            get { return (System.Drawing.Size)m_ViewLabel.PrintSize; }
+            get { return m_ViewLabel.PrintSize; }
         }
 
         /// <summary>
