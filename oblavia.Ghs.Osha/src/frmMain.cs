@@ -1003,7 +1003,7 @@ namespace oblavia.Ghs.Osha
                         else
                         {
                             DeserializeAndSetViewLabel(
-                                ((GhsTemplateFamily)mi.Tag)[m_GhsLabel.HazardSymbols.Count]);
+                                selectedFamily[m_GhsLabel.HazardSymbols.Count]);
                             break;
                         }
                     }
@@ -2128,7 +2128,7 @@ namespace oblavia.Ghs.Osha
                         else
                         {
                             ManagePrintLabel(
-                                ((GhsTemplateFamily)mi.Tag)[m_GhsLabel.HazardSymbols.Count],
+                                selectedFamily[m_GhsLabel.HazardSymbols.Count],
                                 mi.Text);
                             break;
                         }
