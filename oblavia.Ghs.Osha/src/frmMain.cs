@@ -1857,9 +1857,7 @@ namespace oblavia.Ghs.Osha
 
                 XmlRootAttribute xRoot = new XmlRootAttribute("dlpx");
                 XmlSerializer xs = new XmlSerializer(typeof(cPanel), xRoot);
-                Object of = xs.Deserialize(reader);
-
-                cPanel cp = (cPanel)of;
+                cPanel cp = (cPanel)xs.Deserialize(reader);
 
                 memory.Close();
                 memory.Dispose();
