@@ -1694,7 +1694,7 @@ namespace oblavia.Ghs.Osha
             ((cSwapTextBox)m_PrintLabel.Controls["HazardStatements"]).PrintText = m_GhsLabel.HazardStatement;
             ((cSwapTextBox)m_PrintLabel.Controls["PrecautionaryStatements"]).PrintText = m_GhsLabel.PrecautionaryMeasures;
 
-            if ((cTransparentLabelBase)m_PrintLabel.Controls["SupplementalInfo"] != null)
+            if (m_PrintLabel.Controls["SupplementalInfo"] != null)
             {
                 ((cTransparentLabelBase)m_PrintLabel.Controls["SupplementalInfo"]).PrintText = m_GhsLabel.SupplementalInformation;
             }
@@ -1724,7 +1724,7 @@ namespace oblavia.Ghs.Osha
                     0);
             }
 
-            if ((cSwapTextBox)m_PrintLabel.Controls["SignalWord"] != null)
+            if (m_PrintLabel.Controls["SignalWord"] != null)
             {
                 cSwapTextBox s = (cSwapTextBox)m_PrintLabel.Controls["SignalWord"];
                 s.PrintFont = GetResizedFont(
