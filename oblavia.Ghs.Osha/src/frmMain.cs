@@ -3695,7 +3695,7 @@ namespace oblavia.Ghs.Osha
 
             this.AutoSizePrintFonts(g);
 
-            ((iPrintableControl)m_PrintLabel).Print(g);
+            m_PrintLabel.Print(g);
 
             m_GhsLabel = oldLabel;
         }
