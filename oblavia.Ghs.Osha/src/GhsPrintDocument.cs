@@ -334,14 +334,14 @@ namespace oblavia.Ghs.Osha {
                 List<string> truncated = new List<string>();
 
                 string name;
-                foreach (string otherName in names) {
+                foreach (string displayName in names) {
                     // Control names carry no spaces.
-                    name = otherName.Replace(" ", string.Empty);
+                    name = displayName.Replace(" ", string.Empty);
 
                     if (m_Template.Controls[name] != null && 
                         ((cTransparentLabelBase) m_Template.Controls[name]).IsTruncated
                     ) {
-                        truncated.Add(otherName);
+                        truncated.Add(displayName);
                     }
                 }
 
