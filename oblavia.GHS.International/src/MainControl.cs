@@ -84,8 +84,8 @@ namespace oblavia.GHS.International
         /// </summary>
         private static Assembly CurrentDomain_AssemblyResolve(Object sender, ResolveEventArgs args)
         {
-            string sourceFolderPath = Path.Combine(Application.StartupPath, Path.Combine("modules", "Label Designer.dll"));
-            return Assembly.LoadFile(sourceFolderPath);
+            string assemblyPath = Path.Combine(Application.StartupPath, Path.Combine("modules", "Label Designer.dll"));
+            return Assembly.LoadFile(assemblyPath);
         }
 
 		#region IMainControlBase
