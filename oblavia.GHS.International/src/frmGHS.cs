@@ -288,8 +288,7 @@ namespace oblavia.GHS.International
             pbLabel.Controls.Add(m_ViewLabel);
 
             Rectangle displayRect = pbLabel.DisplayRectangle;
-            Rectangle m_ViewLabelEditingSurface = m_ViewLabel.EditingSurface;
-            displayRect.Offset(m_ViewLabelEditingSurface.Left, m_ViewLabel.EditingSurface.Top);
+            displayRect.Offset(m_ViewLabel.EditingSurface.Left, m_ViewLabel.EditingSurface.Top);
 
             ProductIdentifier = (cSwapTextBox)m_ViewLabel.Controls["ProductIdentifier"];
             txtName.Font = ProductIdentifier.PrintFont;
