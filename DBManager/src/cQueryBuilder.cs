@@ -113,11 +113,11 @@ namespace DBManager
                 m_SelectStatement = "SELECT ";
             }
 
-            expression.AddTablesToQuery((iQueryBuilder)this);
+            expression.AddTablesToQuery(this);
             
             if (!m_SelectStatement.Contains("*"))
             {
-                expression.AddTablesToQuery((iQueryBuilder)this);
+                expression.AddTablesToQuery(this);
                 if (m_SelectStatement.Length > 8)
                 {
                     m_SelectStatement += ", " + Agg + "(" + expression.ToString() + ") ";
@@ -154,7 +154,7 @@ namespace DBManager
                 m_SelectStatement = "SELECT ";
             }
             
-            expression.AddTablesToQuery((iQueryBuilder)this);
+            expression.AddTablesToQuery(this);
 
             if (!m_SelectStatement.Contains("*"))
             {
