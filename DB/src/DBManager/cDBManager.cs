@@ -43,8 +43,8 @@ namespace DBManager
         /// <param name="conStr">connection string</param>
         public cDBManager(string dbms, string conStr)
         {
-            object[] queryParams = new object[]{conStr};
-            object[] constructorArgs = new object[0];
+            object[] constructorArgs = new object[]{conStr};
+            object[] activationAttributes = new object[0];
             string access = "Provider=Microsoft.Jet.OLEDB.4.0;";
 
             switch (dbms)
@@ -52,12 +52,12 @@ namespace DBManager
                 case "SqlCe":
                     Assembly dllSqlCe = System.Reflection.Assembly.Load("DB.cDBSQLCE");
                     m_DB = dllSqlCe.CreateInstance("DB.cDBSQLCE",
-                        false, BindingFlags.Default, null, queryParams, null, constructorArgs) as DB.iDB;
+                        false, BindingFlags.Default, null, constructorArgs, null, activationAttributes) as DB.iDB;
                     break;
                 case "Sqlite":
                     Assembly dllSqlite = System.Reflection.Assembly.Load("DB.cDBSQLite");
                     m_DB = dllSqlite.CreateInstance("DB.cDBSQLite",
-                        false, BindingFlags.Default, null, queryParams, null, constructorArgs) as DB.iDB;
+                        false, BindingFlags.Default, null, constructorArgs, null, activationAttributes) as DB.iDB;
                     break;
                 case "MsAccess":
                     access += conStr;
