@@ -155,10 +155,9 @@ namespace ZalleRel
         return false;
       }
 
-      string extension;
       // The provider is chosen from the extension only, matched case-sensitively, so ".SDF"
       // throws.
-      switch (extension = Path.GetExtension(server))
+      switch (Path.GetExtension(server))
       {
         case ".db":
           m_Server = CreateSQLiteConnection(server);
@@ -213,9 +212,8 @@ namespace ZalleRel
         return false;
       }
 
-      string extension;
       // Unlike the server, a client cannot be an Access .mdb file.
-      switch (extension = Path.GetExtension(client))
+      switch (Path.GetExtension(client))
       {
         case ".db":
           m_Client = CreateSQLiteConnection(client);
