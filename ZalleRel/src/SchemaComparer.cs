@@ -140,15 +140,15 @@ namespace ZalleRel
         {
             SchemaVersion version = null;
             
-            bool wasClosed = false;
+            bool wasOpen = false;
             DataSet dbData = new DataSet();
 
-            // wasClosed actually means the connection was already open. It is true only then, so
-            // only a connection opened here is closed again.
+            // wasOpen is true only when the connection was already open, so only a connection
+            // opened here is closed again.
             if (server.State == ConnectionState.Closed)
                 server.Open();
             else
-                wasClosed = true;
+                wasOpen = true;
 
             DataTable tables = server.GetSchemaEx("Tables");
             if (tables.Select("TABLE_NAME = 'DatabaseSchema'").Length > 0)
@@ -167,7 +167,7 @@ namespace ZalleRel
                 }
             }
 
-            if ( !wasClosed )
+            if ( !wasOpen )
                 server.Close();
 
             return version;
@@ -278,13 +278,13 @@ namespace ZalleRel
         /// </summary>
         public static DataSet GetDataSet(DbConnection connection)
         {
-            bool wasClosed = false;
+            bool wasOpen = false;
             DataSet dataSet = new DataSet();
 
             if (connection.State == ConnectionState.Closed)
                 connection.Open();
             else
-                wasClosed = true;
+                wasOpen = true;
 
             DataTable tables = connection.GetSchemaEx("Tables");
 
@@ -319,7 +319,7 @@ namespace ZalleRel
 
             tables.Dispose();
 
-            if (!wasClosed)
+            if (!wasOpen)
             {
                 connection.Close();
             }
