@@ -38,39 +38,39 @@ namespace ZalleRel
       GenerateNodes();
       ResetNodes();
 
-      Node destinationNode = FindNode(m_Nodes, destination);
-      List<Node> prioirtyQueue = new List<Node>(m_Nodes);
+      Node currentNode = FindNode(m_Nodes, destination);
+      List<Node> priorityQueue = new List<Node>(m_Nodes);
 
       List<KeyValuePair<Node, Node>> endTable = new List<KeyValuePair<Node, Node>>();
 
       //  Process the remaining nodes until we either run out of nodes (the path is blocked) or we find
       //  the destination (source is older than any upgrade path.)
-      destinationNode.Distance = 0;
-      while (prioirtyQueue.Count != 0)
+      currentNode.Distance = 0;
+      while (priorityQueue.Count != 0)
       {
         // Every edge weighs 1, so sorting by distance picks the nearest unvisited node, as
         // Dijkstra's algorithm does.
-        prioirtyQueue.Sort((x, y) => x.Distance.CompareTo(y.Distance));
-        destinationNode = prioirtyQueue[0];
+        priorityQueue.Sort((x, y) => x.Distance.CompareTo(y.Distance));
+        currentNode = priorityQueue[0];
         // The search stops on reaching source, or when the nearest remaining node is unreachable.
-        if (destinationNode.Distance == Int32.MaxValue || destinationNode.Version.Version == source)
+        if (currentNode.Distance == Int32.MaxValue || currentNode.Version.Version == source)
         {
           // Couldn't reach the node, bad graph. OR couldn't find path for that version.
           break;
         }
-        foreach (Node edgeNode in destinationNode.Edges)
+        foreach (Node edgeNode in currentNode.Edges)
         {
-          int newDist = destinationNode.Distance + 1;
+          int newDist = currentNode.Distance + 1;
           if (newDist < edgeNode.Distance)
           {
             edgeNode.Distance = newDist;
             // Each improved edge is recorded as a pair (closer node, farther node); the last pair
             // should end at source when it is reached.
-            endTable.Add(new KeyValuePair<Node, Node>(destinationNode, edgeNode));
+            endTable.Add(new KeyValuePair<Node, Node>(currentNode, edgeNode));
           }
         }
-        destinationNode.Visited = true;
-        prioirtyQueue.Remove(destinationNode);
+        currentNode.Visited = true;
+        priorityQueue.Remove(currentNode);
       }
 
       // The last pair has to end at source, or no path was found.
