@@ -351,21 +351,21 @@ namespace ZalleRel.Commands
                 // and 2 are queued and get 5 and 6 after the loop.
                 for ( int id = 0; id <= curPK; id++ )
                 {
-                    DataRow toBeChecked = server.Tables[tableName].Rows.Find(id);
-                    DataRow checkAgainst = client.Tables[tableName].Rows.Find(id);
+                    DataRow serverRow = server.Tables[tableName].Rows.Find(id);
+                    DataRow clientRow = client.Tables[tableName].Rows.Find(id);
 
                     // Client rows whose id is absent from the server are queued too, so they are
                     // also moved.
-                    if (toBeChecked == null)
+                    if (serverRow == null)
                     {
-                        if (checkAgainst != null)
-                            readdRows.Enqueue(checkAgainst);
+                        if (clientRow != null)
+                            readdRows.Enqueue(clientRow);
                         else if (readdRows.Count != 0)
                             readdRows.Dequeue()[pkOrdinal] = id;
                     }
-                    else if (checkAgainst != null)
+                    else if (clientRow != null)
                     {
-                        readdRows.Enqueue(checkAgainst);
+                        readdRows.Enqueue(clientRow);
                     }
                 }
 
