@@ -938,9 +938,8 @@ namespace oblavia.DraleZo {
             // until it has run.
             if (this.InvokeRequired) {
                 SetText d = new SetText(setStatusText);
-                Object[] temp = { c, str };
 
-                this.Invoke(d, temp);
+                this.Invoke(d, new Object[] { c, str });
             } else {
                 // Shows the strip again even if setMode had hidden it.
                 statusStrp.Visible = true;
