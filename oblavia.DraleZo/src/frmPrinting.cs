@@ -641,10 +641,10 @@ namespace oblavia.DraleZo {
             if (Marshal.GetLastWin32Error() == ERROR_INSUFFICIENT_BUFFER) {
                 // bytesNeeded covers the structures and also the strings they point to, which sit
                 // in the same block.
-                IntPtr pinh = Marshal.AllocHGlobal((int)bytesNeeded);
-                if (WinSpoolFunctions.EnumPrinters(pefFlags, null, 2, pinh, bytesNeeded, ref bytesNeeded, ref numberReturned)) {
+                IntPtr printerInfoBuffer = Marshal.AllocHGlobal((int)bytesNeeded);
+                if (WinSpoolFunctions.EnumPrinters(pefFlags, null, 2, printerInfoBuffer, bytesNeeded, ref bytesNeeded, ref numberReturned)) {
                     var result = new WinSpool.PrinterInfo2[numberReturned];
-                    Int32 offset = pinh.ToInt32();
+                    Int32 offset = printerInfoBuffer.ToInt32();
                     // The structures lie back to back, so each one starts SizeOf(PrinterInfo2)
                     // bytes after the previous one.
                     Int32 inc = Marshal.SizeOf(typeof(PrinterInfo2));
@@ -654,10 +654,10 @@ namespace oblavia.DraleZo {
                         result[i] = (PrinterInfo2)Marshal.PtrToStructure(new IntPtr(offset), typeof(PrinterInfo2));
                         offset += inc;
                     }
-                    Marshal.FreeHGlobal(pinh);
+                    Marshal.FreeHGlobal(printerInfoBuffer);
                     return result;
                 }
-                Marshal.FreeHGlobal(pinh);
+                Marshal.FreeHGlobal(printerInfoBuffer);
             }
             throw new Win32Exception(Marshal.GetLastWin32Error());
         }
