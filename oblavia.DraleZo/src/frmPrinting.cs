@@ -90,7 +90,7 @@ namespace oblavia.DraleZo {
         private IMainControl activeModule; //IMainControl object of the currently loaded module
         private Hashtable m_Modules;       //Hashtable of loaded module names                    
         private DisplayMode mode;          //Current DisplayMode of the form
-        private Form frm;                  //The current form associated with the IMainControl activemodule                              
+        private Form activeModuleForm;     //The current form associated with the IMainControl activemodule                              
         private Hashtable m_Functions;      //A list of available functionality, typically used by the search box     
         private string[] m_args;
         private ToolStripItem lblSearchBy;
@@ -1233,12 +1233,12 @@ namespace oblavia.DraleZo {
                                         Properties.Settings.Default.Save();
                                     }
 
-                                    frm = activeModule.MainForm;
+                                    activeModuleForm = activeModule.MainForm;
                                     // The module's form becomes an MDI child placed at the
                                     // top-left of the client area.
-                                    frm.Location = new Point(0, 0);
-                                    frm.MdiParent = this;
-                                    frm.Show();
+                                    activeModuleForm.Location = new Point(0, 0);
+                                    activeModuleForm.MdiParent = this;
+                                    activeModuleForm.Show();
 
                                     var screenView = new ScreenViewHit(activeModule.ModuleName);
                                     screenView.Send();
