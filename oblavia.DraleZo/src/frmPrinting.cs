@@ -2023,7 +2023,7 @@ namespace oblavia.DraleZo {
         protected override bool ProcessDialogChar(char charCode) {
             // Without Alt, returning true swallows the character, so plain keys never fire menu or
             // button mnemonics in the main frame.
-            if (((int)Control.ModifierKeys & (int)Keys.Alt) == (int)Keys.Alt)
+            if ((Control.ModifierKeys & Keys.Alt) == Keys.Alt)
                 return base.ProcessDialogChar(charCode);
             else
                 return true;
