@@ -617,7 +617,7 @@ namespace oblavia.DraleZo
         {
             // Enter and Escape are already handled in KeyDown. They are dropped here so they are
             // not also processed as typed characters.
-            if (e.KeyChar == (char)13 || e.KeyChar == (char)27)
+            if (e.KeyChar == (char)Keys.Return || e.KeyChar == (char)Keys.Escape)
             {
                 e.Handled = true;
             }
