@@ -165,7 +165,7 @@ namespace oblavia.DraleZo
         private SearchResultsSizeGrip m_pnlDrag;
 
         private bool m_IsReset = true;
-        private string m_SearchText = string.Empty;
+        private string m_HintText = string.Empty;
 
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         [Browsable(false)]
@@ -235,7 +235,7 @@ namespace oblavia.DraleZo
 
             // Holds the hint text from the designer resources. Reset and leaving the control
             // restore it.
-            m_SearchText = txtSearch.Text;
+            m_HintText = txtSearch.Text;
 
             txtSearch.MouseWheel += new MouseEventHandler(txtSearch_MouseWheel);
 
@@ -544,7 +544,7 @@ namespace oblavia.DraleZo
         {
             PopInResults();
             m_IsReset = true;
-            txtSearch.Text = m_SearchText;
+            txtSearch.Text = m_HintText;
         }
 
         private void txtSearch_Enter(object sender, EventArgs e)
@@ -584,7 +584,7 @@ namespace oblavia.DraleZo
                 // The handler is detached so that restoring the hint does not clear m_IsReset or
                 // raise SearchTextChanged.
                 txtSearch.TextChanged -= new EventHandler(txtSearch_TextChanged);
-                txtSearch.Text = m_SearchText;
+                txtSearch.Text = m_HintText;
                 txtSearch.TextChanged += new EventHandler(txtSearch_TextChanged);
                 txtSearch.BackColor = SystemColors.Control;
                 txtSearch.ForeColor = SystemColors.GrayText;
