@@ -178,9 +178,9 @@ namespace oblavia.DraleZo
                 if (WinSpool.WinSpoolFunctions.OpenPrinter(printerName, out hPrinter, ref defaults))
                 {
                     IntPtr ptrBuff = GetHPrinterInfo(hPrinter, 2u);
-                    WinSpool.PrinterInfo2 d = (WinSpool.PrinterInfo2)Marshal.PtrToStructure(ptrBuff, typeof(WinSpool.PrinterInfo2));
+                    WinSpool.PrinterInfo2 printerInfo = (WinSpool.PrinterInfo2)Marshal.PtrToStructure(ptrBuff, typeof(WinSpool.PrinterInfo2));
                     Marshal.FreeHGlobal(ptrBuff);
-                    if (d.pDriverName.Contains("Graphic Products ZalraVia Toro"))
+                    if (printerInfo.pDriverName.Contains("Graphic Products ZalraVia Toro"))
                         return true;
                     else
                         return false;
