@@ -342,7 +342,6 @@ namespace oblavia.AmmoniaPipeMarking {
             m_PreviousUnit = null;
             InitializeComponent();
             m_PrintDocument = new PrintDocument();
-            string selectedPrinter = m_PrintDocument.PrinterSettings.PrinterName;
 
             if (MonoSupport.IsRunningOnMono)
             {
@@ -376,7 +375,6 @@ namespace oblavia.AmmoniaPipeMarking {
 
             string fMarkerFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_comp.cfg");
             string mMarkerFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_mark.cfg");
-            string lineEnd = Environment.NewLine;
 
             // Populate the components and marker body lists
             if (File.Exists(fMarkerFile)) {
