@@ -389,7 +389,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 }
                 finally {
                     if (tRead != null)
-                        ((IDisposable)tRead).Dispose();
+                        tRead.Dispose();
                 }
             }
             if (File.Exists(mMarkerFile)) {
@@ -402,7 +402,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 }
                 finally {
                     if (tRead != null)
-                        ((IDisposable)tRead).Dispose();
+                        tRead.Dispose();
                 }
             }
             // Asyncronously load the images
@@ -1106,7 +1106,7 @@ namespace oblavia.AmmoniaPipeMarking {
 
                 // The offset is multiplied by the graphics' translate factor.
                 g.TranslateTransform(rect.X * g.GetTranslateFactor(), rect.Y * g.GetTranslateFactor(), System.Drawing.Drawing2D.MatrixOrder.Prepend);
-                g.ScaleTransform((float)rect.Width / m_DocWidth, (float)rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                g.ScaleTransform(rect.Width / m_DocWidth, rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 String fMarker = String.Empty;
 
                 // Take the abbreviation up to the tab separator
@@ -1345,7 +1345,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 m_Font = FontSupport.GetFontInInches(g, m_Font, Convert.ToDouble(m_FontSize / 100.0), ref m_VerticalFontOffset);
 
                 g.TranslateTransform(rect.X * g.GetTranslateFactor(), rect.Y * g.GetTranslateFactor(), System.Drawing.Drawing2D.MatrixOrder.Prepend);
-                g.ScaleTransform((float)rect.Width / m_DocWidth, (float)rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
+                g.ScaleTransform(rect.Width / m_DocWidth, rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
 
                 GlyphMetrics letterM = MeasureText.MeasureCharacter(g, 'M', m_Font, FontSupport.MeasureMethod);
                 float textHeight = letterM.Height * ((m_IsPrinting) ? 1.0416666f : 1);
@@ -1447,11 +1447,11 @@ namespace oblavia.AmmoniaPipeMarking {
             // Diameter index 0 skips the checks. Answering No puts back the recommended value and
             // rewrites the box in the current unit.
             if ((cbDiameter.SelectedIndex != 0) &&
-                            ((m_DocHeight / 100.0) < ((PipeMarkerSize)m_IiarRecommendation).LabelHeightInches) && !m_IsClosing) {
+                            ((m_DocHeight / 100.0) < m_IiarRecommendation.LabelHeightInches) && !m_IsClosing) {
                 if (MessageBox.Show(Localizable.BelowIiarStandardsWarning,
                             Localizable.ConfirmWidthSetting, MessageBoxButtons.YesNo,
                             MessageBoxIcon.Warning) == DialogResult.No) {
-                    m_DocHeight = (int)(((PipeMarkerSize)m_IiarRecommendation).LabelHeightInches * 100);
+                    m_DocHeight = (int)(m_IiarRecommendation.LabelHeightInches * 100);
                     convertHeightToCurrentUnit();
                 }
             }
@@ -1464,12 +1464,12 @@ namespace oblavia.AmmoniaPipeMarking {
 
         private void txtFontHeight_Leave(object sender, EventArgs e) {
             if ((cbDiameter.SelectedIndex != 0) && rbMarkerPipe.Checked &&
-                    (m_FontSize / 100.0) < ((PipeMarkerSize)m_IiarRecommendation).FontHeightInches && !m_IsClosing) {
+                    (m_FontSize / 100.0) < m_IiarRecommendation.FontHeightInches && !m_IsClosing) {
                 if (MessageBox.Show(Localizable.BelowIiarStandardsWarning,
                             Localizable.ConfirmHeightSetting, MessageBoxButtons.YesNo,
                             MessageBoxIcon.Warning) == DialogResult.No) {
                     // The value is truncated to whole hundredths of an inch.
-                    m_FontSize = (int)(((PipeMarkerSize)m_IiarRecommendation).FontHeightInches * 100);
+                    m_FontSize = (int)(m_IiarRecommendation.FontHeightInches * 100);
                     convertFontToCurrentUnit();
                 }
             }
@@ -1484,11 +1484,11 @@ namespace oblavia.AmmoniaPipeMarking {
 
         private void txtLength_Leave(object sender, System.EventArgs e) {
             if ((cbDiameter.SelectedIndex != 0) && rbMarkerPipe.Checked &&
-                                    ((m_BodyWidth / 100.0) < ((PipeMarkerSize)m_IiarRecommendation).MinLength) && !m_IsClosing) {
+                                    ((m_BodyWidth / 100.0) < m_IiarRecommendation.MinLength) && !m_IsClosing) {
                 if (MessageBox.Show(Localizable.BelowIiarStandardsWarning,
                             Localizable.ConfirmLabelLengthSetting, MessageBoxButtons.YesNo,
                             MessageBoxIcon.Warning) == DialogResult.No) {
-                    m_BodyWidth = (int)(((PipeMarkerSize)m_IiarRecommendation).MinLength * 100);
+                    m_BodyWidth = (int)(m_IiarRecommendation.MinLength * 100);
                     convertWidthToCurrentUnit();
                 }
             }
@@ -1766,7 +1766,7 @@ namespace oblavia.AmmoniaPipeMarking {
             if (cbUnits.SelectedIndex != -1) {
                 float temp;
                 float.TryParse(txtStockWidth.Text, out temp);
-                temp = Math.Abs(temp) / (float)mUnit.PointsPerInch * 100;
+                temp = Math.Abs(temp) / mUnit.PointsPerInch * 100;
 
                 try {
                     // Convert.ToInt32 rounds to the nearest integer, with ties to even, and throws
@@ -1809,7 +1809,7 @@ namespace oblavia.AmmoniaPipeMarking {
             if (cbUnits.SelectedIndex != -1) {
                 float temp;
                 float.TryParse(txtLength.Text, out temp);
-                temp = Math.Abs(temp) / (float)mUnit.PointsPerInch * 100;
+                temp = Math.Abs(temp) / mUnit.PointsPerInch * 100;
 
                 try {
                     m_BodyWidth = Convert.ToInt32(temp);
@@ -1853,7 +1853,7 @@ namespace oblavia.AmmoniaPipeMarking {
             if (cbUnits.SelectedIndex != -1) {
                 float temp;
                 float.TryParse(txtFontHeight.Text, out temp);
-                temp = Math.Abs(temp) / (float)mUnit.PointsPerInch * 100;
+                temp = Math.Abs(temp) / mUnit.PointsPerInch * 100;
 
                 try {
                     m_FontSize = Convert.ToInt32(temp);
@@ -1887,7 +1887,7 @@ namespace oblavia.AmmoniaPipeMarking {
             if (cbUnits.SelectedIndex != -1) {
                 float temp;
                 float.TryParse(txtArrowWidth.Text, out temp);
-                temp = Math.Abs(temp) / (float)mUnit.PointsPerInch * 100;
+                temp = Math.Abs(temp) / mUnit.PointsPerInch * 100;
 
                 try {
                     m_ArrowWidth = Convert.ToInt32(temp);
@@ -1927,7 +1927,7 @@ namespace oblavia.AmmoniaPipeMarking {
             if (cbUnits.SelectedIndex != -1) {
                 float temp;
                 float.TryParse(txtBandWidth.Text, out temp);
-                temp = Math.Abs(temp) / (float)mUnit.PointsPerInch * 100;
+                temp = Math.Abs(temp) / mUnit.PointsPerInch * 100;
 
                 try {
                     m_BandWidth = Convert.ToInt32(temp);
