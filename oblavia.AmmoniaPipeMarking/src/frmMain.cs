@@ -1093,7 +1093,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 //remember last font properties and replace with current
                 Font cachedFont = m_Font;
                 int cachedFontOffset = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(g, m_Font, Convert.ToDouble(m_FontSize / 100.0), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(g, m_Font, m_FontSize / 100.0, ref m_VerticalFontOffset);
 
                 ColorMap[] colorMap = null;
                 Brush backColorBrush = null;
@@ -1342,7 +1342,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 //remember last font properties and replace with current
                 Font cachedFont = m_Font;
                 int cachedFontOffset = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(g, m_Font, Convert.ToDouble(m_FontSize / 100.0), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(g, m_Font, m_FontSize / 100.0, ref m_VerticalFontOffset);
 
                 g.TranslateTransform(rect.X * g.GetTranslateFactor(), rect.Y * g.GetTranslateFactor(), System.Drawing.Drawing2D.MatrixOrder.Prepend);
                 g.ScaleTransform(rect.Width / m_DocWidth, rect.Height / m_DocHeight, System.Drawing.Drawing2D.MatrixOrder.Prepend);
@@ -1393,7 +1393,7 @@ namespace oblavia.AmmoniaPipeMarking {
                 }
                 try {
                     // The font is rebuilt for screen graphics at m_FontSize hundredths of an inch.
-                    m_Font = FontSupport.GetFontInInches(pnlPreview.CreateGraphics(), m_Font, Convert.ToDouble(m_FontSize / 100.0), ref m_VerticalFontOffset);
+                    m_Font = FontSupport.GetFontInInches(pnlPreview.CreateGraphics(), m_Font, m_FontSize / 100.0, ref m_VerticalFontOffset);
                 }
                 catch (Exception e) {
                     throw e;
