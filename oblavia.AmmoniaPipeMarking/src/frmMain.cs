@@ -1123,8 +1123,8 @@ namespace oblavia.AmmoniaPipeMarking {
                 float lineSpaceHeight = m_DocHeight * 0.9F;
                 float lineSpaceY = m_DocHeight * 0.05F;
                 float lineSpaceArrowHorzPadding = m_ArrowWidth * 0.05F;
-                float lineSpaceBandHorzPadding = m_BandWidth * 0.05F;
-                float lineSpaceBandVertPadding = m_DocHeight * 0.05F;
+                float lineSpaceBandHorzPadding = m_BandWidth * BANDWIDTH_HORZ_MARGIN;
+                float lineSpaceBandVertPadding = m_DocHeight * BANDWIDTH_VERT_MARGIN;
                 // Example: body 2400 and band 200 leave 2000. With both states and not PO, another
                 // 200 comes off, leaving 1800.
                 float lineSpaceBodyWidth = m_BodyWidth - m_BandWidth * 2;
@@ -1352,8 +1352,8 @@ namespace oblavia.AmmoniaPipeMarking {
                 float textY = (m_DocHeight - textHeight) / 2.0f - m_VerticalFontOffset * ((m_IsPrinting) ? 1.0416666f : 1);
 
 
-                float horzPadding = m_BandWidth * 0.05F;
-                float vertPadding = m_DocHeight * 0.05F;
+                float horzPadding = m_BandWidth * BANDWIDTH_HORZ_MARGIN;
+                float vertPadding = m_DocHeight * BANDWIDTH_VERT_MARGIN;
                 // Starts at x = 1, and the band is the only part not given to text.
                 RectangleF textRect = new RectangleF(1, textY, m_DocWidth - m_BandWidth, textHeight);
                 
