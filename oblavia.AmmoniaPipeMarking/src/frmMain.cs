@@ -373,18 +373,18 @@ namespace oblavia.AmmoniaPipeMarking {
                 cbUnits.SelectedIndex = 0;
             }
 
-            string fMarkerFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_comp.cfg");
-            string mMarkerFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_mark.cfg");
+            string componentsFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_comp.cfg");
+            string markersFile = Path.Combine(PathSupport.DuraSuiteDataPath, "apm_mark.cfg");
 
             // Populate the components and marker body lists
-            if (File.Exists(fMarkerFile)) {
+            if (File.Exists(componentsFile)) {
                 // Each line becomes one list entry. For components, DrawPipeMarker expects the
                 // abbreviation before a tab character.
-                TextReader tRead = new StreamReader(fMarkerFile);
+                TextReader tRead = new StreamReader(componentsFile);
                 try {
-                    string tempF = String.Empty;
-                    while ((tempF = tRead.ReadLine()) != null) {
-                        lbComponents.Items.Add(tempF);
+                    string line = String.Empty;
+                    while ((line = tRead.ReadLine()) != null) {
+                        lbComponents.Items.Add(line);
                     }
                 }
                 finally {
@@ -392,12 +392,12 @@ namespace oblavia.AmmoniaPipeMarking {
                         tRead.Dispose();
                 }
             }
-            if (File.Exists(mMarkerFile)) {
-                TextReader tRead = new StreamReader(mMarkerFile);
+            if (File.Exists(markersFile)) {
+                TextReader tRead = new StreamReader(markersFile);
                 try {
-                    string tempM = String.Empty;
-                    while ((tempM = tRead.ReadLine()) != null) {
-                        lbMarkers.Items.Add(tempM);
+                    string line = String.Empty;
+                    while ((line = tRead.ReadLine()) != null) {
+                        lbMarkers.Items.Add(line);
                     }
                 }
                 finally {
@@ -1631,22 +1631,22 @@ namespace oblavia.AmmoniaPipeMarking {
             RectangleF destRect = Rectangle.Empty;
 
             // Fit the aspect ratio of marker in the viewport, do not resize the image
-            float tempW = pnlPreview.Height * (((float)m_DocWidth / m_DocHeight));
-            float tempH = pnlPreview.Width * (((float)m_DocHeight / m_DocWidth));
+            float widthAtFullHeight = pnlPreview.Height * (((float)m_DocWidth / m_DocHeight));
+            float heightAtFullWidth = pnlPreview.Width * (((float)m_DocHeight / m_DocWidth));
 
-            if (tempW <= pnlPreview.Width) {
+            if (widthAtFullHeight <= pnlPreview.Width) {
                 destRect = new RectangleF(
-                        (pnlPreview.Width - tempW) / 2f, 
+                        (pnlPreview.Width - widthAtFullHeight) / 2f, 
                         0, 
-                        tempW, 
+                        widthAtFullHeight, 
                         pnlPreview.Height );
             }
             else {
                 destRect = new RectangleF(
                         0, 
-                        (pnlPreview.Height - tempH) / 2F, 
+                        (pnlPreview.Height - heightAtFullWidth) / 2F, 
                         pnlPreview.Width, 
-                        tempH
+                        heightAtFullWidth
                     );
             }
 
@@ -2072,13 +2072,13 @@ namespace oblavia.AmmoniaPipeMarking {
                         pbLiquid.Padding = pbVapor.Padding = pbHigh.Padding = pbLow.Padding = imagePadding;
                     }
                     else {
-                        int panelHeight = pnlLiquid.Height;
-                        int panelWidth = (int)(pnlLiquid.Height * imageAspect);
-                        int horzPadding = (int)(panelWidth * BANDWIDTH_HPADDING);
-                        int vertPadding = (int)(panelHeight * BANDWIDTH_VPADDING);
+                        int imageHeight = pnlLiquid.Height;
+                        int imageWidth = (int)(pnlLiquid.Height * imageAspect);
+                        int horzPadding = (int)(imageWidth * BANDWIDTH_HPADDING);
+                        int vertPadding = (int)(imageHeight * BANDWIDTH_VPADDING);
                         Padding imagePadding = new Padding(horzPadding, vertPadding, horzPadding, vertPadding);
-                        pbLiquid.Width = pbVapor.Width = pbHigh.Width = pbLow.Width = panelWidth;
-                        pbLiquid.Height = pbVapor.Height = pbHigh.Height = pbLow.Height = panelHeight;
+                        pbLiquid.Width = pbVapor.Width = pbHigh.Width = pbLow.Width = imageWidth;
+                        pbLiquid.Height = pbVapor.Height = pbHigh.Height = pbLow.Height = imageHeight;
                         pbLiquid.Padding = pbVapor.Padding = pbHigh.Padding = pbLow.Padding = imagePadding;
                     }
                     pbLiquid.Top = (pnlLiquid.Height - pbLiquid.Height) / 2;
@@ -2260,7 +2260,7 @@ namespace oblavia.AmmoniaPipeMarking {
             }
             // If the folder is missing, arrowFiles stays null and the foreach throws.
             foreach (String file in arrowFiles) {
-                String transX = Path.GetFileNameWithoutExtension(file);
+                String arrowName = Path.GetFileNameWithoutExtension(file);
                 SvgImage source = new SvgImage(file);
                 Image tempArrow = new Bitmap(TILE_SIZE, TILE_SIZE);
                 using (Graphics g = Graphics.FromImage(tempArrow)) {
@@ -2268,7 +2268,7 @@ namespace oblavia.AmmoniaPipeMarking {
                     g.DrawImage(source, 0, 0, tempArrow.Width, tempArrow.Height);
                 }
                 m_Arrows.Add(source);
-                bgwLoadArrows.ReportProgress(0, new Object[] { transX, tempArrow });
+                bgwLoadArrows.ReportProgress(0, new Object[] { arrowName, tempArrow });
             }
         }
 
