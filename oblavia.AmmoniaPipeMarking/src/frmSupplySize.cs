@@ -938,8 +938,8 @@ namespace oblavia.AmmoniaPipeMarking
 				convertWidth();
 				convertOverlap();
 
-				int i = 0;
-				int j = 0;
+				int rows = 0;
+				int cols = 0;
 
 				//setup a new preview
 				frmPrintPreview preview = new frmPrintPreview();
@@ -947,7 +947,7 @@ namespace oblavia.AmmoniaPipeMarking
 				//show the width or length print
 				if (rbPagePerLetter.Checked)
 				{
-					preview.Document  = m_SetupPrintLetter(NewWidth, NewLength, NewOverlap, this.PrinterSettings, out i, out j);
+					preview.Document  = m_SetupPrintLetter(NewWidth, NewLength, NewOverlap, this.PrinterSettings, out rows, out cols);
 				}
 				else
 				{
@@ -958,12 +958,12 @@ namespace oblavia.AmmoniaPipeMarking
 						MessageBox.Show(oblavia.Localizable.OverlapTooLargeError);
 						return;
 					}
-					preview.Document = m_SetupPrintMaxLength(NewWidth, NewLength, NewOverlap, this.PrinterSettings, out i, out j);
+					preview.Document = m_SetupPrintMaxLength(NewWidth, NewLength, NewOverlap, this.PrinterSettings, out rows, out cols);
 				}
 
 				//refresh the preview control
-				preview.PrintPreviewControl.Columns = j;
-				preview.PrintPreviewControl.Rows = i;
+				preview.PrintPreviewControl.Columns = cols;
+				preview.PrintPreviewControl.Rows = rows;
 				
 				//show the preview
 				if (preview.Document != null)
