@@ -40,9 +40,9 @@ namespace oblavia.AmmoniaPipeMarking
         /// </summary>
         public static MainControl Load(string[] args)
         {
-            MainControl ml = new MainControl();
-            m_Form = new frmMain(ml, args);
-            return ml;
+            MainControl mc = new MainControl();
+            m_Form = new frmMain(mc, args);
+            return mc;
         }
 
         public Image ModuleIcon { get { return m_ModuleIcon; } }

@@ -61,10 +61,10 @@ namespace oblavia.PipeMarking
 		public static MainControl Load(string[] args)
 		{
 			// The control is built first because the form takes it as an argument.
-			MainControl ml = new MainControl();
+			MainControl mc = new MainControl();
 			//create the label form
-			m_Form = new frmMain(ml,args);
-			return ml;
+			m_Form = new frmMain(mc,args);
+			return mc;
 		}
 
 		#region IMainControl Members

@@ -34,12 +34,12 @@ namespace oblavia.cb4x3
 				Settings.Default.SaveXPlat();
 			}
 			// The form is created and its fonts applied before the tables are loaded.
-			MainControl m = new MainControl();
-			m_Form = new frmMain(m);
+			MainControl mc = new MainControl();
+			m_Form = new frmMain(mc);
 			((frmMain)m_Form).enablePics();
-			((frmMain)m_Form).setFonts(m.DefaultFont);
-			m.loadTables();
-			return m;
+			((frmMain)m_Form).setFonts(mc.DefaultFont);
+			mc.loadTables();
+			return mc;
 		}
 		#pragma warning restore 612
 		#endregion

@@ -29,10 +29,10 @@ namespace oblavia.lanlador4x6b
                 Settings.Default.SaveXPlat();
             }
 
-            MainControl aMC = new MainControl();
-            m_Form = new frmMain(aMC);
-            m_Form.setFonts(aMC.DefaultFont);
-            return aMC;
+            MainControl mc = new MainControl();
+            m_Form = new frmMain(mc);
+            m_Form.setFonts(mc.DefaultFont);
+            return mc;
         }
 
         protected override void fillLabelData(lanlador a, Hashtable record)

@@ -34,12 +34,12 @@ namespace oblavia.nfpa6x9
                 Properties.Settings.Default.UpgradeRequired = false;
                 Properties.Settings.Default.SaveXPlat();
             }
-            MainControl rv = new MainControl();
-            m_Form = new frmMain(rv);
-            m_Form.setFonts(rv.DefaultFont);
+            MainControl mc = new MainControl();
+            m_Form = new frmMain(mc);
+            m_Form.setFonts(mc.DefaultFont);
             m_Form.enablePics();
-            rv.loadTables();
-            return rv;
+            mc.loadTables();
+            return mc;
         }
         public MainControl()
         {
