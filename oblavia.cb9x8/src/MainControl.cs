@@ -19,9 +19,9 @@ namespace oblavia.cb9x8
                 // in all four parts and that file still exists.
                 if (System.Reflection.Assembly.GetEntryAssembly().GetName().Version.CompareTo(new Version(1, 6, 2, 2)) == 0)
                 {
-                    string p = Properties.Settings.Default.Get1_5_1_3To1_5_5_3DbPath();
-                    if (File.Exists(p))
-                        Properties.Settings.Default.dbPath = p;
+                    string oldDbPath = Properties.Settings.Default.Get1_5_1_3To1_5_5_3DbPath();
+                    if (File.Exists(oldDbPath))
+                        Properties.Settings.Default.dbPath = oldDbPath;
                 }
                 Properties.Settings.Default.UpgradeRequired = false;
 

@@ -20,9 +20,9 @@ namespace oblavia.lanlador4x6b
             {
                 if (Assembly.GetEntryAssembly().GetName().Version.CompareTo(new Version(1, 6, 2, 2)) == 0)
                 {
-                    string templockdbpath = Settings.Default.Get1_5_1_3To1_5_5_3DbPath();
-                    if (File.Exists(templockdbpath))
-                        Settings.Default.dbPath = templockdbpath;
+                    string oldDbPath = Settings.Default.Get1_5_1_3To1_5_5_3DbPath();
+                    if (File.Exists(oldDbPath))
+                        Settings.Default.dbPath = oldDbPath;
                 }
 
                 Settings.Default.UpgradeRequired = false;
