@@ -459,7 +459,7 @@ namespace oblavia.PipeMarking
 			{
 				// The host receives the label form itself, so anything it does to this Form acts
 				// on the shared m_Form.
-				return (Form)m_Form;
+				return m_Form;
 			}
 		}
 

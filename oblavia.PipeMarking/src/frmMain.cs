@@ -573,7 +573,7 @@ namespace oblavia.PipeMarking
                 // preview is unaffected.
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, Convert.ToDouble(this.m_FontSize / fontUnits), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, this.m_Font, this.m_FontSize / fontUnits, ref m_VerticalFontOffset);
                 DrawLabelLandscape(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;
@@ -582,7 +582,7 @@ namespace oblavia.PipeMarking
             {
                 Font fontBefore = this.m_Font;
                 int offsetBefore = m_VerticalFontOffset;
-                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, Convert.ToDouble(m_FontSize / fontUnits), ref m_VerticalFontOffset);
+                m_Font = FontSupport.GetFontInInches(e.Graphics, m_Font, m_FontSize / fontUnits, ref m_VerticalFontOffset);
                 DrawLabelPortrait(e.Graphics, 1);
                 m_Font = fontBefore;
                 m_VerticalFontOffset = offsetBefore;
@@ -1571,7 +1571,7 @@ namespace oblavia.PipeMarking
                 if (lvSymbols.SelectedItems.Count > 0 && lvSymbols.SelectedItems[0].Index > 0)
                 {
                     // Without pipe wrap, the arrow cell is a square as tall as the label.
-                    sampleHeight = Convert.ToInt32(m_DocHeight);
+                    sampleHeight = m_DocHeight;
                     if (rbBoth.Checked || rbLeft.Checked)
                         g.DrawImage(this.m_Arrows[lvSymbols.SelectedItems[0].ImageIndex], new Rectangle(10, 10, sampleHeight - VCHAR_SPACING, sampleHeight - VCHAR_SPACING), customMap);
                     if (rbBoth.Checked || rbRight.Checked)
@@ -1795,7 +1795,7 @@ namespace oblavia.PipeMarking
                 }
                 try
                 {
-                    this.m_Font = FontSupport.GetFontInInches(this.CreateGraphics(), this.m_Font, Convert.ToDouble(this.m_FontSize / 96), ref m_VerticalFontOffset);
+                    this.m_Font = FontSupport.GetFontInInches(this.CreateGraphics(), this.m_Font, this.m_FontSize / 96, ref m_VerticalFontOffset);
                 }
                 catch (Exception ex)
                 {
