@@ -596,25 +596,25 @@ namespace oblavia.PipeMarking
         {
             if (this.tcPipeMarking.SelectedTab == tpPipeMarker)
             {
-                frmSupplySize pPreview = new frmSupplySize();
-                pPreview.PrinterSettings.DefaultPageSettings.Landscape = this.rbLandscape.Checked;
+                frmSupplySize frmSS = new frmSupplySize();
+                frmSS.PrinterSettings.DefaultPageSettings.Landscape = this.rbLandscape.Checked;
                 // The supply dialog starts with the label height as the supply width.
-                pPreview.NewWidth = this.m_DocHeight;
-                pPreview.DocHeight = this.m_DocHeight;
-                pPreview.DocWidth = this.m_DocWidth;
-                pPreview.SetupPrintLetter = new frmSupplySize.SetupPrintSignDelegate(this.SetupPrintLetter);
-                pPreview.SetupPrintMaxLength = new frmSupplySize.SetupPrintSignDelegate(this.SetupPrintMaxLength);
+                frmSS.NewWidth = this.m_DocHeight;
+                frmSS.DocHeight = this.m_DocHeight;
+                frmSS.DocWidth = this.m_DocWidth;
+                frmSS.SetupPrintLetter = new frmSupplySize.SetupPrintSignDelegate(this.SetupPrintLetter);
+                frmSS.SetupPrintMaxLength = new frmSupplySize.SetupPrintSignDelegate(this.SetupPrintMaxLength);
                 //overwrite default values with the special settings for continually printed labels
-                if (ExtendedPrint.IsPrinterSupported(pPreview.PrinterSettings.PrinterName))
+                if (ExtendedPrint.IsPrinterSupported(frmSS.PrinterSettings.PrinterName))
                 {
-                    pPreview.NewLength = ExtendedPrint.DefaultMaxLength;
-                    pPreview.NewOverlap = ExtendedPrint.DefaultOverlap;
+                    frmSS.NewLength = ExtendedPrint.DefaultMaxLength;
+                    frmSS.NewOverlap = ExtendedPrint.DefaultOverlap;
                 }
-                if (pPreview.ShowDialog() == DialogResult.OK)
+                if (frmSS.ShowDialog() == DialogResult.OK)
                 {
-                    if (pPreview.PrinterSettings != null)
+                    if (frmSS.PrinterSettings != null)
                     {
-                        Settings.Default.preferredprinter = pPreview.PrinterSettings.PrinterName;
+                        Settings.Default.preferredprinter = frmSS.PrinterSettings.PrinterName;
                         if (MonoSupport.IsRunningOnMono)
                         {
                             Settings.Default.SaveMono();
@@ -624,9 +624,9 @@ namespace oblavia.PipeMarking
                             Settings.Default.Save();
                         }
                     }
-                    if (pPreview.Method == frmSupplySize.SignPrintMethod.Letter)
+                    if (frmSS.Method == frmSupplySize.SignPrintMethod.Letter)
                     {
-                        PrintDocument printSign = SetupPrintLetter(pPreview.NewWidth, pPreview.NewLength, pPreview.NewOverlap, pPreview.PrinterSettings);
+                        PrintDocument printSign = SetupPrintLetter(frmSS.NewWidth, frmSS.NewLength, frmSS.NewOverlap, frmSS.PrinterSettings);
                         // A null document means the per-letter setup refused this label.
                         if (printSign != null)
                         {
@@ -639,7 +639,7 @@ namespace oblavia.PipeMarking
                     }
                     else
                     {
-                        PrintDocument printSign = SetupPrintMaxLength(pPreview.NewWidth, pPreview.NewLength, pPreview.NewOverlap, pPreview.PrinterSettings);
+                        PrintDocument printSign = SetupPrintMaxLength(frmSS.NewWidth, frmSS.NewLength, frmSS.NewOverlap, frmSS.PrinterSettings);
                         // Same row-per-job and copies loop as in Print.
                         do
                         {
