@@ -35,12 +35,12 @@ namespace oblavia.lanlador7x10
 
             if (!MonoSupport.IsRunningOnMono)
             {
-                pDoc.DefaultPageSettings.Landscape = ((lanlador)currentLabel).Landscape;
+                pDoc.DefaultPageSettings.Landscape = currentLabel.Landscape;
             }
 
             // PaperSize takes width then height in hundredths of an inch, so passing Height first
             // gives a portrait sheet 6.80 wide and 10.50 tall.
-            pDoc.DefaultPageSettings.PaperSize = new System.Drawing.Printing.PaperSize(mc.ModuleName, ((lanlador)currentLabel).Height, ((lanlador)currentLabel).Width);
+            pDoc.DefaultPageSettings.PaperSize = new System.Drawing.Printing.PaperSize(mc.ModuleName, currentLabel.Height, currentLabel.Width);
 
             pDoc.PrintPage += new System.Drawing.Printing.PrintPageEventHandler(pDoc_PrintPage);
             // The handler is attached before Checked is set, so restoring true fires it and shows
