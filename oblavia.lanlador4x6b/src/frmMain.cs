@@ -155,9 +155,9 @@ namespace oblavia.lanlador4x6b
             //Single row CATEGORY RATING (on the right)
             if (label.ShowCategory != 0)
             {
-                SizeF gTagTwoPPE1 = g.MeasureString(lblPPEChecks.Text, lblPPEChecks.Font);
-                SizeF gTagTwoPPE2 = g.MeasureString(label.MinArcRatingPPE, lblPPECategory.Font);
-                PointF checksCategoryLocation = new PointF(listViewPPE.Right - gTagTwoPPE2.Width - gTagTwoPPE1.Width, lblPPEChecks.Top);
+                SizeF checksCaptionSize = g.MeasureString(lblPPEChecks.Text, lblPPEChecks.Font);
+                SizeF categorySize = g.MeasureString(label.MinArcRatingPPE, lblPPECategory.Font);
+                PointF checksCategoryLocation = new PointF(listViewPPE.Right - categorySize.Width - checksCaptionSize.Width, lblPPEChecks.Top);
                 StringFormat textFormat = new StringFormat();
                 textFormat.Alignment = StringAlignment.Far;
                 textFormat.LineAlignment = StringAlignment.Center;
@@ -166,36 +166,36 @@ namespace oblavia.lanlador4x6b
                 textFormat2.Alignment = StringAlignment.Near;
                 textFormat2.LineAlignment = StringAlignment.Center;
 
-                g.DrawText(lblPPEChecks.Text, lblPPEChecks.Font, Brushes.Black, new RectangleF(lblPPEChecks.Left, lblPPEChecks.Top, gTagTwoPPE1.Width, gTagTwoPPE1.Height), textFormat);
+                g.DrawText(lblPPEChecks.Text, lblPPEChecks.Font, Brushes.Black, new RectangleF(lblPPEChecks.Left, lblPPEChecks.Top, checksCaptionSize.Width, checksCaptionSize.Height), textFormat);
                 g.DrawText(label.MinArcRatingPPE, lblPPECategory.Font, Brushes.Black, new RectangleF(lblPPECategory.Left, lblPPECategory.Top - 1, lblPPECategory.Width + 4, lblPPECategory.Height), textFormat2);
             }
             printCheckboxes(g, label);
 
             printControl(g, lblShockProtection, lblShockProtection.Text);
-            string tempstring = string.Empty;
+            string shockText = string.Empty;
             // Each template has "[value]" replaced by the voltage, or the voltage is put in front
             // of it. For example "shock hazard when" with VAC "480" gives "480 shock hazard when"
             // followed by the condition.
             if (System.Convert.ToBoolean(label.IsAC))
             {
-                tempstring = mc.StringTable["vacshockhazardwhen"].ToString();
-                if (tempstring.Contains("[value]"))
-                    tempstring = tempstring.Replace("[value]", label.VAC);
+                shockText = mc.StringTable["vacshockhazardwhen"].ToString();
+                if (shockText.Contains("[value]"))
+                    shockText = shockText.Replace("[value]", label.VAC);
                 else
-                    tempstring = label.VAC + " " + tempstring;
-                tempstring += " " + label.Condition;
+                    shockText = label.VAC + " " + shockText;
+                shockText += " " + label.Condition;
             }
             else
             {
-                tempstring = mc.StringTable["vdcshockhazardwhen"].ToString();
-                if (tempstring.Contains("[value]"))
-                    tempstring = tempstring.Replace("[value]", label.VAC);
+                shockText = mc.StringTable["vdcshockhazardwhen"].ToString();
+                if (shockText.Contains("[value]"))
+                    shockText = shockText.Replace("[value]", label.VAC);
                 else
-                    tempstring = label.VAC + " " + tempstring;
-                tempstring += " " + label.Condition;
+                    shockText = label.VAC + " " + shockText;
+                shockText += " " + label.Condition;
             }
 
-            printControl(g, lblVacShock, tempstring);
+            printControl(g, lblVacShock, shockText);
             PrintLRPGroup(label, g);
             PrintStringsSameRow(g, lblEquipmentID, txtEquipmentid, lblEquipmentID.Text, label.EquipmentID);
 
@@ -324,11 +324,11 @@ namespace oblavia.lanlador4x6b
 
         public override lanlador getLabel()
         {
-            lanlador tempaflab = base.getLabel();
+            lanlador label = base.getLabel();
             // The label size is fixed at 600x400, matching DieSize and the paper size.
-            tempaflab.Width = 600;
-            tempaflab.Height = 400;
-            return tempaflab;
+            label.Width = 600;
+            label.Height = 400;
+            return label;
         }
 
         protected override void Dispose(bool disposing)
