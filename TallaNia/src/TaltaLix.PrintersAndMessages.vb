@@ -445,13 +445,13 @@ Partial Public Class TaltaLix
                         Case 1 'USB=2
                             Select Case m.LParam
                                 Case 0
-                                    ' &HFFFF is HWND_BROADCAST. WParam 4 with LParam 0 or 1
-                                    ' announces which string follows through BS.PostString.
-                                    PostMessage(&HFFFF, MessageS2QT, 4, 0)
-                                    BS.PostString(&HFFFF, 0, 0, Len)
+                                    ' WParam 4 with LParam 0 or 1 announces which string
+                                    ' follows through BS.PostString.
+                                    PostMessage(HWND_BROADCAST, MessageS2QT, 4, 0)
+                                    BS.PostString(HWND_BROADCAST, 0, 0, Len)
                                 Case 1
-                                    PostMessage(&HFFFF, MessageS2QT, 4, 1)
-                                    BS.PostString(&HFFFF, 0, 0, SI)
+                                    PostMessage(HWND_BROADCAST, MessageS2QT, 4, 1)
+                                    BS.PostString(HWND_BROADCAST, 0, 0, SI)
                                 Case 2 'Req Status from QT to push to Shell
                                     ' The flag is set before the write so it is already true when
                                     ' the printer's reply arrives.

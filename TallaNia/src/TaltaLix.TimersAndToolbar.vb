@@ -443,7 +443,7 @@ Partial Public Class TaltaLix
                 End If
                 ComPort1.Write("~S,RFIDREQ" + vbCrLf)
                 Thread.Sleep(200)
-                PostMessage(65535, MessageS2QT, 2, 0)
+                PostMessage(HWND_BROADCAST, MessageS2QT, 2, 0)
             End If
         Catch
             Display("T Ptr Close")
