@@ -219,7 +219,7 @@ Partial Public Class TaltaLix
         For Each scanScreen In Screen.AllScreens
             If scanScreen.Primary Then
                 ' The form is as wide as the primary screen.
-                Me.Width = Integer.Parse(scanScreen.Bounds.Width.ToString())
+                Me.Width = scanScreen.Bounds.Width
             End If
         Next scanScreen
     End Sub

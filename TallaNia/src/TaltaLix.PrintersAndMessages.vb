@@ -367,8 +367,8 @@ Partial Public Class TaltaLix
 
         Locked = 1
         ' Login is sized to fill the bounds of scanScreen.
-        Login.Height = Int32.Parse(scanScreen.Bounds.Height.ToString)
-        Login.Width = Int32.Parse(scanScreen.Bounds.Width.ToString)
+        Login.Height = scanScreen.Bounds.Height
+        Login.Width = scanScreen.Bounds.Width
 
 
         ' ShowDialog blocks until Login closes, so everything after it restores the shell only
