@@ -307,7 +307,7 @@ Partial Public Class TaltaLix
             Try
                 ' Process.Start opens the file with its associated program. Any failure shows the
                 ' file name with an error text.
-                System.Diagnostics.Process.Start("" & openFileDialog1.FileName + "")
+                System.Diagnostics.Process.Start(openFileDialog1.FileName)
             Catch
                 If System.Globalization.CultureInfo.CurrentUICulture.TwoLetterISOLanguageName = "ar" Then
                     CustomMsgBox.lbMessageBox.Text = My.Resources.File & " " & openFileDialog1.FileName & " "
