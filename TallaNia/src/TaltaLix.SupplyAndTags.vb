@@ -421,11 +421,7 @@ Partial Public Class TaltaLix
                             "  </TagUID>"
                         cr = xUID.CreateDocumentFragment
                         cr.InnerXml = cs
-                        Dim xmldocE As XmlElement = xUID.DocumentElement
-                        Dim xmldocN As XmlNode
-
-                        xmldocN = xmldocE
-                        xmldocN.AppendChild(cr)
+                        xUID.DocumentElement.AppendChild(cr)
                         xUID.Save(xTagUIDFile)
                     End If
                 End If
