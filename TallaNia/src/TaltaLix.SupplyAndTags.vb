@@ -407,21 +407,21 @@ Partial Public Class TaltaLix
                     Else
                         'UID Not Listed.  Add it at the end of the tag file.
                         'Create a structure for adding a string to an XML doc.
-                        Dim métodoX As String
-                        métodoX = Environment.NewLine
-                        Dim cr As XmlDocumentFragment
-                        Dim cs As String
+                        Dim lineBreak As String
+                        lineBreak = Environment.NewLine
+                        Dim fragment As XmlDocumentFragment
+                        Dim tagXml As String
                         ' A new tag gets the same SupplyC/TLen/Len layout as the fresh-file
                         ' branch, so later lookups by child index (0 = SupplyC, 1 = TLen) work on
                         ' either entry.
-                        cs = "<TagUID ID=" & """" & sTagUID & """" & ">" & métodoX &
-                            "    <SupplyC>" & xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']").ChildNodes.Item(0).InnerText & "</SupplyC>" & métodoX &
-                            "    <TLen>" & (Decimal.ToInt32(CDec(xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']").ChildNodes.Item(2).InnerText)) * 25.4 * 12).ToString("F0") & "</TLen>" & métodoX &
-                            "    <Len>140</Len>" & métodoX &
+                        tagXml = "<TagUID ID=" & """" & sTagUID & """" & ">" & lineBreak &
+                            "    <SupplyC>" & xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']").ChildNodes.Item(0).InnerText & "</SupplyC>" & lineBreak &
+                            "    <TLen>" & (Decimal.ToInt32(CDec(xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']").ChildNodes.Item(2).InnerText)) * 25.4 * 12).ToString("F0") & "</TLen>" & lineBreak &
+                            "    <Len>140</Len>" & lineBreak &
                             "  </TagUID>"
-                        cr = xUID.CreateDocumentFragment
-                        cr.InnerXml = cs
-                        xUID.DocumentElement.AppendChild(cr)
+                        fragment = xUID.CreateDocumentFragment
+                        fragment.InnerXml = tagXml
+                        xUID.DocumentElement.AppendChild(fragment)
                         xUID.Save(xTagUIDFile)
                     End If
                 End If
