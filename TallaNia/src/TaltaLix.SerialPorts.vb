@@ -174,7 +174,7 @@ Partial Public Class TaltaLix
         End If
     End Sub
 
-    Private Sub SB_StringOK(ByVal Result As String) Handles BS.StringOK
+    Private Sub BS_StringOK(ByVal Result As String) Handles BS.StringOK
         ' Newest entries go on top.
         Debug.ListBox1.Items.Insert(0, Result)
     End Sub

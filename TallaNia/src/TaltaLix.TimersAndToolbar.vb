@@ -622,7 +622,7 @@ Partial Public Class TaltaLix
 
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Calculator.Click
+    Private Sub Calculator_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Calculator.Click
         ShellChk("calc.exe", 1)
     End Sub
 
