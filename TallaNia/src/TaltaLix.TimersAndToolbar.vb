@@ -647,7 +647,7 @@ Partial Public Class TaltaLix
     End Sub
 
     Private Sub GPAnimate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GPAnimate.Click
-        Dim BoldFont As Font
+        Dim LabelFont As Font
         If Not My.Computer.FileSystem.FileExists(IntSDDrv & SupportPic) Then
             About.BulletP1.Text = My.Resources.AboutBP1Text
             About.BulletP2.Text = My.Resources.AboutBP2Text
@@ -659,10 +659,10 @@ Partial Public Class TaltaLix
         ' to x=520, 16 px apart (y 38, 54, 70). Without one, the stock bullet text and free-memory
         ' label are used.
         If My.Computer.FileSystem.FileExists(IntSDDrv & SupportPic) Then
-            BoldFont = New Font("Arial", 10)
-            About.Label1.Font = BoldFont
-            About.Label5.Font = BoldFont
-            About.Label3.Font = BoldFont
+            LabelFont = New Font("Arial", 10)
+            About.Label1.Font = LabelFont
+            About.Label5.Font = LabelFont
+            About.Label3.Font = LabelFont
             About.BackgroundImage = New Bitmap(IntSDDrv & SupportPic)
             About.Label1.Left = 520
             About.Label1.Top = 38
