@@ -46,14 +46,14 @@ Partial Public Class TaltaLix
             Dim l1 As Integer, i As Integer
             l1 = 0
             RibbonList = getRibbonStr()
-            Dim z() As String = RibbonList.Split(",")
+            Dim ribbons() As String = RibbonList.Split(",")
             ' l1 stays 0, so this removes the first item until the list is empty.
             While l1 < PrtList.ComboBox2.Items.Count
                 PrtList.ComboBox2.Items.RemoveAt(l1)
             End While
             i = 0
-            While i <= z.Length() - 1
-                PrtList.ComboBox2.Items.Add(z(i))
+            While i <= ribbons.Length() - 1
+                PrtList.ComboBox2.Items.Add(ribbons(i))
                 i = i + 1
             End While
             ' Split always returns at least one element, so Items(0) exists even when the ribbon
@@ -67,13 +67,13 @@ Partial Public Class TaltaLix
             End If
             l1 = 0
             DriverList = getDrvStr()
-            Dim z1() As String = DriverList.Split(",")
+            Dim drivers() As String = DriverList.Split(",")
             While l1 < PrtList.ComboBox3.Items.Count
                 PrtList.ComboBox3.Items.RemoveAt(l1)
             End While
             i = 0
-            While i <= z1.Length() - 1
-                PrtList.ComboBox3.Items.Add(z1(i))
+            While i <= drivers.Length() - 1
+                PrtList.ComboBox3.Items.Add(drivers(i))
                 i = i + 1
             End While
             ' The Custom ribbon and DL9 printers keep the saved driver. Otherwise the driver name
