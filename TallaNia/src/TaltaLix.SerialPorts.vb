@@ -249,7 +249,6 @@ Partial Public Class TaltaLix
         End Try
     End Sub
     Private Sub PtrParse(ByVal str As String)
-        Dim resp As Integer = 0
         Dim word() As String
 
         word = Split(str, ",")
