@@ -180,24 +180,24 @@ Public Class Init
 
 
     Private Sub Button8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        Dim future As Double
+        Dim tune As Double
         ' Each drop-down value is multiplied by 12 and the two products are added. For 4 and 2
         ' this gives 48 + 24 = 72, sent as "72". ToString("F0") drops any fraction, so the command
         ' always carries a whole number. CDbl throws if either drop-down has no selection, because
         ' its Text is then empty.
-        future = (CDbl(ComboBox5.Text) * 12) + (CDbl(ComboBox1.Text) * 12)
+        tune = (CDbl(ComboBox5.Text) * 12) + (CDbl(ComboBox1.Text) * 12)
 
-        TaltaLix.ComPort1.Write("~~INTERNALCOMMANDG1," & future.ToString("F0") & vbCrLf)
+        TaltaLix.ComPort1.Write("~~INTERNALCOMMANDG1," & tune.ToString("F0") & vbCrLf)
 
         Button8.BackColor = Color.LightBlue
     End Sub
 
     Private Sub Button7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
-        Dim future As Double
+        Dim tune As Double
         ' Same sum as the GAP Tune handler; only the G0 prefix differs, so change both together.
-        future = (CDbl(ComboBox5.Text) * 12) + (CDbl(ComboBox1.Text) * 12)
+        tune = (CDbl(ComboBox5.Text) * 12) + (CDbl(ComboBox1.Text) * 12)
 
-        TaltaLix.ComPort1.Write("~~INTERNALCOMMANDG0," & future.ToString("F0") & vbCrLf)
+        TaltaLix.ComPort1.Write("~~INTERNALCOMMANDG0," & tune.ToString("F0") & vbCrLf)
         Button7.BackColor = Color.LightBlue
 
     End Sub
