@@ -366,19 +366,19 @@ Public Class Init
         rmEN = My.Resources.ResourceManager.GetResourceSet(Globalization.CultureInfo.GetCultureInfoByIetfLanguageTag("en"), True, True)
 
 
-        Dim xitem1 As DictionaryEntry
-        Dim xit As DictionaryEntry
+        Dim enEntry As DictionaryEntry
+        Dim curEntry As DictionaryEntry
         ' Compares every English string with every current-culture entry. Exit For leaves only the
         ' inner loop after the first key match, so each English string is shown at most once, with
         ' both values and their lengths.
-        For Each xitem1 In rmEN
-            For Each xit In rm
+        For Each enEntry In rmEN
+            For Each curEntry In rm
 
 
-                If xit.Value.GetType Is GetType(String) And xitem1.Value.GetType Is GetType(String) Then
+                If curEntry.Value.GetType Is GetType(String) And enEntry.Value.GetType Is GetType(String) Then
 
-                    If xit.Key = xitem1.Key Then
-                        MessageBox.Show(xit.Key & ":   """ & xitem1.Value.ToString & """ " & xitem1.Value.ToString.Length & "  =  """ & xit.Value.ToString & """" & " " & xit.Value.ToString.Length)
+                    If curEntry.Key = enEntry.Key Then
+                        MessageBox.Show(curEntry.Key & ":   """ & enEntry.Value.ToString & """ " & enEntry.Value.ToString.Length & "  =  """ & curEntry.Value.ToString & """" & " " & curEntry.Value.ToString.Length)
                         Exit For
                     End If
                 End If
