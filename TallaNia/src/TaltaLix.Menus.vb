@@ -39,8 +39,8 @@ Partial Public Class TaltaLix
             ' attribute), so one privilege gives 4 + 12 * 1 = 16.
             Dim Size As Integer = 4 + (12 * tkp.PrivilegeCount)
             ' The previous-state structure is fresh, so its count is 0 and this comes to 4.
-            Dim content As Integer = 4 + (12 * tkpNewButIgnored.PrivilegeCount)
-            If AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Size, tkpNewButIgnored, content) = 0 Then
+            Dim returnLength As Integer = 4 + (12 * tkpNewButIgnored.PrivilegeCount)
+            If AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Size, tkpNewButIgnored, returnLength) = 0 Then
                 Exit Sub
             End If
         End Sub
