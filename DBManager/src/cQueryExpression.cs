@@ -21,11 +21,11 @@ namespace DBManager
             m_Root.AddTablesToQuery(targetBuilder);
         }
 
-        public cQueryExpressionNode BuildAgregate(string aggreagte, cQueryExpressionNode expression)
+        public cQueryExpressionNode BuildAgregate(string aggregate, cQueryExpressionNode expression)
         {
             cQueryExpressionNode node = new cQueryExpressionNode();
             node.Symbol.Type = ExpressionType.Aggregate;
-            node.Symbol.Value = cQueryBuilder.GetAggregateFunction(aggreagte);
+            node.Symbol.Value = cQueryBuilder.GetAggregateFunction(aggregate);
             node.LeftBranch = expression;
             return node;
         }
