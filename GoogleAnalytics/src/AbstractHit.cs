@@ -32,8 +32,8 @@ namespace GoogleAnalytics
 
 		private static readonly Uri REQUEST_URI = new Uri("https://ssl.google-analytics.com/collect");
 		/// <summary>
-		/// Assigned again in the static constructor on Unix hosts with /etc/lsb-release, so this
-		/// value applies only elsewhere.
+		/// Assigned again in the static constructor on Unix hosts whose /etc/lsb-release gives both
+		/// DISTRIB_ID and DISTRIB_RELEASE, so this value applies only elsewhere.
 		/// </summary>
 		private static readonly string UserAgent = string.Format("Mozilla/4.0 ({0}; .NET CLR {1})", Environment.OSVersion, Environment.Version);
 
@@ -61,16 +61,16 @@ namespace GoogleAnalytics
 							var keyvalue = line.Split('=');
 							if (keyvalue.Length >= 2)
 							{
-								// Add throws on a duplicate key, and a value containing '=' keeps
+								// A repeated key keeps its last value, and a value containing '=' keeps
 								// only the part before the second '='.
-								linuxInfo.Add(keyvalue[0], keyvalue[1]);
+								linuxInfo[keyvalue[0]] = keyvalue[1];
 
 							}
 						}
 					}
-					// Throws KeyNotFoundException if either key is absent, which fails the type
-					// initializer and makes every later use of AbstractHit throw.
-					UserAgent = string.Format("Mozilla/4.0 (Linux; {0} {1}; .NET CLR {2};)", linuxInfo["DISTRIB_ID"], linuxInfo["DISTRIB_RELEASE"], Environment.Version);
+					// If either key is absent, the default UserAgent is kept.
+					if (linuxInfo.ContainsKey("DISTRIB_ID") && linuxInfo.ContainsKey("DISTRIB_RELEASE"))
+						UserAgent = string.Format("Mozilla/4.0 (Linux; {0} {1}; .NET CLR {2};)", linuxInfo["DISTRIB_ID"], linuxInfo["DISTRIB_RELEASE"], Environment.Version);
 				}
 
 			}
@@ -82,11 +82,14 @@ namespace GoogleAnalytics
 		/// </summary>
 		public static void AbortPendingRequests()
 		{
-			var i = 0;
-			while (i < openRequests.Count)
+			lock (openRequests)
 			{
-				openRequests[i].Abort();
-				i++;
+				var i = 0;
+				while (i < openRequests.Count)
+				{
+					openRequests[i].Abort();
+					i++;
+				}
 			}
 		}
 
@@ -247,10 +250,10 @@ namespace GoogleAnalytics
 			List<string> hitBuilder = new List<string>();
 
 			// Enumerating a NameValueCollection yields keys, so each value is looked up by its
-			// key. A key set to null makes EscapeDataString throw here.
+			// key. A value set to null is sent as empty.
 			foreach (var parameter in m_Parameters)
 			{
-				hitBuilder.Add(string.Format("{0}={1}", Uri.EscapeDataString(parameter.ToString()), Uri.EscapeDataString(m_Parameters[parameter.ToString()])));
+				hitBuilder.Add(string.Format("{0}={1}", Uri.EscapeDataString(parameter.ToString()), Uri.EscapeDataString(m_Parameters[parameter.ToString()] ?? string.Empty)));
 			}
 			// Example: v=1&t=event&ec=Session gives "v=1&t=event&ec=Session" with each key and
 			// value percent-escaped.
@@ -279,7 +282,7 @@ namespace GoogleAnalytics
 									chain.ChainPolicy.RevocationFlag = X509RevocationFlag.EntireChain;
 									chain.ChainPolicy.RevocationMode = X509RevocationMode.Online;
 									chain.ChainPolicy.UrlRetrievalTimeout = new TimeSpan(0, 1, 0);
-									chain.ChainPolicy.VerificationFlags = X509VerificationFlags.AllFlags;
+									chain.ChainPolicy.VerificationFlags = X509VerificationFlags.NoFlag;
 											bool chainIsValid = chain.Build ((X509Certificate2)certificate);
 									if (!chainIsValid) {
 										isOk = false;
@@ -316,15 +319,17 @@ namespace GoogleAnalytics
 					request = WebRequest.Create(REQUEST_URI);
 					// Registered so AbortPendingRequests can cancel it; the Contains check skips
 					// writing if the list no longer holds it.
-					openRequests.Add(request);
+					lock (openRequests) openRequests.Add(request);
 					(request as HttpWebRequest).UserAgent = UserAgent;
 					request.Method = "POST";
 					request.ContentType = "application/x-www-form-urlencoded";
-					(request as HttpWebRequest).Headers.Add("Host", REQUEST_URI.Host);
+					(request as HttpWebRequest).Host = REQUEST_URI.Host;
 					// ASCII suffices because the body is built only from escaped data strings.
 					byte[] data = Encoding.ASCII.GetBytes(urlQuery);
 					request.ContentLength = data.Length;
-					if (openRequests.Contains(request))
+					bool isOpen;
+					lock (openRequests) isOpen = openRequests.Contains(request);
+					if (isOpen)
 					{
 						using (Stream stream = request.GetRequestStream())
 						{
@@ -341,7 +346,7 @@ namespace GoogleAnalytics
 			finally
 			{
 				// On the Mono path request is still null here, so Remove finds nothing.
-				openRequests.Remove(request);
+				lock (openRequests) openRequests.Remove(request);
 			}
 		}
 
