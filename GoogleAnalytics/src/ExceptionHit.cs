@@ -14,20 +14,33 @@ namespace GoogleAnalytics
 
 		public string Description
 		{
-			get;
-			set;
+			get
+			{
+				return m_Parameters["exd"];
+			}
+			set
+			{
+				m_Parameters["exd"] = value;
+			}
 		}
 
 		public bool IsFatal
 		{
-			get;
-			set;
+			get
+			{
+				return m_Parameters["exf"] == "1";
+			}
+			set
+			{
+				m_Parameters["exf"] = value ? "1" : "0";
+			}
 		}
 
 		public ExceptionHit()
 		{
-			// Description and IsFatal are plain properties, so they are never sent.
+			// Description and IsFatal write their values into the parameters when set.
 			m_Parameters["t"] = "exception";
+			IsFatal = false;
 		}
 	}
 }
