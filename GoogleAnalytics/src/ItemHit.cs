@@ -14,19 +14,19 @@ namespace GoogleAnalytics
 
 		public string TransactionId
 		{
-			get;
-			set;
+			get { return m_Parameters["ti"]; }
+			set { m_Parameters["ti"] = value; }
 		}
 
 		public string ItemName
 		{
-			get;
-			set;
+			get { return m_Parameters["in"]; }
+			set { m_Parameters["in"] = value; }
 		}
 
 		public ItemHit(string transactionId, string itemName)
 		{
-			// TransactionId and ItemName are not stored in m_Parameters, so they are not sent.
+			// TransactionId and ItemName are stored in m_Parameters through their properties, so they are sent.
 			m_Parameters["t"] = "item";
 			TransactionId = transactionId;
 			ItemName = itemName;
