@@ -13,31 +13,31 @@ namespace GoogleAnalytics
 
 		public string Location
 		{
-			get;
-			set;
+			get { return m_Parameters["dl"]; }
+			set { m_Parameters["dl"] = value; }
 		}
 
 		public string Hostname
 		{
-			get;
-			set;
+			get { return m_Parameters["dh"]; }
+			set { m_Parameters["dh"] = value; }
 		}
 
 		public string Path
 		{
-			get;
-			set;
+			get { return m_Parameters["dp"]; }
+			set { m_Parameters["dp"] = value; }
 		}
 
 		public string Title
 		{
-			get;
-			set;
+			get { return m_Parameters["dt"]; }
+			set { m_Parameters["dt"] = value; }
 		}
 
 		public PageViewHit(string location)
 		{
-			// Location, Hostname, Path and Title are plain properties and are never posted.
+			// Location, Hostname, Path and Title are stored as hit parameters when set.
 			m_Parameters["t"] = "pageview";
 			Location = location;
 		}
