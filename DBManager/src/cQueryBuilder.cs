@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Globalization;
 
 namespace DBManager
 {
@@ -115,10 +116,10 @@ namespace DBManager
 
             expression.AddTablesToQuery(this);
             
-            if (!m_SelectStatement.Contains("*"))
+            if (m_SelectStatement != "SELECT * ")
             {
                 expression.AddTablesToQuery(this);
-                if (m_SelectStatement.Length > 8)
+                if (m_SelectStatement.Length > 8 && m_SelectStatement != "SELECT DISTINCT ")
                 {
                     m_SelectStatement += ", " + Agg + "(" + expression.ToString() + ") ";
                 }
@@ -156,9 +157,9 @@ namespace DBManager
             
             expression.AddTablesToQuery(this);
 
-            if (!m_SelectStatement.Contains("*"))
+            if (m_SelectStatement != "SELECT * ")
             {
-                if (m_SelectStatement.Length > 8)
+                if (m_SelectStatement.Length > 8 && m_SelectStatement != "SELECT DISTINCT ")
                 {
                     m_SelectStatement += ", " + expression.ToString() + " AS \"" + alias + "\" ";
                 }
@@ -199,11 +200,11 @@ namespace DBManager
             }
             if (m_HavingStatement == "HAVING ")
             {
-                m_HavingStatement += expression;
+                m_HavingStatement += expression + " ";
             }
             else
             {
-                m_HavingStatement += GetOperator(operatorName).Value + expression;
+                m_HavingStatement += GetOperator(operatorName).Value + expression + " ";
             }
         }
 
@@ -333,7 +334,7 @@ namespace DBManager
 
                 //We Need To Prevent Tables from being added more then once to the list
 
-                if (!m_FromStatement.Contains(table))
+                if (!m_FromStatement.Contains(" " + table + " "))
                 {
                     if (m_FromStatement.Length > 5)//add ,
                     {
@@ -359,12 +360,12 @@ namespace DBManager
                 m_SelectStatement = "SELECT ";
             }
 
-            if (m_SelectStatement.Contains("*"))
+            if (m_SelectStatement == "SELECT * ")
             {
                 m_SelectStatement = "SELECT ";
             }
 
-            if (m_SelectStatement.Length > 8)//add ,
+            if (m_SelectStatement.Length > 8 && m_SelectStatement != "SELECT DISTINCT ")//add ,
             {
                 m_SelectStatement += ", " +  sqlInjectionPrevention(table) + "." +  sqlInjectionPrevention(column) + " ";
             }
@@ -564,9 +565,13 @@ namespace DBManager
             {
                 return "NULL";
             }
+            else if (type == typeof(DateTime))
+            {
+                return "'" + ((DateTime)value).ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture) + "'";
+            }
             else
             {
-                return sqlInjectionPrevention(value.ToString());
+                return sqlInjectionPrevention(Convert.ToString(value, CultureInfo.InvariantCulture));
             }
         } // End of getValueString()
 
