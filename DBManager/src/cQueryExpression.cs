@@ -73,6 +73,11 @@ namespace DBManager
         /// <param name="newNode">the node to add</param>
         public void AddNode(cQueryExpressionSymbol symbol, cQueryExpressionNode newNode)
         {
+            if (m_Root == null)
+            {
+                m_Root = newNode;
+                return;
+            }
             cQueryExpressionNode node = new cQueryExpressionNode();
             node.Symbol = symbol;
             node.LeftBranch = m_Root;
