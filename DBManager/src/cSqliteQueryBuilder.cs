@@ -17,16 +17,16 @@ namespace DBManager
 
             for (int countnames = 0; countnames < columnNames.GetLength(0); countnames++)
             {
-                if (m_SelectStatement.Length < 5)
+                if (m_SetStatement.Length < 5)
                 {
-                    m_SelectStatement += sqlInjectionPrevention(columnNames[countnames]) + cQueryBuilder.GetOperator("equals") + "@" + columnNames[countnames] + " ";
+                    m_SetStatement += sqlInjectionPrevention(columnNames[countnames]) + cQueryBuilder.GetOperator("equals") + "@" + columnNames[countnames] + " ";
                 }
                 else
                 {
-                    m_SelectStatement += ", " + sqlInjectionPrevention(columnNames[countnames]) + cQueryBuilder.GetOperator("equals") + "@" + columnNames[countnames] + " ";
+                    m_SetStatement += ", " + sqlInjectionPrevention(columnNames[countnames]) + cQueryBuilder.GetOperator("equals") + "@" + columnNames[countnames] + " ";
                 }
 
-            }// End of for m_SelectStatement
+            }// End of for m_SetStatement
         } // End of AddParameterizedUpdate()
 
         public override void AddParameterizedInsert(string table, string[] columnNames)
