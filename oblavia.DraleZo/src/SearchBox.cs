@@ -131,7 +131,10 @@ namespace oblavia.DraleZo
                         int visibleCount = m_ResultsBox.Height / m_ResultsBox.ItemHeight;
                         int bottomIndex = m_ResultsBox.TopIndex + visibleCount - 1;
 
-                        searchResult = m_ResultsBox.Items[bottomIndex] as string;
+                        if (bottomIndex < m_ResultsBox.Items.Count)
+                        {
+                            searchResult = m_ResultsBox.Items[bottomIndex] as string;
+                        }
                         isSelected = m_ResultsBox.SelectedIndex == bottomIndex;
                     }
                     Color backColor = isSelected ? SystemColors.Highlight : m_ResultsBox.BackColor;
@@ -440,7 +443,7 @@ namespace oblavia.DraleZo
                 }
                 else if (e.KeyCode == Keys.Up)
                 {
-                    if (m_lbResults.SelectedIndex != 0)
+                    if (m_lbResults.SelectedIndex > 0)
                     {
                         m_lbResults.SelectedIndex--;
                     }
