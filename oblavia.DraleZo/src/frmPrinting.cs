@@ -425,8 +425,12 @@ namespace oblavia.DraleZo {
                         {
                             // The name from resources replaces the assembly name. It becomes the
                             // key in m_Modules and the text shown in cboModules.
-                            moduleName = resourceManager.GetString("modulename");
-                            break;
+                            string resourceModuleName = resourceManager.GetString("modulename");
+                            if (resourceModuleName != null)
+                            {
+                                moduleName = resourceModuleName;
+                                break;
+                            }
                         }
                         catch { }
                     }
@@ -1921,10 +1925,10 @@ namespace oblavia.DraleZo {
                                 // An argument matches when it contains the extension anywhere, not
                                 // only at its end.
                                 if (!string.IsNullOrEmpty(s1) && s1.Contains(e1)) {
-                                    loadModule(s, (m_Modules[s] as cModule).FileName);
-                                    // Cleared only after loadModule, so the module's Load still
+                                    // Cleared only after a successful loadModule, so the module's Load still
                                     // receives the arguments. Later loads get null.
-                                    m_args = null;
+                                    if (loadModule(s, (m_Modules[s] as cModule).FileName))
+                                        m_args = null;
                                     break;
                                 }
                             }
@@ -1971,18 +1975,22 @@ namespace oblavia.DraleZo {
                     // Same sixteenths rule for the length: 2 and 12 sixteenths gives 2 + 12 *
                     // 0.0625 = 2.75.
                     float length = nonContinuousInt + (nonContinuousFrac * 0.0625f);
+                    cModule autoModule = null;
                     switch (supplyFormat) { // pickup values from RFID
                         case SupplyC.Format.RFIDNFPA: {
-                                FindModule("NFPA", width, length);
+                                autoModule = FindModule("NFPA", width, length);
                                 break;
                             }
                         case SupplyC.Format.RFIDRTK:
                         case SupplyC.Format.RFIDLNX: {
-                                FindModule("RTK", width, length);
+                                autoModule = FindModule("RTK", width, length);
                                 break;
                             }
                         default:
                             break;
+                    }
+                    if (autoModule != null) {
+                        loadModule(autoModule.Name, autoModule.FileName);
                     }
                 }
             }
@@ -1998,14 +2006,14 @@ namespace oblavia.DraleZo {
         }
 
         /// <summary>
-        /// Returns the module whose key equals familyName, ignoring case, and also contains both
+        /// Returns the module whose key contains familyName, ignoring case, and also contains both
         /// sizes as text; returns null when none matches. ToString uses the current culture, so 4.5
         /// may appear as 4,5.
         /// </summary>
         cModule FindModule(string familyName, float width, float length) {
             cModule theOne = null;
             foreach (string s in m_Modules.Keys) {
-                if (string.Compare(s, familyName, true) == 0) {
+                if (s.IndexOf(familyName, StringComparison.OrdinalIgnoreCase) >= 0) {
                     if (s.Contains(width.ToString()) &&
                         s.Contains(length.ToString()))
                         theOne = (m_Modules[s] as cModule);
