@@ -206,6 +206,10 @@ namespace oblavia.DraleZo
 
         private void btnDownload_Click(object sender, EventArgs e)
         {
+            if (m_DLClient.IsBusy)
+            {
+                return;
+            }
             pbDownload.Style = ProgressBarStyle.Marquee;
             pbDownload.MarqueeAnimationSpeed = 100;
             Cursor = Cursors.WaitCursor;
