@@ -50,13 +50,13 @@ namespace ZalleRel.Commands
         bool lanladorPathExists = File.Exists(Path.Combine(p, "lanlador.sdf"));
         bool nfpaPathExists = File.Exists(Path.Combine(p, "nfpa.sdf"));
         bool ghsPathExists = File.Exists(Path.Combine(p, "ghs.sdf"));
-        // A search path with none of the three databases ends the whole command, and later queued
-        // paths are not visited.
+        // A search path with none of the three databases is skipped, and later queued
+        // paths are still visited.
         if ((lanladorPathExists == false) &&
              (nfpaPathExists == false) &&
              (ghsPathExists == false))
         {
-          return;
+          continue;
         }
         DbConnection lanladorDbConn = null;
         DbConnection nfpaDbConn = null;
