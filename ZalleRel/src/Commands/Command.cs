@@ -42,15 +42,15 @@ namespace ZalleRel.Commands
         string pathToTest3 = userFolder + "\\AppData\\Local\\VirtualStore\\" + basePathResolved;
         // Each of the three virtual store roots that exists for a user is queued, so one user can
         // add up to three paths.
-        if (File.Exists(pathToTest1))
+        if (File.Exists(pathToTest1) || Directory.Exists(pathToTest1))
         {
           m_Settings.SearchPaths.Enqueue(pathToTest1);
         }
-        if (File.Exists(pathToTest2))
+        if (File.Exists(pathToTest2) || Directory.Exists(pathToTest2))
         {
           m_Settings.SearchPaths.Enqueue(pathToTest2);
         }
-        if (File.Exists(pathToTest3))
+        if (File.Exists(pathToTest3) || Directory.Exists(pathToTest3))
         {
           m_Settings.SearchPaths.Enqueue(pathToTest3);
         }
@@ -64,7 +64,7 @@ namespace ZalleRel.Commands
       //  (comments that start at the beginning of a line.) Inline comments will cause problems, but that won't 
       //  happen because user authored SQL isn't generated, it is hand-tweaked and SSMS would generate the script
       //  either way without inline comments.
-      List<string> lines = new List<string>(sql.Split(new string[] { "\n" }, StringSplitOptions.RemoveEmptyEntries));
+      List<string> lines = new List<string>(sql.Split(new string[] { "\r\n", "\n" }, StringSplitOptions.RemoveEmptyEntries));
       // Walking backwards lets RemoveAt drop lines without shifting entries that have not been
       // checked yet.
       for (int i = lines.Count - 1; i >= 0; i--)
