@@ -293,7 +293,7 @@ namespace ZalleRel
         // SetServer returns false rather than throwing for a missing file, leaving ServerPath as
         // it was; the loop below then tries further entries.
         SetServer(m_SearchPaths.Dequeue());
-        while (File.Exists(ServerPath) == false)
+        while (m_Server == null)
         {
           Console.WriteLine(E_SERVER_DNE);
           if (m_Server != null)
