@@ -64,8 +64,8 @@ namespace ZalleRel
           if (newDist < edgeNode.Distance)
           {
             edgeNode.Distance = newDist;
-            // Each improved edge is recorded as a pair (closer node, farther node); the last pair
-            // should end at source when it is reached.
+            // Each improved edge is recorded as a pair (closer node, farther node); the latest pair
+            // for a node holds its shortest step toward destination.
             endTable.Add(new KeyValuePair<Node, Node>(currentNode, edgeNode));
           }
         }
@@ -73,20 +73,24 @@ namespace ZalleRel
         priorityQueue.Remove(currentNode);
       }
 
-      // The last pair has to end at source, or no path was found.
-      if (endTable.Count == 0 || !source.Equals(endTable[endTable.Count - 1].Value.Version.Version))
+      // Source has to have been reached, or no path was found.
+      Node sourceNode = FindNode(m_Nodes, source);
+      if (endTable.Count == 0 || sourceNode == null || sourceNode.Distance == Int32.MaxValue)
       {
         // Couldn't find the source version, bail.
         return new List<SchemaUpgrade>();
       }
 
-      // Reversed so the steps run from source toward destination. With versions 1 to 2 to 3, the
-      // pairs (3,2),(2,1) become (2,1),(3,2), giving upgrade 1 to 2 and then 2 to 3.
+      // Reversed so the latest pair recorded for a node is found first. Walking from source along
+      // those pairs gives the steps from source toward destination, e.g. 1 to 2 and then 2 to 3.
       endTable.Reverse();
       List<SchemaUpgrade> upgradePath = new List<SchemaUpgrade>();
-      foreach (KeyValuePair<Node, Node> kvp in endTable)
+      Node current = sourceNode;
+      while (current.Distance != 0)
       {
-        upgradePath.Add(kvp.Key.Version.Upgrades[kvp.Value.Version.Version]);
+        KeyValuePair<Node, Node> kvp = endTable.Find(p => p.Value == current);
+        upgradePath.Add(kvp.Key.Version.Upgrades[current.Version.Version]);
+        current = kvp.Key;
       }
 
       return upgradePath;
@@ -114,9 +118,9 @@ namespace ZalleRel
           if (source == null)
           {
             source = new Node();
-            // Versions[...] returns null when an upgrade names a version that is not listed, and
-            // FindNode would then fail on that node.
-            source.Version = Versions[upgrade.CurrentVersion];
+            // Versions[...] returns null when an upgrade names a version that is not listed, so a
+            // version with no upgrades of its own stands in for it.
+            source.Version = Versions[upgrade.CurrentVersion] ?? new SchemaVersion { VersionString = upgrade.VersionString, Upgrades = new SchemaUpgradeCollection() };
             m_Nodes.Add(source);
           }
           // An edge points from a version to the version it upgrades from.
