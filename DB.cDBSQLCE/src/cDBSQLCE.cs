@@ -246,6 +246,7 @@ namespace DB
         {
             ensureOpenConnection();
             SqlCeCommand cmd = new SqlCeCommand(query, m_DataCon);
+            cmd.Transaction = m_CurrentTransaction;
             
             // Make sure we have enough parameters
             if (paramNames.Length != values.Length)
@@ -367,6 +368,7 @@ namespace DB
             SqlCeCommand cmd = new SqlCeCommand(queryString,
                                      m_DataCon);
             cmd.CommandType = CommandType.Text;
+            cmd.Transaction = m_CurrentTransaction;
 
             rowsAffected = cmd.ExecuteNonQuery();
 
