@@ -125,11 +125,15 @@ namespace oblavia.Ghs.Osha {
                 get {
                     return m_Templates[key];
                 }
-                // The indexer setter never raises MaxSymbols for a new larger key, and it leaves
+                // The indexer setter raises MaxSymbols for a new larger key, but it leaves
                 // the replaced template's Family unchanged.
                 set {
                     value.Family = this;
                     m_Templates[key] = value;
+
+                    if (key > m_MaxSymbols) {
+                        m_MaxSymbols = key;
+                    }
                 }
             }
 
