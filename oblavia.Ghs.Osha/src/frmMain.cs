@@ -2608,14 +2608,14 @@ namespace oblavia.Ghs.Osha
                 {
                     if (SavePrompt() == DialogResult.No)
                     {
-                        if (m_ProductIds.DefaultView.Count == 0)
+                        if (m_ProductIds.DefaultView.Count == 0 || m_RecordIndex == -1)
                         {
                             CreateNewLabel();
                         }
                         else
                         {
-                            // m_RecordIndex must be a valid view index here. A new label that was
-                            // never saved can still have -1.
+                            // m_RecordIndex is a valid view index here, because -1 is handled
+                            // above.
                             m_GhsLabel = m_GhsDatabase.GetGhsLabel(
                                 Convert.ToInt32(m_ProductIds.DefaultView[m_RecordIndex]["ProductId"],
                                                 CultureInfo.InvariantCulture),

@@ -95,12 +95,15 @@ namespace DraleZo.Tests
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
             Reopen(m_Db);
+            // Saved under a search that it does not match, the new label is still the one shown.
+            Module.SearchDatabase("Ace", Module.SearchTypes[0]);
             Assert.True(Module.SetMode(DisplayMode.New));
             Control<TextBox>("txtName").Text = "Methanol";
             Control<TextBox>("txtECNumber").Text = "200-659-6";
             ComboBox suppliers = Control<ComboBox>("cmbSuppliers");
             suppliers.SelectedIndex = 0;
             Assert.True(Module.SaveRecord());
+            Assert.Equal("Methanol", Label.ProductName);
             Assert.Equal("Methanol|200-659-6|Sample Chemicals Inc.", Sqlite("SELECT ProductName, ECNumber, SupplierName FROM Product JOIN Supplier USING (SupplierId) WHERE ProductName = 'Methanol'"));
             // The new row is in the module's list with its EC number, so a search finds it.
             Assert.Equal(new[] { "200-659-6" }, Module.SearchDatabase("200-659", Module.SearchTypes[3]));
