@@ -226,8 +226,12 @@ namespace oblavia
         		// recently accessed one.
         		Array.Sort(dirs, ( DirectoryInfo cur, DirectoryInfo next ) => cur.LastAccessTime.CompareTo( next.LastAccessTime ));
         	}
-        	// Throws if that directory contains no user.config file.
-        	string fileInDir = Directory.GetFiles(dirs[0].FullName, "user.config", SearchOption.AllDirectories)[0];
+        	// Returns null if that directory contains no user.config file.
+        	string[] configFiles = Directory.GetFiles(dirs[0].FullName, "user.config", SearchOption.AllDirectories);
+        	if (configFiles.Length <= 0) {
+        		return null;
+        	}
+        	string fileInDir = configFiles[0];
 			ExeConfigurationFileMap configMap = new ExeConfigurationFileMap();
 			configMap.ExeConfigFilename = fileInDir;
 			Configuration config = ConfigurationManager.OpenMappedExeConfiguration(configMap, ConfigurationUserLevel.None);
