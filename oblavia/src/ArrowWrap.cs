@@ -560,9 +560,8 @@ namespace oblavia
                 m_CurrentPrintCol++;
                 if (m_CurrentPrintCol < m_NumColumns)
                 {
-                    // Resets the column to 0 while it is still below m_NumColumns, so in this
-                    // branch the column never advances past 1 between jobs.
-                    m_CurrentPrintCol = 0;
+                    // The row counter goes back to 0 so the next column starts from the first row.
+                    m_CurrentPrintRow = 0;
                     if (((PrintDocument)sender).PrintController.IsPreview)
                     {
                         e.HasMorePages = true;
@@ -739,9 +738,9 @@ namespace oblavia
                     m_CurrentPrintCol++;
                     if (m_CurrentPrintCol < m_NumColumns)
                     {
-                        // The column counter goes back to 0 here, the same as in the per-arrow
+                        // The row counter goes back to 0 here, the same as in the per-arrow
                         // handler.
-                        m_CurrentPrintCol = 0;
+                        m_CurrentPrintRow = 0;
                         if (((PrintDocument)sender).PrintController.IsPreview)
                         {
                             e.HasMorePages = true;

@@ -308,6 +308,17 @@ namespace DraleZo.Tests
             });
             pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Pages.Count > 1 && p.Words.Count == 0 && Math.Abs(p.Pages[0].Width - width * 0.72f) < 1);
             Assert.Equal(count, pdf.Pages.Count);
+            // On paper narrower than the wrap, each column of arrows is a job of its own, and the
+            // print ends after the last one.
+            int narrow = width / 2 + 1;
+            Shell.Answer<frmArrowWrapSign>(dialog =>
+            {
+                dialog.Method = frmArrowWrapSign.SignPrintMethod.Letter;
+                dialog.NewWidth = narrow;
+                Call(dialog, "btnOK_Click", null, EventArgs.Empty);
+            });
+            pdf = Printed(() => Click("printSignToolStripMenuItem_Click"), p => p.Words.Count == 0 && Math.Abs(p.Pages[0].Width - narrow * 0.72f) < 1);
+            Assert.Equal(count, pdf.Pages.Count);
             Assert.Empty(m_Boxes);
         }
     }
