@@ -75,7 +75,8 @@ namespace oblavia
                             default:
                                 // Any other value is treated as a preset Index in the presets node
                                 // for the current driver version.
-                                return m_PresetsNode.SelectSingleNode("Preset[@Index='" + formatNode[ribbonName].InnerText + "']")["Settings"].InnerText;
+                                XmlNode presetNode = (m_PresetsNode == null) ? null : m_PresetsNode.SelectSingleNode("Preset[@Index='" + formatNode[ribbonName].InnerText + "']");
+                                return (presetNode == null) ? null : presetNode["Settings"].InnerText;
                         }
                     }
                     else
