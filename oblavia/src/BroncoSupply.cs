@@ -57,14 +57,15 @@ namespace oblavia {
 			Single rWidth = rectF.Width * (labelWidth / labelLength); // Scaled width of whole label
 			// labelLength and height are NOT always the same!
 
-			if (rHeight <= this.Width) { // Label is closer to square than allowable.
-				rectF = new RectangleF((rectF.Width - rHeight) / 2, 0, rHeight, rectF.Height);
+			if (rHeight <= rectF.Width) { // Label is closer to square than allowable.
+				rectF = new RectangleF(rectF.X + (rectF.Width - rHeight) / 2, rectF.Y, rHeight, rectF.Height);
 			} else { // Label is closer to maximum length than allowable.
-				rectF = new RectangleF(0, (rectF.Height - rWidth) / 2, rectF.Width, rWidth);
+				rectF = new RectangleF(rectF.X, rectF.Y + (rectF.Height - rWidth) / 2, rectF.Width, rWidth);
 			}
 
 			// This is a uniform scale from label inches to the fitted rectangle. A rectangle 100
 			// units wide and a 4 inch label give 25 units per inch on both axes.
+			g.TranslateTransform(rectF.X, rectF.Y);
 			g.ScaleTransform(rectF.Width / labelLength, rectF.Width / labelLength);
 
 			using (Brush b = new SolidBrush(this.Color)) {
