@@ -65,6 +65,7 @@ namespace oblavia
                     // Level 2 info holds the driver name; a zero pointer from a failed query is
                     // passed on unchecked.
                     IntPtr pHandle = GetHPrinterInfo(hPrinter, 2);
+                    WinSpool.WinSpoolFunctions.ClosePrinter(hPrinter);
                     WinSpool.PrinterInfo2 pi = (WinSpool.PrinterInfo2)Marshal.PtrToStructure(pHandle, typeof(WinSpool.PrinterInfo2));
                     // The structure's strings point into this same block, so the driver name must
                     // be copied by PtrToStructure before the block is freed.
