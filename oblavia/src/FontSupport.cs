@@ -236,7 +236,7 @@ namespace oblavia
                 {
                     // The font shrinks in 0.5 steps until both dimensions fit within the rectangle
                     // minus the padding.
-                    while (stringSize.Height > (rect.Height - padding) || stringSize.Width > (rect.Width - padding))
+                    while ((stringSize.Height > (rect.Height - padding) || stringSize.Width > (rect.Width - padding)) && currentFont.Size - 0.5f > 0)
                     {
                         currentFont = new Font(currentFont.FontFamily, currentFont.Size - 0.5f, currentFont.Style);
                         // must re-measure
