@@ -443,20 +443,22 @@ namespace oblavia
                 if (EquipmentIds != null)
                     EquipmentIds.Dispose();
 
-                DbDataReader reader = m_DBManager.QueryReader(queryEquipmentId.ToString());
-                EquipmentIds = new DataTable();
-                // Column names and types come from the reader, so the table schema follows
-                // whatever the query returns.
-                for (int i = 0; i < reader.FieldCount; i++)
+                using (DbDataReader reader = m_DBManager.QueryReader(queryEquipmentId.ToString()))
                 {
-                    EquipmentIds.Columns.Add(reader.GetName(i), reader.GetFieldType(i));
-                }
+                    EquipmentIds = new DataTable();
+                    // Column names and types come from the reader, so the table schema follows
+                    // whatever the query returns.
+                    for (int i = 0; i < reader.FieldCount; i++)
+                    {
+                        EquipmentIds.Columns.Add(reader.GetName(i), reader.GetFieldType(i));
+                    }
 
-                while (reader.Read())
-                {
-                    object[] rows = new object[reader.FieldCount];
-                    reader.GetValues(rows);
-                    EquipmentIds.Rows.Add(rows);
+                    while (reader.Read())
+                    {
+                        object[] rows = new object[reader.FieldCount];
+                        reader.GetValues(rows);
+                        EquipmentIds.Rows.Add(rows);
+                    }
                 }
                 // The filter is always empty here, so any earlier view filter is cleared.
                 EquipmentIds.DefaultView.RowFilter = filter;
