@@ -21,17 +21,19 @@ namespace oblavia
 
 	    public MainControlBase()
 	    {
-		    // Each instance adds an empty handler, so the events are never null when raised. The
-		    // static events keep every constructed instance referenced.
+		    // An empty static handler is kept subscribed exactly once, so the events are never null
+		    // when raised and no instance is held by them.
+		    SetStatus	    -=	new ModuleStatusHandler(MainControlBase_SetStatus);
 		    SetStatus	    +=	new ModuleStatusHandler(MainControlBase_SetStatus);
+		    SetRecordCount	-=	new ModuleStatusHandler(MainControlBase_SetRecordCount);
 		    SetRecordCount	+=	new ModuleStatusHandler(MainControlBase_SetRecordCount);
 	    }
 
-        private void MainControlBase_SetRecordCount(ModuleArgs ma)
+        private static void MainControlBase_SetRecordCount(ModuleArgs ma)
         {
         }
 
-        private void MainControlBase_SetStatus(ModuleArgs ma)
+        private static void MainControlBase_SetStatus(ModuleArgs ma)
         {
         }
 
