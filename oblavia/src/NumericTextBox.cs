@@ -120,12 +120,18 @@ namespace oblavia
             // parsed, with the current culture, so text such as "1,000" or "1e3" is accepted.
             if (m.Msg == 0x302)  // WM_PASTE
             {
+                NumberFormatInfo nfi = CultureInfo.CurrentCulture.NumberFormat;
                 string paste = Clipboard.GetText();
                 if (string.IsNullOrEmpty(paste)) { return; }
                 if (paste.IndexOf('+') >= 0 && this.SelectionStart != 0) { return; }  // '+' at least, and only in front of whole string
                 double val;
                 if (!double.TryParse(paste, out val)) { return; }
-                if (val < 0 && this.SelectionStart != 0) { return; }  // other negative signs at least, and only in front of whole string
+                if (val < 0 && (!this.AllowNegative || this.SelectionStart != 0)) { return; }  // other negative signs at least, and only in front of whole string
+                bool pasteSigned = paste.IndexOf('+') >= 0 || paste.Contains(nfi.NegativeSign);
+                if (pasteSigned && this.Text.Contains(nfi.NegativeSign) && !this.SelectedText.Contains(nfi.NegativeSign)) { return; }
+                if (!this.AllowDecimal && (paste.Contains(nfi.NumberDecimalSeparator) || val != Math.Truncate(val))) { return; }
+                if (paste.Contains(nfi.NumberDecimalSeparator) && this.Text.Contains(nfi.NumberDecimalSeparator)
+                    && !this.SelectedText.Contains(nfi.NumberDecimalSeparator)) { return; }
             }
 
             base.WndProc(ref m);
