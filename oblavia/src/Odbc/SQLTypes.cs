@@ -567,13 +567,13 @@ namespace oblavia.Odbc
         /// <summary>
         /// Connection access mode SQL_MODE_XXX.
         /// </summary>
-        ReadOnly =		        0,
+        ReadOnly =		        1,
         /// <summary>
-        /// Write shares the value 1 with MaxRows, and ReadOnly shares 0 with QueryTimeout.
+        /// ReadOnly shares the value 1 with MaxRows, and Write shares 0 with QueryTimeout.
         /// Enum.ToString and the debugger may show either name for such a value, so compare by
         /// value and never parse these names back from text.
         /// </summary>
-        Write =			        1,
+        Write =			        0,
         /// <summary>
         /// Read, write and unknown are values for AccessMode, not attribute identifiers. They sit
         /// in this enum only as numbers to pass to SQLSetConnectAttr.
