@@ -124,12 +124,12 @@ namespace oblavia
 						DataRow schemaRow = (DataRow)dr.Current;
 						// Single quotes are doubled so a table name such as O'Brien still forms a
 						// valid RowFilter literal.
-						var filterString = String.Format(CultureInfo.InvariantCulture, "TABLE_NAME='{0}'",
-							 schemaRow["TABLE_NAME"].ToString().Replace("'", "''"));
+						var filterString = String.Format(CultureInfo.InvariantCulture, "TABLE_NAME='{0}' AND ISNULL(TABLE_SCHEM,'')='{1}'",
+							 schemaRow["TABLE_NAME"].ToString().Replace("'", "''"),
+							 schemaRow["TABLE_SCHEM"].ToString().Replace("'", "''"));
 
 						// Reusing one filtered view means each table only gets the columns whose
-						// TABLE_NAME matches; tables with the same name in different schemas would
-						// share columns.
+						// TABLE_NAME and TABLE_SCHEM match.
 						schemaColumnsTable.DefaultView.RowFilter = filterString;
 						DataTable table = new DataTable(schemaRow["TABLE_NAME"].ToString());
 						// The schema name travels in Namespace so the Index setter can build a
@@ -192,11 +192,13 @@ namespace oblavia
 			var dataTable = new DataTable();
 			dataTable.Columns.Add("TABLE_NAME");
 			dataTable.Columns.Add("COLUMN_NAME");
+			dataTable.Columns.Add("TABLE_SCHEM");
 
 			while (reader.Read())
 			{
-				// In the SQLColumns result set ordinal 2 is TABLE_NAME and 3 is COLUMN_NAME.
-				dataTable.Rows.Add(new object[]{reader[2],reader[3]});
+				// In the SQLColumns result set ordinal 1 is TABLE_SCHEM, 2 is TABLE_NAME and 3 is
+				// COLUMN_NAME.
+				dataTable.Rows.Add(new object[]{reader[2],reader[3],reader[1]});
 			}
 			return dataTable;
 		}
