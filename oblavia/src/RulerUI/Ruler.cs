@@ -315,11 +315,11 @@ namespace RulerUI
         {
             if (m_Orientation == RulerOrientation.Horizontal)
             {
-                g.CopyFromScreen(pos, 0, pos, 0, new Size(1, (int)(Height - Height / size)), CopyPixelOperation.DestinationInvert);
+                g.CopyFromScreen(pos, 0, pos, 0, new Size(1, (int)(Height / size)), CopyPixelOperation.DestinationInvert);
             }
             else
             {
-                g.CopyFromScreen(0, pos, 0, pos, new Size((int)(Width - Width / size), 1), CopyPixelOperation.DestinationInvert);
+                g.CopyFromScreen(0, pos, 0, pos, new Size((int)(Width / size), 1), CopyPixelOperation.DestinationInvert);
             }
         }
         private void FillRectangle(ref Graphics g, Brush brush, int pos, int size)
