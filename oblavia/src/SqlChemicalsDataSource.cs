@@ -65,7 +65,7 @@ namespace oblavia
         {
             // Disconnect runs only while still connected, so an earlier DisconnectDatabase call is
             // not repeated here.
-            if (m_DBManager.IsConnected)
+            if (m_DBManager != null && m_DBManager.IsConnected)
                 m_DBManager.Disconnect();
         }
 
