@@ -80,7 +80,7 @@ namespace oblavia
             {
                 // Uses the current culture, so 1.5 shows as "1,5\"" under a comma-decimal culture;
                 // the symbol is not converted here.
-                return (m_DiameterInInches.ToString(System.Globalization.CultureInfo.CurrentCulture) + m_ConversionSymbol);
+                return (m_DiameterInInches.ToString(System.Globalization.CultureInfo.CurrentCulture) + "\"");
             }
         }
 
