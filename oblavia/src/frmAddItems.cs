@@ -72,11 +72,11 @@ namespace oblavia
                                 }
                             }
                         }
-                        else
+                        else if (Lines.Length == 1)
                         {
                             // A single line is inserted as a new row above the selection rather
                             // than overwriting it.
-                            dgvNewItems.Rows.Insert(dgvNewItems.SelectedCells[0].RowIndex,Clipboard.GetText());
+                            dgvNewItems.Rows.Insert(dgvNewItems.SelectedCells[0].RowIndex,Lines[0]);
                         }
                         
                         return true;
@@ -96,7 +96,7 @@ namespace oblavia
                                     // Values are joined in grid order, each followed by a newline,
                                     // so a multi-row cut splits back into the same rows when
                                     // pasted.
-                                    cutText = cutText + dgvNewItems.Rows[i].Cells[0].Value.ToString() + Environment.NewLine;
+                                    cutText = cutText + Convert.ToString(dgvNewItems.Rows[i].Cells[0].Value) + Environment.NewLine;
                                 }
                                
                             }
@@ -104,7 +104,15 @@ namespace oblavia
                         }
                         else
                         {
-                            Clipboard.SetText(dgvNewItems.SelectedCells[0].Value.ToString());
+                            string cellText = Convert.ToString(dgvNewItems.SelectedCells[0].Value);
+                            if (cellText.Length > 0)
+                            {
+                                Clipboard.SetText(cellText);
+                            }
+                            else
+                            {
+                                Clipboard.Clear();
+                            }
                         }
                         // The clipboard is filled before the rows are removed, while their values
                         // still exist.
@@ -134,14 +142,8 @@ namespace oblavia
                 // backward keeps the earlier indexes valid.
                 for (int i = selectedIndex.Count - 1; i >= 0; i--)
                 {
-                    if (dgvNewItems.Rows[i].IsNewRow)
-                    {
-                        if (i != 0)
-                        {
-                            dgvNewItems.Rows[i].Cells.Clear();
-                        }
-                    }
-                    else
+                    // The placeholder row for new items cannot be removed, so it is skipped.
+                    if (!dgvNewItems.Rows[selectedIndex[i]].IsNewRow)
                     {
                         dgvNewItems.Rows.RemoveAt(selectedIndex[i]);
                     }
