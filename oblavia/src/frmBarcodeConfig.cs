@@ -258,7 +258,8 @@ namespace oblavia
             {
                 Exception ex = new Exception();
                 // Clears the previous preview or error text before drawing.
-                Graphics.FromImage(this.pbBarcode.Image).Clear(Color.White);
+                using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                    g.Clear(Color.White);
 
                 if (m_Barcode.Rotation == Rotation.None || m_Barcode.Rotation == Rotation.Rotate180)
                 {
@@ -274,17 +275,25 @@ namespace oblavia
                     if (m_Barcode.Rotation == Rotation.None || m_Barcode.Rotation == Rotation.Rotate180)
                     {
                         if (m_Barcode.BarcodeType != BarcodeType.QRCode && m_Barcode.BarcodeType != BarcodeType.DataMatrix)
-                            Graphics.FromImage(this.pbBarcode.Image).DrawImage(m_Barcode.DrawBitmap(this.pbBarcode.Width, 125), new Point(0, (this.pbBarcode.Height / 2 - 62)));
+                            using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                            using (Image bitmap = m_Barcode.DrawBitmap(this.pbBarcode.Width, 125))
+                                g.DrawImage(bitmap, new Point(0, (this.pbBarcode.Height / 2 - 62)));
                         else
-                            Graphics.FromImage(this.pbBarcode.Image).DrawImage(m_Barcode.DrawBitmap(this.pbBarcode.Width, 125), new Point((this.pbBarcode.Width / 2 - 75), (this.pbBarcode.Height / 2 - 62)));
+                            using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                            using (Image bitmap = m_Barcode.DrawBitmap(this.pbBarcode.Width, 125))
+                                g.DrawImage(bitmap, new Point((this.pbBarcode.Width / 2 - 75), (this.pbBarcode.Height / 2 - 62)));
                     }
                     else if (m_Barcode.BarcodeType != BarcodeType.QRCode && m_Barcode.BarcodeType != BarcodeType.DataMatrix)
                     {
-                        Graphics.FromImage(this.pbBarcode.Image).DrawImage(m_Barcode.DrawBitmap(125, this.pbBarcode.Height), new Point((this.pbBarcode.Width / 2 - 62), 0));
+                        using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                        using (Image bitmap = m_Barcode.DrawBitmap(125, this.pbBarcode.Height))
+                            g.DrawImage(bitmap, new Point((this.pbBarcode.Width / 2 - 62), 0));
                     }
                     else
                     {
-                        Graphics.FromImage(this.pbBarcode.Image).DrawImage(m_Barcode.DrawBitmap(125, this.pbBarcode.Height), new Point((this.pbBarcode.Width / 2 - 62), (this.pbBarcode.Height / 2 - 75)));
+                        using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                        using (Image bitmap = m_Barcode.DrawBitmap(125, this.pbBarcode.Height))
+                            g.DrawImage(bitmap, new Point((this.pbBarcode.Width / 2 - 62), (this.pbBarcode.Height / 2 - 75)));
                     }
 
                     lblErrorDisplay.Visible = false;
@@ -295,11 +304,13 @@ namespace oblavia
                     lblErrorDisplay.Visible = true;
                     //Output error message
                     if (m_Barcode.Rotation == Rotation.None || m_Barcode.Rotation == Rotation.Rotate180)
-                        Graphics.FromImage(this.pbBarcode.Image).DrawString(ex.Message,
-                            new System.Drawing.Font("Arial", 12, FontStyle.Bold), Brushes.Black, new Point(0, 150));
+                        using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                        using (Font font = new System.Drawing.Font("Arial", 12, FontStyle.Bold))
+                            g.DrawString(ex.Message, font, Brushes.Black, new Point(0, 150));
                     else
-                        Graphics.FromImage(this.pbBarcode.Image).DrawString(ex.Message,
-                            new System.Drawing.Font("Arial", 12, FontStyle.Bold), Brushes.Black, new Point(150, 0));
+                        using (Graphics g = Graphics.FromImage(this.pbBarcode.Image))
+                        using (Font font = new System.Drawing.Font("Arial", 12, FontStyle.Bold))
+                            g.DrawString(ex.Message, font, Brushes.Black, new Point(150, 0));
                 }
                 pbBarcode.Invalidate();
             }
@@ -309,11 +320,13 @@ namespace oblavia
                 lblErrorDisplay.Visible = true;
 
                 if (m_Barcode.Rotation == Rotation.None || m_Barcode.Rotation == Rotation.Rotate180)
-                    Graphics.FromImage(pbBarcode.Image).DrawString(ex.Message,
-                        new Font("Arial", 12, FontStyle.Bold), Brushes.Black, new Point(0, 150));
+                    using (Graphics g = Graphics.FromImage(pbBarcode.Image))
+                    using (Font font = new Font("Arial", 12, FontStyle.Bold))
+                        g.DrawString(ex.Message, font, Brushes.Black, new Point(0, 150));
                 else
-                    Graphics.FromImage(pbBarcode.Image).DrawString(ex.Message,
-                        new Font("Arial", 12, FontStyle.Bold), Brushes.Black, new Point(150, 0));
+                    using (Graphics g = Graphics.FromImage(pbBarcode.Image))
+                    using (Font font = new Font("Arial", 12, FontStyle.Bold))
+                        g.DrawString(ex.Message, font, Brushes.Black, new Point(150, 0));
                 pbBarcode.Invalidate();
             }
             finally
@@ -535,6 +548,8 @@ namespace oblavia
         [SuppressMessage("Microsoft.Naming", "CA1715:IdentifiersShouldHaveCorrectPrefix", MessageId = "T", Justification="This is a class name.")]
         protected override bool ProcessDialogKey(Keys keyData)
         {
+            if (!this.dgvBarcodeData.Focused)
+                return base.ProcessDialogKey(keyData);
             switch (keyData)
             {
                 case Keys.Delete:
@@ -562,7 +577,9 @@ namespace oblavia
                         }
                         else
                         {
-                            Clipboard.SetText(dgvBarcodeData.SelectedCells[0].Value.ToString());
+                            string cellText = Convert.ToString(dgvBarcodeData.SelectedCells[0].Value, CultureInfo.InvariantCulture);
+                            if (!string.IsNullOrEmpty(cellText))
+                                Clipboard.SetText(cellText);
                         }
                         deleteSelectedDGVRows();
                         return true;
@@ -574,14 +591,14 @@ namespace oblavia
 
         /// <summary>
         /// Returning true marks Delete as handled, so ProcessDialogKey and the grid never see it
-        /// while cells are selected.
+        /// while the grid has focus and cells are selected.
         /// </summary>
         protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
         {
             switch (keyData)
             {
                 case Keys.Delete:
-                    if (this.dgvBarcodeData.SelectedCells.Count > 0)
+                    if (this.dgvBarcodeData.Focused && this.dgvBarcodeData.SelectedCells.Count > 0)
                     {
                         deleteSelectedDGVRows();
                         return true;
@@ -955,7 +972,9 @@ namespace oblavia
                 {
                     tmpStr = string.Empty;
                     tmpStr += ctrlChar;
-                    dgvBarcodeData.CurrentCell.Value = dgvBarcodeData.CurrentCell.Value.ToString().Insert(m_CursorPosition, tmpStr);
+                    string cellText = Convert.ToString(dgvBarcodeData.CurrentCell.Value, CultureInfo.InvariantCulture);
+                    m_CursorPosition = Math.Min(m_CursorPosition, cellText.Length);
+                    dgvBarcodeData.CurrentCell.Value = cellText.Insert(m_CursorPosition, tmpStr);
                     m_Barcode.Data = dgvBarcodeData.CurrentCell.Value.ToString();
                     dgvBarcodeData.BeginEdit(false);
                     ((TextBox)dgvBarcodeData.EditingControl).SelectionStart = m_CursorPosition;
