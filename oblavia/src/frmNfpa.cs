@@ -1102,6 +1102,7 @@ namespace oblavia
 			
 			// The dialog sets the printer and copy count once. Each Print(lbl) then builds a new
 			// document on that printer and keeps the copy count.
+			pDlg.Document = pDoc;
 			if (pDlg.ShowDialog() == DialogResult.OK)
 			{
 				foreach (nfpa lbl in lbls)
