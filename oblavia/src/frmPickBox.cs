@@ -94,6 +94,7 @@ namespace oblavia
         public frmPickBox(string[] selList, string[] selCurrent, string title, bool addbtn)
         {
             InitializeComponent();
+            this.MaximumItemLength = -1;
 
             // The click handlers replace selection with new arrays, so the caller's selCurrent
             // array is not changed. selList must not be null, because AddRange rejects null.
@@ -181,8 +182,11 @@ namespace oblavia
 
             if (selected.Count > 0)
             {
+                selection = new string[selected.Count];
+                int i = 0;
                 foreach (DictionaryEntry entry in selected)
                 {
+                    selection[i++] = entry.Value.ToString();
                     this.lbSelected.Items.Add(entry.Value.ToString());
                 }
             }
