@@ -57,7 +57,7 @@ namespace oblavia
 		/// </summary>
 		protected object ClonePrintDocument(PrintDocument printDocument)
 		{
-			PrintDocument result = new PrintDocument();
+			PrintDocument result = (PrintDocument)Activator.CreateInstance(printDocument.GetType());
 			result.PrinterSettings = (PrinterSettings)printDocument.PrinterSettings.Clone();
 			result.DefaultPageSettings = (PageSettings)printDocument.DefaultPageSettings.Clone();
 			result.DocumentName = printDocument.DocumentName;
@@ -477,6 +477,11 @@ namespace oblavia
 			PrintDialog pd = new PrintDialog();
 			pd.PrinterSettings = m_PrintDocument.PrinterSettings;
 			pd.AllowSomePages = true;
+			if(m_SelectedSheet == null || m_PrintRecords == null)
+			{
+				MessageBox.Show(Localizable.NoPagesInRangeError, Localizable.PrintError, MessageBoxButtons.OK, MessageBoxIcon.Error);
+				return;
+			}
 			ConfigureDieSheetPrintDocument();
 			// ConfigureDieSheetPrintDocument has just set ToPage to the page count, so 0 here
 			// means an empty job.
