@@ -7,7 +7,8 @@ namespace oblavia
 {
     /// <summary>
     /// Modal dialog that runs WorkerThread on a background worker once shown, passing WorkerObject
-    /// as its argument. The result is OK when the job finishes uncancelled and Cancel otherwise.
+    /// as its argument. The result is OK when the job finishes uncancelled and without error, and
+    /// Cancel otherwise.
     /// </summary>
     public class frmProgressBar : Form
     {
@@ -157,7 +158,7 @@ namespace oblavia
    
         private void bgwWorkerThread_RunWorkerCompleted(Object sender, RunWorkerCompletedEventArgs e)
         {
-            if (!e.Cancelled)
+            if (!e.Cancelled && e.Error == null)
             {
                 DialogResult = DialogResult.OK;
             }
