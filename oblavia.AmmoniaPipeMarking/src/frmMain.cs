@@ -1211,7 +1211,7 @@ namespace oblavia.AmmoniaPipeMarking {
                     // Selecting it means no arrow is drawn.
                     if (rbBaseArrowsBlank.Checked || lvArrows.SelectedItems.Count != 0) {
                         // The first item in the list is the blank marker
-                        if (lvArrows.SelectedItems[0].ImageIndex != 0) {
+                        if (lvArrows.SelectedItems.Count == 0 || lvArrows.SelectedItems[0].ImageIndex != 0) {
                             if (rbArrowsLeft.Checked || rbArrowsBoth.Checked) {
                                 // The Blank mode draws the flow placeholder in both arrow slots,
                                 // and the flow direction decides which one.
