@@ -568,7 +568,7 @@ namespace oblavia.GHS.International
             (m_PrintLabel.Controls["HazardStatements"] as cSwapTextBox).PrintText = m_GhsLabel.HazardStatement;
             (m_PrintLabel.Controls["PrecautionaryStatements"] as cSwapTextBox).PrintText = m_GhsLabel.PrecautionaryMeasures;
             (m_PrintLabel.Controls["SupplementalInfo"] as cSwapTextBox).PrintText = m_GhsLabel.SupplementalInformation;
-            (m_PrintLabel.Controls["SupplierIdentification"] as cSwapTextBox).PrintText = m_GhsLabel.Supplier.GetFullContactInfo();
+            (m_PrintLabel.Controls["SupplierIdentification"] as cSwapTextBox).PrintText = m_GhsLabel.Supplier != null ? m_GhsLabel.Supplier.GetFullContactInfo() : string.Empty;
             (m_PrintLabel.Controls["Disclaimer"] as cSwapTextBox).PrintText = m_Strings.Select("StringName = 'DisclaimerText'")[0]["Text"].ToString();
 
             // The print template is given the font family of the current preview, so a font chosen
@@ -1464,6 +1464,8 @@ namespace oblavia.GHS.International
                     // places it by name. The index is therefore found by id rather than assumed to
                     // be at the end.
                     m_ProductIds.LoadDataRow(new object[] { newID, m_GhsLabel.ProductName, m_GhsLabel.UNNumber, m_GhsLabel.CASNumber, m_GhsLabel.ECNumber }, true);
+                    // The search filter is cleared so the new row is always part of the view.
+                    m_ProductIds.DefaultView.RowFilter = string.Empty;
 
                     for (int i = 0; i < m_ProductIds.DefaultView.Count; i++)
                     {

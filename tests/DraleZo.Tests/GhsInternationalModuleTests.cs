@@ -121,6 +121,8 @@ namespace DraleZo.Tests
         public void NewEditSaveAndDeleteAProduct()
         {
             StartWithProducts();
+            // Saved under a search that it does not match, the new label is still the one shown.
+            Module.SearchDatabase("Ace", Module.SearchTypes[0]);
             Assert.True(Module.SetMode(DisplayMode.New));
             Control<TextBox>("txtName").Text = "Methanol EU";
             Control<TextBox>("txtCASNumber").Text = "67-56-1";
@@ -128,6 +130,7 @@ namespace DraleZo.Tests
             Control<TextBox>("txtSupplemental").Text = "Contains methanol.";
             Control<ComboBox>("cmbSuppliers").SelectedIndex = 0;
             Assert.True(Module.SaveRecord());
+            Assert.Equal("Methanol EU", Label.ProductName);
             Assert.Equal("Methanol EU|67-56-1|200-659-6|EuroChem GmbH|Contains methanol.", Sqlite("SELECT ProductName, CASNumber, ECNumber, SupplierName, SupplementalInformation FROM Product JOIN Supplier USING (SupplierId) JOIN ProductT USING (ProductId) WHERE ProductName = 'Methanol EU'"));
             // The new row is in the module's list with its EC number, so a search finds it.
             Assert.Equal(new[] { "200-659-6" }, Module.SearchDatabase("200-659", Module.SearchTypes[3]));
