@@ -37,9 +37,10 @@ namespace oblavia.Ghs.Core
 			foreach (Control c in flp.Controls)
 			{
 				lW += c.Width;
-				if (flp.GetFlowBreak(c) && lW > mW)
+				if (flp.GetFlowBreak(c))
 				{
-					mW = lW;
+					if (lW > mW) mW = lW;
+					lW = 0;
 				}
 			}
 
