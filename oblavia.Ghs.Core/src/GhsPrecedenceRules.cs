@@ -97,7 +97,7 @@ namespace oblavia.Ghs.Core
 					{
 						if (category.Class.Code == c_SkinOrEyeIrritation)
 						{
-							if (hasCorrosive)
+							if (hasCorrosive || hasRespiratorySensitization)
 							{
 								// This symbol was already counted above, so subtracting one
 								// cancels it. For example, Corrosive first, then an irritation

@@ -12,7 +12,7 @@ namespace DraleZo.Tests
     /// </summary>
     public class GhsRulesTests : IDisposable
     {
-        private const int FlammableCat2 = 4, FlammableCat3 = 5, ToxicOral3 = 7, SkinCorrosion1A = 9, EyeIrritation2A = 12, OrgansCat1 = 15, Drowsiness = 16, Aquatic1 = 17;
+        private const int FlammableCat2 = 4, FlammableCat3 = 5, ToxicOral3 = 7, SkinCorrosion1A = 9, EyeIrritation2A = 12, RespiratorySensitization1 = 13, OrgansCat1 = 15, Drowsiness = 16, Aquatic1 = 17;
         private readonly string m_Db = Path.Combine(Path.GetTempPath(), "ghs-rules-" + Guid.NewGuid().ToString("N") + ".db");
         private readonly IGhsDatabase m_Ghs;
         private readonly GhsLanguage m_English;
@@ -56,6 +56,9 @@ namespace DraleZo.Tests
             // The corrosion symbol replaces the exclamation mark of eye irritation, in either order.
             Assert.Equal(new[] { "Corrosive" }, Basic(EyeIrritation2A, SkinCorrosion1A).HazardSymbols.Select(s => s.Name));
             Assert.Equal(new[] { "Corrosive" }, Basic(SkinCorrosion1A, EyeIrritation2A).HazardSymbols.Select(s => s.Name));
+            // So does the health hazard of respiratory sensitization.
+            Assert.Equal(new[] { "Health" }, Basic(EyeIrritation2A, RespiratorySensitization1).HazardSymbols.Select(s => s.Name));
+            Assert.Equal(new[] { "Health" }, Basic(RespiratorySensitization1, EyeIrritation2A).HazardSymbols.Select(s => s.Name));
             // The skull replaces every exclamation mark.
             Assert.Equal(new[] { "Exclamation" }, Basic(Drowsiness).HazardSymbols.Select(s => s.Name));
             Assert.Equal(new[] { "Skull" }, Basic(Drowsiness, ToxicOral3).HazardSymbols.Select(s => s.Name));
