@@ -551,6 +551,7 @@ namespace oblavia.Ghs.Core
         {
             using (SqlCeTransaction tx = m_Connection.BeginTransaction(IsolationLevel.Serializable))
             {
+                int originalProductId = label.ProductId;
                 try
                 {
                     if (label.ProductId == -1)
@@ -668,6 +669,7 @@ namespace oblavia.Ghs.Core
                     Console.WriteLine(sqlEx.StackTrace);
 
                     tx.Rollback();
+                    label.ProductId = originalProductId;
                 }
             }
             return label.ProductId;
@@ -1262,7 +1264,11 @@ namespace oblavia.Ghs.Core
                         {
                             while (psReader.Read())
                             {
-                                label.PrecautionaryMeasures += GetPrecautionaryStatement((int)psReader["PrecautionaryStatementId"], label.Language).Statement + " ";
+                                GhsPrecautionaryStatement ps = GetPrecautionaryStatement((int)psReader["PrecautionaryStatementId"], label.Language);
+                                if (ps != null)
+                                {
+                                    label.PrecautionaryMeasures += ps.Statement + " ";
+                                }
                             }
                         }
                     }
