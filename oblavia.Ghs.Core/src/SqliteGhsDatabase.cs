@@ -578,6 +578,7 @@ namespace oblavia.Ghs.Core
 			// Runs the product row, its translation and every link row in one transaction. An
 			// SQLiteException rolls all of them back, the message is written to the console, and
 			// the exception is not rethrown.
+			int originalProductId = label.ProductId;
 			using (SQLiteTransaction transaction = m_Connection.BeginTransaction(IsolationLevel.Serializable))
 			{
 				try
@@ -695,10 +696,11 @@ namespace oblavia.Ghs.Core
 					Console.WriteLine(ex.Message);
 					Console.WriteLine(ex.StackTrace);
 					transaction.Rollback();
+					label.ProductId = originalProductId;
 				}
 
 				// Returns the id held by the label. For a new label this is the id assigned inside
-				// the transaction.
+				// the transaction, or -1 after a rollback.
 				return label.ProductId;
 			}
 		}
@@ -1290,7 +1292,11 @@ namespace oblavia.Ghs.Core
 						{
 							while (reader.Read())
 							{
-								label.PrecautionaryMeasures += GetPrecautionaryStatement(Convert.ToInt32(reader["PrecautionaryStatementId"], CultureInfo.InvariantCulture), label.Language).Statement + " ";
+								GhsPrecautionaryStatement ps = GetPrecautionaryStatement(Convert.ToInt32(reader["PrecautionaryStatementId"], CultureInfo.InvariantCulture), label.Language);
+								if (ps != null)
+								{
+									label.PrecautionaryMeasures += ps.Statement + " ";
+								}
 							}
 						}
 					}
