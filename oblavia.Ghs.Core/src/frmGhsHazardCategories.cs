@@ -181,7 +181,7 @@ namespace oblavia.Ghs.Core
                         MatchCollection matches = 
                             Regex.Matches(category.HazardStatement.Statement, "<[^>]+>");
                         MatchCollection dataMatches = 
-                            Regex.Matches(((category.HazardStatement.StatementData == null) ? string.Empty : category.HazardStatement.StatementData), "<[^>]+>");
+                            Regex.Matches(((category.HazardStatement.StatementData == null) ? string.Empty : category.HazardStatement.StatementData), "<[^>]*>");
 
                         int substringStart = 0;
                         for (int i = 0; i < matches.Count; i++)
@@ -222,6 +222,15 @@ namespace oblavia.Ghs.Core
                             // The next literal segment starts just after this placeholder's
                             // closing bracket.
                             substringStart = matches[i].Index + matches[i].Length;
+                        }
+                        if (category.HazardStatement.Statement.Length - substringStart > 0)
+                        {
+                            statement.Controls.Add(new Label()
+                            {
+                                Text = category.HazardStatement.Statement.Substring(substringStart),
+                                Anchor = AnchorStyles.Left,
+                                AutoSize = true
+                            });
                         }
                     }
                     else
@@ -307,7 +316,7 @@ namespace oblavia.Ghs.Core
                     //If the control is null, that indicates that we're on a row that's been removed
                     //and thus that we need to notify that the number of rows is decreasing
                     amountToReduceRowCount++;
-                    newRowIndex = i;
+                    if (newRowIndex == -1) newRowIndex = i;
                 }
                 else
                 {
@@ -315,7 +324,7 @@ namespace oblavia.Ghs.Core
                     {
                         //A control at an unaccounted location needs to be moved there
                         tlpHazardStatements.SetRow(control, newRowIndex);
-                        newRowIndex = -1;
+                        newRowIndex++;
                     }
                 }
             }
