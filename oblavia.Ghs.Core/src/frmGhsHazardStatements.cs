@@ -85,7 +85,7 @@ namespace oblavia.Ghs.Core
 					// Statement "Causes damage to <organs>" with StatementData "<liver>" gives one
 					// textbox showing "liver".
 					MatchCollection statementPlaceholders = Regex.Matches(hState.Statement, @"<[^>]+>");
-					MatchCollection statementData = Regex.Matches(((hState.StatementData == null) ? (string.Empty) : (hState.StatementData)), @"<[^>]+>");
+					MatchCollection statementData = Regex.Matches(((hState.StatementData == null) ? (string.Empty) : (hState.StatementData)), @"<[^>]*>");
 
 					int lastPos = 0;
 					for (int i = 0; i < statementPlaceholders.Count; i++)
@@ -114,6 +114,8 @@ namespace oblavia.Ghs.Core
 						lastPos = statementPlaceholders[i].Index + statementPlaceholders[i].Length;
 
 					}
+					if (hState.Statement.Length - lastPos > 0)
+						flp.Controls.Add(new Label() { Text = hState.Statement.Substring(lastPos), Anchor = AnchorStyles.Left, AutoSize = true });
 				}
 				else // add normal text-only statement
 				{
@@ -198,12 +200,12 @@ namespace oblavia.Ghs.Core
 				if (ctrl == null)
 				{
 					c++;
-					f = r;
+					if (f == -1) f = r;
 				}
 				else if (f != -1)
 				{
 					tlpHazardStatements.SetRow(ctrl, f);
-					f = -1;
+					f++;
 				}
 			}
 			tlpHazardStatements.RowCount -= c;
