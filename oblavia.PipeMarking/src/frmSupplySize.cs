@@ -76,8 +76,9 @@ namespace oblavia.PipeMarking
             }
             set
             {
-                if (cbPrinters.Items.IndexOf(value) >= 0)
-                    cbPrinters.SelectedIndex = cbPrinters.Items.IndexOf(value);
+                m_PrinterSettings = value;
+                if (cbPrinters.Items.IndexOf(value.PrinterName) >= 0)
+                    cbPrinters.SelectedIndex = cbPrinters.Items.IndexOf(value.PrinterName);
             }
         }
 
@@ -389,8 +390,8 @@ namespace oblavia.PipeMarking
                 try
                 {
                     // This is the inverse of convertWidth: 1000 with a PointsPerInch of 25.4 shows
-                    // "254". Invariant formatting always writes a period as the decimal separator.
-                    txtWidth.Text = (m_NewWidth / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    // "254". Current culture formatting matches the culture convertWidth parses in.
+                    txtWidth.Text = (m_NewWidth / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
@@ -413,7 +414,7 @@ namespace oblavia.PipeMarking
                 // Convert percentage notation to pt, then to selected ordinal units
                 try
                 {
-                    txtMaxLength.Text = (m_NewLength / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    txtMaxLength.Text = (m_NewLength / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
@@ -469,7 +470,7 @@ namespace oblavia.PipeMarking
                 // Convert percentage notation to pt, then to selected ordinal units
                 try
                 {
-                    txtOverlap.Text = (m_NewOverlap / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    txtOverlap.Text = (m_NewOverlap / 100f * ((MeasurementUnit)cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
