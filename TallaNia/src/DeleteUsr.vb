@@ -10,7 +10,7 @@ Public Class DeleteUsr
                 My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\Password", ComboBox1.Text, Nothing) <> "" Then
             TaltaLix.PassWd.DeleteValue(ComboBox1.Text)
             ' The count is taken after the delete, so zero means no user is left.
-            If My.Computer.Registry.LocalMachine.OpenSubKey("Software\JallaVo\Password", True).ValueCount() = 0 Then
+            If TaltaLix.PassWd.ValueCount() = 0 Then
                 My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "EnableLogin", "0")
                 TaltaLix.EnableLoginToolStripMenuItem.Visible = False
                 TaltaLix.ToolStripMenuItem4.Visible = False
@@ -41,23 +41,24 @@ Public Class DeleteUsr
 
         Dim senderComboBox As ComboBox = CType(sender, ComboBox)
         Dim width As Integer = senderComboBox.DropDownWidth
-        Dim g As Graphics = senderComboBox.CreateGraphics()
-        Dim font As Font = senderComboBox.Font
+        Using g As Graphics = senderComboBox.CreateGraphics()
+            Dim font As Font = senderComboBox.Font
 
-        ' For example, a 150 px widest item with a 17 px scroll bar gives 167.
-        Dim vertScrollBarWidth As Integer = If((senderComboBox.Items.Count > senderComboBox.MaxDropDownItems), SystemInformation.VerticalScrollBarWidth, 0)
+            ' For example, a 150 px widest item with a 17 px scroll bar gives 167.
+            Dim vertScrollBarWidth As Integer = If((senderComboBox.Items.Count > senderComboBox.MaxDropDownItems), SystemInformation.VerticalScrollBarWidth, 0)
 
-        Dim newWidth As Integer
-        Dim s As String = ""
+            Dim newWidth As Integer
+            Dim s As String = ""
 
-        For Each s In senderComboBox.Items
-            newWidth = CInt(g.MeasureString(s, font).Width _
-                + vertScrollBarWidth)
-            If width < newWidth Then
-                width = newWidth
-            End If
-            senderComboBox.DropDownWidth = width
-        Next
+            For Each s In senderComboBox.Items
+                newWidth = CInt(g.MeasureString(s, font).Width _
+                    + vertScrollBarWidth)
+                If width < newWidth Then
+                    width = newWidth
+                End If
+                senderComboBox.DropDownWidth = width
+            Next
+        End Using
     End Sub
 
 End Class
