@@ -60,7 +60,9 @@ Namespace My
                 My.Forms.TaltaLix.ShutdownState = True
                 ' Sends "o" plus CR LF on COM2 to return the device to normal operation; it must
                 ' come before the port is closed below.
-                My.Forms.TaltaLix.ComPort2.Write("o" & Chr(13) & Chr(10))
+                If My.Forms.TaltaLix.ComPort2.IsOpen = True Then
+                    My.Forms.TaltaLix.ComPort2.Write("o" & Chr(13) & Chr(10))
+                End If
             End If
             ' A failed close is only displayed, not rethrown, so COM1 is still closed.
             If My.Forms.TaltaLix.ComPort2.IsOpen = True Then
