@@ -196,46 +196,46 @@ Partial Public Class TaltaLix
 
         Else
             Supply.Label18.Text = SI_MatTypeStr
-            Supply.Label15.Text = SI_SecColorStr & " x " & (SI_SecColorW * 25).ToString("F3") & " mm"
+            Supply.Label15.Text = SI_SecColorStr & " x " & (SI_SecColorW * 25.4).ToString("F3") & " mm"
             WriteStation.Label18.Text = SI_MatTypeStr
-            WriteStation.Label15.Text = SI_SecColorStr & " x " & (SI_SecColorW * 25).ToString("F3") & " mm"
+            WriteStation.Label15.Text = SI_SecColorStr & " x " & (SI_SecColorW * 25.4).ToString("F3") & " mm"
             ' The limits are exclusive, so a width exactly equal to a bound drops to the next test
             ' or to the computed value in the Else.
             If (SI_RollW > Rebo15mmLow And SI_RollW < Rebo15mmHigh) Then
                 Supply.Label2.Text = "15.000" & " mm"
-                Supply.Label8.Text = "15.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "15.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "15.000" & " mm"
-                WriteStation.Label8.Text = "15.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "15.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             ElseIf (SI_RollW > Rebo20mmLow And SI_RollW < Rebo20mmHigh) Then
                 Supply.Label2.Text = "20.000" & " mm"
-                Supply.Label8.Text = "20.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "20.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "20.000" & " mm"
-                WriteStation.Label8.Text = "20.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "20.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             ElseIf (SI_RollW > Rebo25mmLow And SI_RollW < Rebo25mmHigh) Then
                 Supply.Label2.Text = "25.000" & " mm"
-                Supply.Label8.Text = "25.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "25.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "25.000" & " mm"
-                WriteStation.Label8.Text = "25.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "25.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             ElseIf (SI_RollW > Rebo30mmLow And SI_RollW < Rebo30mmHigh) Then
                 Supply.Label2.Text = "30.000" & " mm"
-                Supply.Label8.Text = "30.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "30.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "30.000" & " mm"
-                WriteStation.Label8.Text = "30.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "30.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             ElseIf (SI_RollW > Rebo60mmLow And SI_RollW < Rebo60mmHigh) Then
                 Supply.Label2.Text = "60.000" & " mm"
-                Supply.Label8.Text = "60.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "60.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "60.000" & " mm"
-                WriteStation.Label8.Text = "60.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "60.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             ElseIf (SI_RollW > Rebo100mmLow And SI_RollW < Rebo100mmHigh) Then
                 Supply.Label2.Text = "100.000" & " mm"
-                Supply.Label8.Text = "100.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label8.Text = "100.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
                 WriteStation.Label2.Text = "100.000" & " mm"
-                WriteStation.Label8.Text = "100.000" & " mm x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                WriteStation.Label8.Text = "100.000" & " mm x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
             Else
-                Supply.Label2.Text = (SI_RollW * 25).ToString("F3") & " mm"
-                Supply.Label8.Text = (SI_RollW * 25).ToString("F3") & " mm" & " x " & (SI_NonCLen * 25).ToString("F3") & " mm"
-                WriteStation.Label2.Text = (SI_RollW * 25).ToString("F3") & " mm"
-                WriteStation.Label8.Text = (SI_RollW * 25).ToString("F3") & " mm" & " x " & (SI_NonCLen * 25).ToString("F3") & " mm"
+                Supply.Label2.Text = (SI_RollW * 25.4).ToString("F3") & " mm"
+                Supply.Label8.Text = (SI_RollW * 25.4).ToString("F3") & " mm" & " x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
+                WriteStation.Label2.Text = (SI_RollW * 25.4).ToString("F3") & " mm"
+                WriteStation.Label8.Text = (SI_RollW * 25.4).ToString("F3") & " mm" & " x " & (SI_NonCLen * 25.4).ToString("F3") & " mm"
 
             End If
         End If
@@ -348,7 +348,7 @@ Partial Public Class TaltaLix
 
     Sub ApplyUID()
         Dim itemCNode As XmlNode
-        Dim xw As XmlWriter
+        Dim xw As XmlWriter = Nothing
         Dim xws As New XmlWriterSettings
         xws.Indent = True
         'Look up The Tag ID in XML file.  If it doesn't exist assign it a number and add it to the XML file.
@@ -380,6 +380,7 @@ Partial Public Class TaltaLix
                         .WriteEndElement()  'End TagUID ID
                         .WriteEndDocument()
                         .Close()
+                        xw = Nothing
 
                         'Increment the PAR number in the Supply xml file for the part number PN ID
                         itemCNode = xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']")
@@ -430,6 +431,10 @@ Partial Public Class TaltaLix
             ' in the file makes this throw into the catch, leaving SI as it was.
             SI = xSupply.SelectSingleNode("/PartNumber/PN[@ID='" & TagUID.ComboBox1.Text & "']").ChildNodes.Item(0).InnerText
         Catch
+            If xw IsNot Nothing Then
+                xw.Close()
+                File.Delete(xTagUIDFile)
+            End If
             Display("T ApplyUID")
         End Try
     End Sub
