@@ -299,6 +299,7 @@ Partial Public Class TaltaLix
             InchLabelToolStripMenuItem1.Visible = False
             InchLabelToolStripMenuItem2.Visible = False
             InchLabelToolStripMenuItem3.Visible = False
+            InchLabelToolStripMenuItem4.Visible = False
             InchLabelToolStripMenuItem5.Visible = False
             BlankNoTextToolStripMenuItem.Visible = False
             BlankTextToolStripMenuItem.Visible = False
@@ -437,6 +438,7 @@ Partial Public Class TaltaLix
             ToolStripButton3.Visible = True
             Pref.Button6.Enabled = True
             PrtList.Button7.Enabled = True
+            PrtList.GroupBox2.Enabled = True
             PrtList.GroupBox4.Enabled = True
             PrtList.Button4.Enabled = True
         End If
