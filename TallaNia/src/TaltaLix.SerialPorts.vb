@@ -268,9 +268,9 @@ Partial Public Class TaltaLix
                                 If word.Length = 3 Then
                                     PtrErrDecode(word(2))
                                 ElseIf word.Length > 3 Then
-                                    ' Both halves test the same pair, so the match is word(2) =
-                                    ' "01" with word(3) = "02".
-                                    If word(2) = "01" And word(3) = "02" Or word(3) = "02" And word(2) = "01" Then
+                                    ' The two halves accept the codes "01" and "02" in either
+                                    ' order.
+                                    If word(2) = "01" And word(3) = "02" Or word(2) = "02" And word(3) = "01" Then
                                         'special case for waiting for jam
                                         PtrErrDecode("01,02,")
                                     ElseIf word(2) = "04" Then
@@ -301,7 +301,7 @@ Partial Public Class TaltaLix
                                 If word.Length = 3 Then
                                     PtrErrDecode(word(2))
                                 ElseIf word.Length > 3 Then
-                                    If word(2) = "01" And word(3) = "02" Or word(3) = "02" And word(2) = "01" Then
+                                    If word(2) = "01" And word(3) = "02" Or word(2) = "02" And word(3) = "01" Then
                                         'special case for waiting for jam
                                         PtrErrDecode("01,02,")
                                     ElseIf word(2) = "04" Then
@@ -343,6 +343,7 @@ Partial Public Class TaltaLix
                                 Supply_feet = CInt(Decimal.ToInt32(CDec(Len)) / (12 * 25.4))
                                 Display("RFIDRES Len: " & Supply_feet.ToString("N0") & " SILen: " & SI_RollLen.ToString & " TagLength: " & SI_TagLength.ToString)
                             Catch
+                                Supply_feet = -1
                                 Display("T RFID Disp: " & str)
                             End Try
                             Try
