@@ -21,7 +21,7 @@ Partial Public Class TaltaLix
     ''' The handle parameters are declared as Integer, so a window Handle, which is an IntPtr, has
     ''' to be narrowed with ToInt32 before it is passed.
     ''' </summary>
-    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
+    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As IntPtr
     Private Shared Function PostMessage(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Integer
         Return BuildString.PostMessage(hwnd, wMsg, wParam, CInt(lParam))
     End Function
@@ -32,7 +32,7 @@ Partial Public Class TaltaLix
     Private Shared Function RegisterWindowMessage(ByVal lpString As String) As Integer
         Return BuildString.RegisterWindowMessage(lpString)
     End Function
-    Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As IntPtr, ByVal hpvSource As IntPtr, ByVal cbCopy As Long)
+    Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As IntPtr, ByVal hpvSource As IntPtr, ByVal cbCopy As IntPtr)
 
     Private Const HWND_BROADCAST As Long = &HFFFF ' broadcast to all windows 
     ''' <summary>
