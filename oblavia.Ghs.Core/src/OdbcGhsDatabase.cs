@@ -350,6 +350,7 @@ namespace oblavia.Ghs.Core
 				
 				// Every insert, update and delete below shares tx. One OdbcException therefore
 				// undoes the product row, the translated row and every link row together.
+				int originalProductId = label.ProductId;
 				using (OdbcTransaction tx = connection.BeginTransaction(IsolationLevel.Serializable))
 				{
 					try
@@ -477,6 +478,7 @@ namespace oblavia.Ghs.Core
 						Console.WriteLine(ex.Message);
 						Console.WriteLine(ex.StackTrace);
 						tx.Rollback();
+						label.ProductId = originalProductId;
 					}
 				}
 			}
@@ -1230,7 +1232,11 @@ namespace oblavia.Ghs.Core
 						{
 							// Statements are joined with a trailing space each. Example: "A" and
 							// "B" give "A B ".
-							label.PrecautionaryMeasures += GetPrecautionaryStatement(id, label.Language).Statement + " ";
+							GhsPrecautionaryStatement ps = GetPrecautionaryStatement(id, label.Language);
+							if (ps != null)
+							{
+								label.PrecautionaryMeasures += ps.Statement + " ";
+							}
 						}
 					}
 				}
