@@ -1905,8 +1905,8 @@ namespace oblavia.PipeMarking
                 try
                 {
                     // This is the inverse of convertHeight: 200 with PointsPerInch 25.4 shows
-                    // 50.8, written with the invariant culture.
-                    this.txtHeight.Text = (((float)this.m_DocHeight / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    // 50.8, written with the current culture that convertHeight parses in.
+                    this.txtHeight.Text = (((float)this.m_DocHeight / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
@@ -1953,7 +1953,7 @@ namespace oblavia.PipeMarking
             {
                 try
                 {
-                    this.txtLength.Text = (((float)this.m_DocWidth / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    this.txtLength.Text = (((float)this.m_DocWidth / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
@@ -2000,7 +2000,7 @@ namespace oblavia.PipeMarking
             {
                 try
                 {
-                    this.txtFontHeight.Text = (((float)this.m_FontSize / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.InvariantCulture);
+                    this.txtFontHeight.Text = (((float)this.m_FontSize / 100) * ((MeasurementUnit)this.cbUnits.SelectedItem).PointsPerInch).ToString(CultureInfo.CurrentCulture);
                 }
                 catch
                 {
