@@ -411,12 +411,12 @@ namespace oblavia.AmmoniaPipeMarking
 			}
 			set
 			{
-				// The value is searched for among the printer-name items. If no item equals it,
-				// the selection stays unchanged and the getter keeps returning the current
-				// settings.
-				if (cbPrinters.Items.IndexOf(value) >= 0)
+				// The printer name is searched for among the printer-name items. If no item
+				// equals it, the selection stays unchanged.
+				m_PrinterSettings = value;
+				if (cbPrinters.Items.IndexOf(value.PrinterName) >= 0)
 				{
-					cbPrinters.SelectedIndex = cbPrinters.Items.IndexOf(value);
+					cbPrinters.SelectedIndex = cbPrinters.Items.IndexOf(value.PrinterName);
 				}
 			}
 		}
