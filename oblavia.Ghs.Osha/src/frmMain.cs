@@ -1437,9 +1437,9 @@ namespace oblavia.Ghs.Osha
                     size = g.MeasureString(text, newFont, rect.Width, stringFormat);
                 }
 
-                // If the text cannot fit at any size, this loop keeps lowering the size toward
-                // zero and below. Font rejects a size of zero or less.
-                while (size.Height > rect.Height - yPadding || size.Width > rect.Width - xPadding)
+                // If the text cannot fit at any size, this loop stops at the smallest size above
+                // zero, since Font rejects a size of zero or less.
+                while ((size.Height > rect.Height - yPadding || size.Width > rect.Width - xPadding) && newFont.Size - .5f > 0)
                 {
                     newFont = new Font(newFont.FontFamily, newFont.Size - .5f, newFont.Style);
                     size = g.MeasureString(text, newFont, rect.Width, stringFormat);
@@ -2766,6 +2766,8 @@ namespace oblavia.Ghs.Osha
                     // Adds the new row to the local table without another query. Because the view
                     // is sorted by name, the loop below looks up where the row landed.
                     m_ProductIds.LoadDataRow(new object[] { newProductId, m_GhsLabel.ProductName, m_GhsLabel.UNNumber, m_GhsLabel.CASNumber, m_GhsLabel.ECNumber }, true);
+                    // The search filter is cleared so the new row is always part of the view.
+                    m_ProductIds.DefaultView.RowFilter = string.Empty;
 
                     for (int index = 0; index < m_ProductIds.DefaultView.Count; index++)
                     {
