@@ -1496,7 +1496,7 @@ namespace oblavia
 				}
 				if (txtName.Font.Size > 6.0F)
 				{
-					while ((size.Height > txtName.Height - fontSizeOffset || size.Width > txtName.Width - fontSizeOffset))
+					while ((size.Height > txtName.Height - fontSizeOffset || size.Width > txtName.Width - fontSizeOffset) && txtName.Font.Size - 0.5F > 0)
 					{
 						txtName.Font = new Font(txtName.Font.FontFamily, (txtName.Font.Size - 0.5F), txtName.Font.Style);
 						size = g.MeasureString(txtName.Text, txtName.Font, txtName.Width, stringFormat);
@@ -1525,7 +1525,7 @@ namespace oblavia
 				}
 				if (lblName.Font.Size > 6.0F)
 				{
-					while ((size.Height > lblName.Height - fontSizeOffset || size.Width > lblName.Width - fontSizeOffset))
+					while ((size.Height > lblName.Height - fontSizeOffset || size.Width > lblName.Width - fontSizeOffset) && lblName.Font.Size - 0.5F > 0)
 					{
 						lblName.Font = new Font(lblName.Font.FontFamily, (lblName.Font.Size - 0.5F), lblName.Font.Style);
 						size = g.MeasureString(lblName.Text, lblName.Font, lblName.Width, stringFormat);
