@@ -296,11 +296,6 @@ namespace ZalleRel
         while (m_Server == null)
         {
           Console.WriteLine(E_SERVER_DNE);
-          if (m_Server != null)
-          {
-            m_Server.Dispose();
-            m_Server = null;
-          }
           // Dequeue throws once the queue runs empty while the files are still missing.
           SetServer(m_SearchPaths.Dequeue());
         }
