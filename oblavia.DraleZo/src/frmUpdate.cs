@@ -55,7 +55,7 @@ namespace oblavia.DraleZo
                     m_DLClient.Proxy.Credentials = CredentialCache.DefaultCredentials;
                     m_DLClient.UseDefaultCredentials = true;
 
-                    m_UpdateURL = m_DLClient.DownloadString("http://www.updates.example/industrial-labeling-software/currentversion.txt");
+                    m_UpdateURL = m_DLClient.DownloadString("https://www.updates.example/industrial-labeling-software/currentversion.txt");
                     m_UpdateName = m_UpdateURL.Substring(m_UpdateURL.LastIndexOf(@"/") + 1,
                                                          m_UpdateURL.Length - (m_UpdateURL.LastIndexOf(@"/") + 1));
 
@@ -102,7 +102,7 @@ namespace oblavia.DraleZo
             m_DLClient.Proxy.Credentials = CredentialCache.DefaultCredentials;
             m_DLClient.UseDefaultCredentials = true;
 
-            m_UpdateURL = m_DLClient.DownloadString("http://www.updates.example/industrial-labeling-software/currentversion.txt");
+            m_UpdateURL = m_DLClient.DownloadString("https://www.updates.example/industrial-labeling-software/currentversion.txt");
             m_UpdateName = m_UpdateURL.Substring(m_UpdateURL.LastIndexOf(@"/") + 1,
                                                  m_UpdateURL.Length - (m_UpdateURL.LastIndexOf(@"/") + 1));
 
