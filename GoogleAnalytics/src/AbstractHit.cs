@@ -268,6 +268,10 @@ namespace GoogleAnalytics
 		public bool MyRemoteCertificateValidationCallback(System.Object sender,X509Certificate certificate, X509Chain chain,SslPolicyErrors sslPolicyErrors)
 				{
 				bool isOk = true;
+				// The callback is process-wide, so connections to other hosts keep the default check.
+				string host = sender is WebRequest ? ((WebRequest)sender).RequestUri.Host : sender as string;
+				if (host != REQUEST_URI.Host)
+					return sslPolicyErrors == SslPolicyErrors.None;
 				// If there are errors in the certificate chain, look at each error to determine the cause.
 				if (sslPolicyErrors != SslPolicyErrors.None) {
 					// Any error besides a chain error, or a missing chain, rejects the
@@ -305,8 +309,8 @@ namespace GoogleAnalytics
 					using (var client = new WebClient())
 					{
 
-							// Sets the process-wide callback, so it affects every TLS connection
-							// made afterwards.
+							// Sets the process-wide callback; it relaxes the check for the hit's own
+							// host only.
 							System.Net.ServicePointManager.ServerCertificateValidationCallback = new RemoteCertificateValidationCallback(MyRemoteCertificateValidationCallback);
 						client.Headers.Add(HttpRequestHeader.UserAgent, UserAgent);
 						client.UploadString (REQUEST_URI, urlQuery);

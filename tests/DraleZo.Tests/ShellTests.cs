@@ -1,5 +1,8 @@
 using System;
 using System.Linq;
+using System.Net;
+using System.Net.Security;
+using System.Security.Cryptography.X509Certificates;
 using System.Windows.Forms;
 using oblavia;
 using oblavia.DraleZo;
@@ -176,6 +179,20 @@ namespace DraleZo.Tests
                 shell.Call("tscmbDatabases_KeyUp", databases, new KeyEventArgs(Keys.Return));
                 Assert.Contains("SetDatabaseFile:/tmp/other.db", shell.Calls);
                 Assert.Equal(new[] { "/tmp/other.db", "/tmp/labels.db", "Browse <u>L</u>abel Designer Databases" }, databases.Items.Cast<string>());
+            }
+        }
+
+        [Fact]
+        public void AnalyticsRelaxesTheCertificateCheckForItsOwnHostOnly()
+        {
+            // The check a hit installs for the whole program passes a chain error left without a
+            // chain status for the analytics host, and refuses it for any other host.
+            using (new Shell(new[] { "a.testlabel" }))
+            using (var chain = new X509Chain())
+            {
+                var hit = new GoogleAnalytics.EventHit("Shell", "Start");
+                Assert.True(hit.MyRemoteCertificateValidationCallback(WebRequest.Create("https://ssl.google-analytics.com/collect"), null, chain, SslPolicyErrors.RemoteCertificateChainErrors));
+                Assert.False(hit.MyRemoteCertificateValidationCallback(WebRequest.Create("https://localhost/"), null, chain, SslPolicyErrors.RemoteCertificateChainErrors));
             }
         }
 
