@@ -398,12 +398,12 @@ Partial Public Class TaltaLix
         Timer2.Enabled = True
         UpdateBat()
         PtrSetUp(DefPtrName)
-        ' VB Or and And do not short-circuit, so every registry read here runs even when
-        ' EnableLogin is "1". Locking needs EnableLogin = "1", or a secure screen saver together
-        ' with at least one value under the Password key.
-        If My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "EnableLogin", Nothing) = "1" Or _
+        ' OrElse and AndAlso skip the later registry reads once the result is known. Locking needs
+        ' EnableLogin = "1", or a secure screen saver together with at least one value under the
+        ' Password key, which is only read.
+        If My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\JallaVo\OS", "EnableLogin", Nothing) = "1" OrElse _
               (My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop", "ScreenSaverIsSecure", Nothing) _
-              And (My.Computer.Registry.LocalMachine.OpenSubKey("Software\JallaVo\Password", True).ValueCount > 0)) Then
+              AndAlso (My.Computer.Registry.LocalMachine.OpenSubKey("Software\JallaVo\Password").ValueCount > 0)) Then
             ' Locked stops a second lock from starting while the Login dialog is already open.
             If Locked = 0 Then CompLock() 'start system lock ScreenSaveActive = 2 = Screen Saver Active then lock
         End If
