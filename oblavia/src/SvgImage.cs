@@ -190,10 +190,8 @@ namespace oblavia
         /// <exception cref="System.ArgumentException" />
         public SvgImage(Byte[] imageData)
         {
-            using (MemoryStream ms = new MemoryStream(imageData))
-            {
-                OpenStream(ms);
-            }
+            // The stream stays open: a bitmap read from it keeps using it.
+            OpenStream(new MemoryStream(imageData));
         }
 
         private SvgImage(Image image)
