@@ -312,7 +312,6 @@ namespace oblavia
                         using (Font font = new System.Drawing.Font("Arial", 12, FontStyle.Bold))
                             g.DrawString(ex.Message, font, Brushes.Black, new Point(150, 0));
                 }
-                pbBarcode.Invalidate();
             }
             catch (BarcodeException ex)
             {
@@ -327,7 +326,6 @@ namespace oblavia
                     using (Graphics g = Graphics.FromImage(pbBarcode.Image))
                     using (Font font = new Font("Arial", 12, FontStyle.Bold))
                         g.DrawString(ex.Message, font, Brushes.Black, new Point(150, 0));
-                pbBarcode.Invalidate();
             }
             finally
             {
@@ -615,6 +613,9 @@ namespace oblavia
         private void pbBarcode_Paint(object sender, PaintEventArgs e)
         {
             DrawBarcode();
+            // The box drew its image before this event, so the fresh preview is drawn here; an
+            // Invalidate would paint again without end.
+            e.Graphics.DrawImage(pbBarcode.Image, Point.Empty);
         }
 
         /// <summary>
