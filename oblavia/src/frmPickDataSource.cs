@@ -1278,7 +1278,8 @@ namespace oblavia
                             m_ImportConflict.Reset();
                             bgwConvertLanlador.ReportProgress(progress, duplicateEquipID);
                             m_ImportConflict.WaitOne();
-                            equipID = duplicateEquipID.EquipID;
+                            // A skipped row is left with no ID, so the check below drops it.
+                            equipID = duplicateEquipID.Exclude ? string.Empty : duplicateEquipID.EquipID;
                             excludeRemaining = duplicateEquipID.ExcludeRemaining;
                         }
                         rowValues[1] = equipID;

@@ -432,6 +432,22 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void ARowSkippedAtTheDuplicateIdPromptIsNotImported()
+        {
+            Import("Equipment\nGEN-9\nGEN-9\n", wizard =>
+            {
+                ((Panel)Shell.Field(wizard, "pPPE")).Controls["txthard_hat"].Text = "x";
+                Shell.Answer<frmImportConflict>(conflict => conflict.DialogResult = DialogResult.Cancel);
+                GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
+                DataGridView imported = (DataGridView)Shell.Field(wizard, "dgvImported");
+                Shell.Pump(() => imported.Rows.Count > 0);
+                ((Button)Shell.Field(wizard, "btnFinish")).PerformClick();
+                Shell.Pump(() => !wizard.Visible);
+            });
+            Assert.Equal("1", Sqlite("", "SELECT count(*) FROM equipment WHERE equipmentid = 'GEN-9'"));
+        }
+
+        [Fact]
         public void FinishOnTheImportReviewPageLeavesLaterSavesReachingTheFile()
         {
             Import("Equipment\nGEN-9\n", wizard =>
