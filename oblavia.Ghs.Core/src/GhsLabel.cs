@@ -300,6 +300,7 @@ namespace oblavia.Ghs.Core {
                 // Wrapped in a label-owned collection so outside edits are refused while the label
                 // stays basic.
                 m_HazardStatements = new GhsHazardStatementCollection(this, hsColl);
+                m_HazardStatements.CollectionChanged += new GhsObservableCollection<GhsHazardStatement>.GhsCollectionChangedEventHandler(m_HazardStatements_CollectionChanged);
             }
         }
 
@@ -426,6 +427,7 @@ namespace oblavia.Ghs.Core {
                 m_Advanced = advanced;
                 // Categories are rebuilt from the statements, in statement order.
                 m_HazardCategories = new GhsHazardCategoryCollection(this, hazardCategories);
+                m_HazardCategories.CollectionChanged += new GhsObservableCollection<GhsHazardCategory>.GhsCollectionChangedEventHandler(m_HazardCategories_CollectionChanged);
                 return true;
             }
         }

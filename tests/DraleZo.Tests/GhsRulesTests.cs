@@ -120,6 +120,15 @@ namespace DraleZo.Tests
             Assert.True(label.SetAdvanced(true, m_Ghs));
             label.HazardSymbols.Add(m_Ghs.GetHazardSymbols().Single(s => s.Name == "Health"));
             Assert.Equal(3, label.HazardSymbols.Count);
+            // So do statements added after a basic label turns advanced, and categories added
+            // after it turns basic again.
+            GhsLabel switched = Basic(FlammableCat2);
+            Assert.True(switched.SetAdvanced(true, m_Ghs));
+            switched.HazardStatements.Add(m_Ghs.GetHazardStatements(m_English).Single(s => s.Code == "H336"));
+            Assert.EndsWith("drowsiness or dizziness. ", switched.HazardStatement);
+            Assert.True(switched.SetAdvanced(false, m_Ghs));
+            switched.HazardCategories.Add(m_Ghs.GetHazardCategory(ToxicOral3, m_English));
+            Assert.Equal(new[] { "Flammable", "Skull" }, switched.HazardSymbols.Select(s => s.Name));
         }
 
         public void Dispose()
