@@ -190,7 +190,7 @@ namespace oblavia.Ghs.Core {
     private void Save(int index) {
       m_IsSaving = true;
       // With an empty list there is nothing to write into. A supplier is created from the boxes
-      // and index becomes 0. The field copy below then also fills Fax and EmergencyPhone.
+      // and index becomes 0. It takes every box, as selecting it reloads the boxes from it.
       if (lbSuppliers.Items.Count <= 0) {
         this.m_Suppliers.Add(new GhsSupplier {
           Name = this.txtSupplierName.Text,
@@ -200,7 +200,9 @@ namespace oblavia.Ghs.Core {
           Country = this.txtCounty.Text,
           PostalCode = this.txtPostalCode.Text,
           State = this.txtState.Text,
-          Telephone = this.txtTelephone.Text
+          Telephone = this.txtTelephone.Text,
+          Fax = this.txtFax.Text,
+          EmergencyPhone = this.txtEmergencyPhone.Text
         });
         this.m_Suppliers.ResetBindings();
         this.lbSuppliers.SelectedIndex = this.lbSuppliers.Items.IndexOf(m_Suppliers[m_Suppliers.Count - 1]);

@@ -154,6 +154,24 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void TheFirstSupplierOfANewDatabaseKeepsItsFaxAndEmergencyPhone()
+        {
+            Assert.True(Module.SetMode(DisplayMode.New));
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtSupplierName")).Text = "First Supplier Co.";
+                ((TextBox)Shell.Field(dialog, "txtFax")).Text = "555-0100";
+                ((TextBox)Shell.Field(dialog, "txtEmergencyPhone")).Text = "555-0111";
+                Press(dialog, "saveToolStripButton_Click");
+                Press(dialog, "btnOK_Click");
+            });
+            Click("btnEditCompanies_Click");
+            Assert.Equal("First Supplier Co.|555-0100|555-0111", Sqlite("SELECT SupplierName, Fax, EmergencyPhone FROM Supplier"));
+            Control<TextBox>("txtName").Text = "Acetone";
+            Assert.True(Module.SaveRecord());
+        }
+
+        [Fact]
         public void TheSupplierDialogSavesASecondEditOfANewSupplier()
         {
             Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
