@@ -63,6 +63,15 @@ namespace DraleZo.Tests
                 organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
                 organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
                 Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
+                // The import wizard's ODBC reader of the same server leaves no connection open.
+                string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals'\"";
+                string before = Shell.Run("psql", connections);
+                OdbcDataImporter import = new OdbcDataImporter();
+                typeof(cDataSource).GetProperty("DataSource").SetValue(import, cs);
+                Assert.True(import.loadData(true));
+                // A server process leaves the list a moment after its client disconnects.
+                Shell.Pump(() => Shell.Run("psql", connections) == before, 5000);
+                Assert.Equal(before, Shell.Run("psql", connections));
             }
             finally
             {

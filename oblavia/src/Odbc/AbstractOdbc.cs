@@ -31,6 +31,8 @@ namespace oblavia.Odbc
 			SqlHandleType handleType,
 			IntPtr handle);
 
+		public abstract SqlReturnType SQLDisconnect(IntPtr ConnectionHandle);
+
 		public abstract SqlReturnType SQLGetInfo(
 			IntPtr ConnectionHandle,
 			SqlInfoType InfoType,
@@ -97,6 +99,11 @@ namespace oblavia.Odbc
 			IntPtr handle)
 		{
 			return oblavia.Odbc.NativeMethods.Win32.SQLFreeHandle(handleType, handle);
+		}
+
+		public override SqlReturnType SQLDisconnect(IntPtr ConnectionHandle)
+		{
+			return oblavia.Odbc.NativeMethods.Win32.SQLDisconnect(ConnectionHandle);
 		}
 
 		public override SqlReturnType SQLGetInfo(
@@ -181,6 +188,11 @@ namespace oblavia.Odbc
 			IntPtr handle)
 		{
 			return oblavia.Odbc.NativeMethods.UnixOdbc.SQLFreeHandle(handleType, handle);
+		}
+
+		public override SqlReturnType SQLDisconnect(IntPtr ConnectionHandle)
+		{
+			return oblavia.Odbc.NativeMethods.UnixOdbc.SQLDisconnect(ConnectionHandle);
 		}
 
 		public override SqlReturnType SQLGetInfo(

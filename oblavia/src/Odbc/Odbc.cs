@@ -116,12 +116,16 @@ namespace oblavia.Odbc
 					short infoStrLength = 0;
 					// 1024 bytes holds up to 511 UTF-16 characters plus the terminator.
 					IntPtr ptr = System.Runtime.InteropServices.Marshal.AllocHGlobal(1024);
+					// A connected handle can't be freed, so the connection is closed before each
+					// return.
 					if (ODBC.SQLGetInfo(hConnection.DangerousGetHandle(), SqlInfoType.DbmsName, ptr, 1024, out infoStrLength) < 0)
 					{
+						ODBC.SQLDisconnect(hConnection.DangerousGetHandle());
 						return string.Empty;
 					}
 					var stringInfo = Marshal.PtrToStringUni(ptr);
 					Marshal.FreeHGlobal(ptr);
+					ODBC.SQLDisconnect(hConnection.DangerousGetHandle());
 					return stringInfo;
 				}
 			}

@@ -45,6 +45,10 @@ namespace oblavia.Odbc.NativeMethods
 			IntPtr handle);
 
 		[DllImport (DLL_NAME, CharSet = CharSet.Unicode, SetLastError = true)]
+		public static extern SqlReturnType SQLDisconnect(
+			IntPtr ConnectionHandle);
+
+		[DllImport (DLL_NAME, CharSet = CharSet.Unicode, SetLastError = true)]
 		public static extern short SQLTables(
 			IntPtr StatementHandle,
 			[In, MarshalAs(UnmanagedType.LPWStr)] string CatalogName,

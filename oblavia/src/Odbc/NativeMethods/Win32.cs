@@ -50,6 +50,11 @@ namespace oblavia.Odbc.NativeMethods
 		);
 
 		[DllImport ("odbc32.dll", CharSet = CharSet.Unicode, SetLastError = true)]
+		public static extern SqlReturnType SQLDisconnect (
+			IntPtr		ConnectionHandle
+		);
+
+		[DllImport ("odbc32.dll", CharSet = CharSet.Unicode, SetLastError = true)]
 		public static extern SqlReturnType SQLGetInfo (
 			IntPtr					ConnectionHandle,
 			SqlInfoType				InfoType,
