@@ -20,12 +20,12 @@ namespace oblavia
 
         public override bool loadData()
         {
+            DBManager.cDBManager dbDM               =   new DBManager.cDBManager();
             try
             {
                 //------------------------------------------Initialize everything
                 m_Data                              =   new List<DataTable>();
                 DBManager.cQueryBuilder dbQB        =   new DBManager.cAccessQueryBuilder();
-                DBManager.cDBManager dbDM           =   new DBManager.cDBManager();
 
                 //------------------------------------------Set the connection string for the data source.
                 dbDM.ConnectionString               =   "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + DataSource + ";Persist Security Info=True";
@@ -58,6 +58,11 @@ namespace oblavia
             catch (Exception e)
             {
                 throw new Exception("Failed to read file: cAccessDataReader loadData", e);
+            }
+            finally
+            {
+                // The file stays locked while the connection is open.
+                dbDM.Disconnect();
             }
         }
 	}
