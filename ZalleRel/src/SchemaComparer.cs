@@ -177,9 +177,10 @@ namespace ZalleRel
         {
             bool hasPassed = false;
 
-            // Open throws if the connection is already open. In CompareSchemas it is closed at
-            // this point because GetDataSet closes whatever it opened.
-            server.Open();
+            // As in GetVersion, only a connection opened here is closed again.
+            bool wasOpen = server.State != ConnectionState.Closed;
+            if (!wasOpen)
+                server.Open();
 
             using (DbCommand cmd = server.CreateCommand())
             {
@@ -200,7 +201,8 @@ namespace ZalleRel
                 }
             }
 
-            server.Close();
+            if (!wasOpen)
+                server.Close();
 
             return hasPassed;
         }
