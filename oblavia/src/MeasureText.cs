@@ -194,8 +194,8 @@ namespace oblavia
 				}
 				else
 				{
-					Byte[] bytes = Encoding.Unicode.GetBytes(c.ToString());
-					uint idx = FreeType.FT.Get_Char_Index(hFT_FaceRec, bytes[0]);
+					// The whole code unit is looked up, so letters above U+00FF find their glyph.
+					uint idx = FreeType.FT.Get_Char_Index(hFT_FaceRec, c);
 					FreeType.FT.Load_Glyph(hFT_FaceRec, idx, 0);
 					FreeType.FT_GlyphSlotRec glyphSlotRec = (FreeType.FT_GlyphSlotRec)Marshal.PtrToStructure(ftFaceRec.glyph, typeof(FreeType.FT_GlyphSlotRec));
 					float vertAdvance = glyphSlotRec.metrics.height / 64f;
@@ -236,8 +236,7 @@ namespace oblavia
 					FreeType.FT.Set_Char_Size(face, 0, (int)(font.SizeInPoints * 64), 96, 96);
 					FreeType.FT_FaceRec ftFaceRec = (FreeType.FT_FaceRec)Marshal.PtrToStructure(face, typeof(FreeType.FT_FaceRec));
 					FreeType.FT_SizeRec ftSizeRec = (FreeType.FT_SizeRec)Marshal.PtrToStructure(ftFaceRec.size, typeof(FreeType.FT_SizeRec));
-					Byte[] bytes = Encoding.Unicode.GetBytes(c.ToString());
-					uint idx = FreeType.FT.Get_Char_Index(face, bytes[0]);
+					uint idx = FreeType.FT.Get_Char_Index(face, c);
 					FreeType.FT.Load_Glyph(face, idx, 0 /* Glyph loading options */);
 					FreeType.FT_GlyphSlotRec ftGlyphSlotRec = (FreeType.FT_GlyphSlotRec)Marshal.PtrToStructure(ftFaceRec.glyph, typeof(FreeType.FT_GlyphSlotRec));
 

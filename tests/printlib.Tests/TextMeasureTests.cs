@@ -34,6 +34,8 @@ namespace printlib.Tests
                 SizeF vertical = MeasureText.MeasureVerticalText(g, "MI", font, MeasureTextMethod.VerticalMethod3);
                 Assert.InRange(vertical.Width, m.Width - 1, m.Width + 1);
                 Assert.InRange(vertical.Height, 2 * m.Height - 1, 3 * m.Height);
+                // A letter above U+00FF is measured as itself: Z with a caron, not '}' (0x7D).
+                Assert.Equal(MeasureText.MeasureCharacter(g, 'Z', font, FontSupport.MeasureMethod).Width, MeasureText.MeasureCharacter(g, '\u017D', font, FontSupport.MeasureMethod).Width);
             }
         }
     }
