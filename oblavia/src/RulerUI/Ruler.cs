@@ -605,9 +605,10 @@ namespace RulerUI
 
                     //Raise event
                     RulerCursorEventArgs e = new RulerCursorEventArgs();
-                    // Handlers receive the position with OriginOffset removed, not the control
-                    // pixel. The event fires before the repaint request.
-                    e.CursorPosition = value - m_OriginOffset;
+                    // Handlers receive the ruler position, the control pixel plus OriginOffset, as
+                    // the labels and CursorUnitsPosition show it. The event fires before the
+                    // repaint request.
+                    e.CursorPosition = value + m_OriginOffset;
                     OnRulerCursorChanged(e);
 
                     if (m_ShowRulerCursor)
@@ -871,7 +872,7 @@ namespace RulerUI
             }
         }
         /// <summary>
-        /// CursorPosition holds the control pixel minus OriginOffset, as set in
+        /// CursorPosition holds the control pixel plus OriginOffset, as set in
         /// Ruler.CursorPosition.
         /// </summary>
         public class RulerCursorEventArgs : EventArgs
