@@ -1268,10 +1268,10 @@ namespace oblavia
             if (m_Form != null)
             {
                 // Navigation reads m_EquipmentIds, which the index thread fills in the background,
-                // so every record lookup first waits in 10 ms steps until that thread has stopped.
-                // A lookup that ran earlier could see a half-filled table or a different table
-                // instance.
-                while (m_IndexThread.ThreadState != ThreadState.Stopped)
+                // so every record lookup first waits in 10 ms steps while that thread runs. A
+                // lookup that ran earlier could see a half-filled table or a different table
+                // instance. A thread that openConnection never started is not waited for.
+                while (m_IndexThread.IsAlive)
                 {
                     Thread.Sleep(10);
                 }
