@@ -180,10 +180,8 @@ namespace oblavia
 			{
 				if (char.IsWhiteSpace(c))
 				{
-					Byte[] bytes = Encoding.Unicode.GetBytes("[");
-					// UTF-16LE puts the low byte first, so only the low byte of the code unit is
-					// looked up. '[' gives 0x5B.
-					uint idx = FreeType.FT.Get_Char_Index(hFT_FaceRec, bytes[0]);
+					// Whitespace advances by the height of '['.
+					uint idx = FreeType.FT.Get_Char_Index(hFT_FaceRec, '[');
 					FreeType.FT.Load_Glyph(hFT_FaceRec, idx, 0);
 					// The face's glyph slot holds the most recently loaded glyph, so it must be
 					// read after Load_Glyph.
