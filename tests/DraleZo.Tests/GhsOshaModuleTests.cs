@@ -63,8 +63,9 @@ namespace DraleZo.Tests
                 organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
                 organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
                 Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
-                // The import wizard's ODBC reader of the same server leaves no connection open.
-                string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals'\"";
+                // The import wizard's ODBC reader of the same server leaves no connection open. The
+                // count leaves out psql's own sessions, as one may still be closing.
+                string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals' AND application_name <> 'psql'\"";
                 string before = Shell.Run("psql", connections);
                 OdbcDataImporter import = new OdbcDataImporter();
                 typeof(cDataSource).GetProperty("DataSource").SetValue(import, cs);
