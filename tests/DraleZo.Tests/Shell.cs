@@ -142,6 +142,11 @@ namespace DraleZo.Tests
             Form.Dispose();
             AppDomain.CurrentDomain.SetData(MainControl.CallsKey, null);
             AppDomain.CurrentDomain.SetData(MainControl.OffKey, null);
+            // libgdiplus now and then crashed (a double free) deleting a font on Mono's finalizer
+            // thread while the window thread drew; the test's fonts are released here, with no
+            // window left to draw.
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
         }
     }
 }
