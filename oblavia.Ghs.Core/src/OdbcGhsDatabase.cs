@@ -16,7 +16,7 @@ namespace oblavia.Ghs.Core
 	/// <summary>
 	/// Data access over ODBC. DatabasePath serves as the ODBC connection string, and each call
 	/// opens and closes its own connection. Languages, competent authorities and hazard symbols are
-	/// cached until DatabasePath changes. Most lookups read m_CompetentAuthority.Id, so
+	/// cached until DatabasePath changes, the symbols also until CompetentAuthority changes. Most lookups read m_CompetentAuthority.Id, so
 	/// CompetentAuthority must be set before calling them.
 	/// </summary>
 	internal class OdbcGhsDatabase : IGhsDatabase, IDisposable
@@ -91,6 +91,8 @@ namespace oblavia.Ghs.Core
 				                            	"Competent Authority defined in the database");
 				
 				m_CompetentAuthority = value;
+				// The symbol cache holds the old authority's symbols.
+				m_HazardSymbols = null;
 			}
 			
 			get { return m_CompetentAuthority; }
@@ -615,6 +617,7 @@ namespace oblavia.Ghs.Core
 			using (OdbcConnection connection = new OdbcConnection(m_DatabasePath))
 			{
 				connection.Open();
+				int originalSupplierId = supplier.Id;
 				
 				using (OdbcTransaction tx = connection.BeginTransaction(IsolationLevel.Serializable))
 				{
@@ -680,7 +683,11 @@ namespace oblavia.Ghs.Core
 						Console.WriteLine(ex.Message);
 						Console.WriteLine(ex.StackTrace);
 						
+						// Nothing was saved: the id of a rolled-back insert is dropped and -1
+						// reports the failure.
 						tx.Rollback();
+						supplier.Id = originalSupplierId;
+						return (-1);
 					}
 					
 					return supplier.Id;
@@ -771,15 +778,16 @@ namespace oblavia.Ghs.Core
 				
 				using(OdbcDataReader reader = cmd.ExecuteReader())
 				{
-					// The loop overwrites pStatement on every row, so the result comes from the
-					// last row in the ORDER BY. No rows leaves it null, and
-					// AddCompetentAuthorities then does nothing.
+					// The loop stops at the translation linked to the authority, wherever the
+					// server sorts NULL, and otherwise keeps the last unlinked one. No rows leaves
+					// it null, and AddCompetentAuthorities then does nothing.
 					while(reader.Read())
 					{
 						pStatement = new GhsPrecautionaryStatement();
 						pStatement.Id = (int)reader["PrecautionaryStatementId"];
 						pStatement.Code = reader["PrecautionaryStatementCode"].ToString();
 						pStatement.Statement = reader["PrecautionaryStatement"].ToString();
+						if (!(reader["CompetentAuthorityId"] is DBNull)) break;
 					}
 				}
 			}
@@ -875,6 +883,8 @@ namespace oblavia.Ghs.Core
 						hStatement.Language = language;
 						hStatement.Code = reader["HazardStatementCode"].ToString();
 						hStatement.Statement = reader["HazardStatement"].ToString();
+						// The translation linked to the authority wins over an unlinked one.
+						if (!(reader["CompetentAuthorityId"] is DBNull)) break;
 					}
 				}
 			}
@@ -1714,9 +1724,8 @@ namespace oblavia.Ghs.Core
 		
 		public GhsHazardSymbolCollection GetHazardSymbols()
 		{
-			// Cached until DatabasePath changes. The cache holds the symbols linked to the
-			// authority that was current at first load, and setting CompetentAuthority does not
-			// reset it.
+			// Cached until DatabasePath or CompetentAuthority changes. The cache holds the symbols
+			// linked to the current authority.
 			if (m_HazardSymbols != null)
 				return m_HazardSymbols;
 			

@@ -795,8 +795,8 @@ namespace oblavia.Ghs.Core
         {
             // Inserts when Id is -1, otherwise updates. Returns the supplier's id, or -1 when the
             // update matched no row, as for an id no longer in the table. After a SqlCeException
-            // the transaction is rolled back and the current Id is returned, which stays -1 when
-            // an insert failed.
+            // the transaction is rolled back, the Id restored and -1 returned.
+            int originalSupplierId = supplier.Id;
             using (SqlCeTransaction tx = m_Connection.BeginTransaction(IsolationLevel.Serializable))
             {
                 try
@@ -863,6 +863,8 @@ namespace oblavia.Ghs.Core
                     Console.WriteLine(sqlEx.StackTrace);
 
                     tx.Rollback();
+                    supplier.Id = originalSupplierId;
+                    return -1;
                 }
                 return supplier.Id;
             }

@@ -812,6 +812,7 @@ namespace oblavia.Ghs.Core
 
 		public Int32 SaveSupplier(GhsSupplier supplier)
 		{
+			int originalSupplierId = supplier.Id;
 			using (SQLiteTransaction transaction = m_Connection.BeginTransaction(IsolationLevel.Serializable))
 			{
 				try
@@ -878,10 +879,12 @@ namespace oblavia.Ghs.Core
 					Console.WriteLine(ex.Message);
 					Console.WriteLine(ex.StackTrace);
 					transaction.Rollback();
+					// Nothing was saved: the id of a rolled-back insert is dropped and -1 reports
+					// the failure.
+					supplier.Id = originalSupplierId;
+					return -1;
 				}
 
-				// After a caught SQLiteException the transaction is rolled back and the id held by
-				// the supplier is returned. For a new supplier that is -1.
 				return supplier.Id;
 			}
 		}

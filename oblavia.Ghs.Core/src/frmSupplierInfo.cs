@@ -147,8 +147,11 @@ namespace oblavia.Ghs.Core {
     private void CreateNewSupplier() {
       // Prompt first, because clearing the boxes would discard the edits shown for the current
       // record.
+      // After the prompt the edits are saved or, with No, dropped with the boxes, so selecting the
+      // new entry does not prompt again.
       if (!m_IsSaved) {
         this.PromptSave(this.lbSuppliers.SelectedIndex);
+        m_IsSaved = true;
       }
 
       // Clearing fires TextChanged for every box, but the saved flag is restored afterwards.
@@ -232,8 +235,10 @@ namespace oblavia.Ghs.Core {
         this.lbSuppliers.SelectedIndex = selectedIndex;
         this.m_IsSaved = true;
       }
-      // Shown whenever the record still counts as unsaved after the attempt.
-      if (!m_IsSaved) {
+      // Shown whenever the save failed, and the record then counts as unsaved. Selecting the
+      // supplier made from an empty list has already set the flag.
+      if (id == -1) {
+        this.m_IsSaved = false;
         MessageBox.Show(Localizable.SaveErrorMessage, Localizable.SaveErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error);
       }
 

@@ -63,6 +63,12 @@ namespace DraleZo.Tests
                 organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
                 organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
                 Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
+                // A supplier update the server refuses (a name past its 255 characters) is a failed save.
+                Assert.Equal(-1, Db.SaveSupplier(new GhsSupplier { Id = Label.Supplier.Id, Name = new string('x', 256) }));
+                // Symbols follow the authority: EU adopts the environment symbol, OSHA does not.
+                Assert.DoesNotContain("Environment", Db.GetHazardSymbols().Select(s => s.Name));
+                Db.CompetentAuthority = Db.GetCompetentAuthority("EU");
+                Assert.Contains("Environment", Db.GetHazardSymbols().Select(s => s.Name));
                 // The import wizard's ODBC reader of the same server leaves no connection open. The
                 // count leaves out psql's own sessions, as one may still be closing.
                 string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals' AND application_name <> 'psql'\"";
@@ -179,6 +185,38 @@ namespace DraleZo.Tests
             Assert.Equal("First Supplier Co.|555-0100|555-0111", Sqlite("SELECT SupplierName, Fax, EmergencyPhone FROM Supplier"));
             Control<TextBox>("txtName").Text = "Acetone";
             Assert.True(Module.SaveRecord());
+        }
+
+        [Fact]
+        public void TheSupplierDialogReportsAFailedSaveAndAsksOnceOnNew()
+        {
+            // The first supplier of a new database, refused by the database, is reported.
+            Sqlite("CREATE TRIGGER refuse BEFORE INSERT ON Supplier BEGIN SELECT RAISE(ABORT, 'refused'); END;");
+            Assert.True(Module.SetMode(DisplayMode.New));
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtSupplierName")).Text = "First Supplier Co.";
+                Press(dialog, "saveToolStripButton_Click");
+                Assert.Contains("The record could not be saved.", m_Boxes);
+                dialog.DialogResult = DialogResult.Cancel;
+            });
+            Click("btnEditCompanies_Click");
+            // New over unsaved edits asks once; No drops them and leaves the supplier as it was.
+            Sqlite("DROP TRIGGER refuse;");
+            Product(Db, "Acetone", "1090", "67-64-1", "200-662-2", 4);
+            Reopen(m_Db);
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            MessageBoxProxy.Answer = (owner, text, caption, buttons, icon, button) => { m_Boxes.Add(text); return DialogResult.No; };
+            m_Boxes.Clear();
+            Shell.Answer<frmSupplierInfo>(dialog =>
+            {
+                ((TextBox)Shell.Field(dialog, "txtCity")).Text = "Shelbyville";
+                Press(dialog, "newToolStripButton_Click");
+                dialog.DialogResult = DialogResult.Cancel;
+            });
+            Click("btnEditCompanies_Click");
+            Assert.Single(m_Boxes, "Save the changes to the supplier?");
+            Assert.Equal("Springfield", Sqlite("SELECT City FROM Supplier"));
         }
 
         [Fact]
