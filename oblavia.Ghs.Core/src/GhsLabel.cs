@@ -84,6 +84,7 @@ namespace oblavia.Ghs.Core {
             set {
                 if (!m_Advanced) throw new InvalidOperationException(DataModelResources.CantModifyPropertyBasicLabel);
                 m_HazardStatements = value;
+                m_HazardStatements.CollectionChanged += new GhsObservableCollection<GhsHazardStatement>.GhsCollectionChangedEventHandler(m_HazardStatements_CollectionChanged);
                 // Rebuilds the combined statement text from the new list.
                 ConstructHazardStatements();
             }
@@ -114,8 +115,9 @@ namespace oblavia.Ghs.Core {
             set {
                 if (m_Advanced) throw new InvalidOperationException(DataModelResources.CantModifyPropertyAdvLabel);
                 // Assigning recomputes the signal word, symbols and statements at once from the
-                // new collection.
+                // new collection, and again on each later edit of it.
                 m_HazardCategories = value;
+                m_HazardCategories.CollectionChanged += new GhsObservableCollection<GhsHazardCategory>.GhsCollectionChangedEventHandler(m_HazardCategories_CollectionChanged);
                 RefreshHazards();
             }
         }
@@ -497,7 +499,7 @@ namespace oblavia.Ghs.Core {
                     if (!symbol.CompetentAuthorities.Contains(competentAuthority))
                         invalidObjects.Add(symbol);
                 }
-                if (m_SignalWord.Id != -1 && !m_SignalWord.CompetentAuthorities.Contains(competentAuthority))
+                if (m_SignalWord != null && m_SignalWord.Id != -1 && !m_SignalWord.CompetentAuthorities.Contains(competentAuthority))
                     invalidObjects.Add(m_SignalWord);
             }
 

@@ -129,6 +129,15 @@ namespace DraleZo.Tests
             Assert.True(switched.SetAdvanced(false, m_Ghs));
             switched.HazardCategories.Add(m_Ghs.GetHazardCategory(ToxicOral3, m_English));
             Assert.Equal(new[] { "Flammable", "Skull" }, switched.HazardSymbols.Select(s => s.Name));
+            // So do categories added to a collection assigned through the property.
+            GhsLabel assigned = Basic();
+            assigned.HazardCategories = new GhsHazardCategoryCollection();
+            assigned.HazardCategories.Add(m_Ghs.GetHazardCategory(ToxicOral3, m_English));
+            Assert.Equal(new[] { "Skull" }, assigned.HazardSymbols.Select(s => s.Name));
+            // A label turned advanced with no signal word among its categories is checked too.
+            assigned.HazardCategories.Clear();
+            Assert.True(assigned.SetAdvanced(true, m_Ghs));
+            Assert.Empty(assigned.GetInvalidObjects(m_Ghs.GetCompetentAuthority("EU")));
         }
 
         public void Dispose()
