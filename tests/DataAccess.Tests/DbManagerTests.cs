@@ -66,6 +66,10 @@ namespace DataAccess.Tests
         {
             var db = new cDBManager("Odbc", "Driver=SQLite3;Database=" + File("odbc.db"));
             RunChain(db, "AUTOINCREMENT");
+            // Binary data is bound as one value.
+            db.NonQuery("CREATE TABLE images (data BLOB)");
+            Assert.Equal(1, db.ParameterizedQuery("INSERT INTO images (data) VALUES (@data)", new[] { "data" }, new object[] { new byte[] { 1, 2, 3 } }));
+            Assert.Equal(3, Convert.ToInt32(db.ScalarQuery("SELECT length(data) FROM images")));
             db.Disconnect();
         }
 

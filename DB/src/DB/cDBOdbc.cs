@@ -350,8 +350,8 @@ namespace DB
                 // to the collection
                 string uniqueParameterName = String.Format(CultureInfo.InvariantCulture, "{0}_{1}", parameterName, parameterIndex++);
 
-                // enumerable values (other than strings) are dropped from the sql
-                if(!(value is string) && value is System.Collections.IEnumerable)  
+                // enumerable values (other than strings and binary data) are dropped from the sql
+                if(!(value is string) && !(value is byte[]) && value is System.Collections.IEnumerable)  
                 {
                     return String.Empty;
                 }
