@@ -202,10 +202,13 @@ namespace ZalleRel.Tests
             foreach (string t in new[] { "Supplier", "SpecificHazard", "OshaHazard", "TargetOrgan", "Product", "ProductT", "Alias", "Product_Alias",
                 "Product_HazardStatement", "Product_HazardSymbol", "Product_SignalWord", "Product_PrecautionaryStatement", "Product_OshaHazard", "Product_TargetOrgan" })
                 layout.AppendFormat("CREATE TABLE {0} ({0}Id INTEGER PRIMARY KEY AUTOINCREMENT, Name nvarchar(255)); INSERT INTO {0} (Name) VALUES ('client {0}');", t);
+            // Alias is empty on both sides.
+            layout.Append("DELETE FROM Alias;");
             string client = Db("client.sdf", layout.ToString());
             string server = Db("server.sdf", layout.Replace("client", "server") + "INSERT INTO Product (Name) VALUES ('Benzene');");
             Assert.Equal("", ZalleRel("merge", "-v", "1.5.5.3", "-c", client, "-s", server).Trim());
             Assert.Equal("1 server Product, 2 Benzene, 3 client Product", Sqlite(server, "SELECT group_concat(ProductId || ' ' || Name, ', ') FROM Product;"));
+            Assert.Equal("1 server TargetOrgan, 2 client TargetOrgan", Sqlite(server, "SELECT group_concat(TargetOrganId || ' ' || Name, ', ') FROM TargetOrgan;"));
         }
 
         [Fact]

@@ -245,7 +245,7 @@ namespace ZalleRel.Commands
             string selectStar = string.Format("SELECT * FROM {0}", table);
             string insertCmd = string.Format("INSERT INTO {0} ({1}) VALUES (@{2})", table, columns, paramNames);
             // For ids 1..41 this returns 42, which becomes the new identity seed. An empty table
-            // gives NULL.
+            // gives NULL, and its seed stays 1.
             string maxIdCmd = string.Format("SELECT MAX({0}) + 1 FROM {1}", identityColumn, table);
 
             using (DbCommand insertIdentityOnCmd = connection.CreateCommand())
@@ -292,7 +292,8 @@ namespace ZalleRel.Commands
             using (DbCommand maxIdCommand = connection.CreateCommand())
             {
                 maxIdCommand.CommandText = maxIdCmd;
-                maxID = Convert.ToInt32(maxIdCommand.ExecuteScalar());
+                object max = maxIdCommand.ExecuteScalar();
+                maxID = max is DBNull ? 1 : Convert.ToInt32(max);
             }
 
             // Update the identity seed.
@@ -391,14 +392,15 @@ namespace ZalleRel.Commands
         }
 
         /// <summary>
-        /// Parents are inserted before the link tables that reference them. OshaHazard, TargetOrgan
-        /// and their link tables are loaded but not written here, and the tables argument is not
-        /// used.
+        /// Parents are inserted before the link tables that reference them. The tables argument is
+        /// not used.
         /// </summary>
         private static void WriteDataSet(DataSet dataSet, string[] tables, DbConnection connection)
         {
             Insert("Supplier", dataSet, connection);
             Insert("SpecificHazard", dataSet, connection);
+            Insert("OshaHazard", dataSet, connection);
+            Insert("TargetOrgan", dataSet, connection);
 
             Insert("Product", dataSet, connection);
             Insert("ProductT", dataSet, connection);
@@ -409,6 +411,8 @@ namespace ZalleRel.Commands
             Insert("Product_HazardSymbol", dataSet, connection);
             Insert("Product_SignalWord", dataSet, connection);
             Insert("Product_PrecautionaryStatement", dataSet, connection);
+            Insert("Product_OshaHazard", dataSet, connection);
+            Insert("Product_TargetOrgan", dataSet, connection);
 
         }
 
