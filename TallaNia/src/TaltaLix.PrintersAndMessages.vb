@@ -174,7 +174,7 @@ Partial Public Class TaltaLix
             End If
 
             If PrtName = DefaultPrinterName() Then
-                SwitchTemplates(CStr(objPrinter.DriverName))
+                SwitchTemplates(PrtName)
                 PtrIconOn(Not objPrinter.WorkOffline) ' sets icon on at start up if online
                 DefaultPtrStat = Not objPrinter.WorkOffline
                 PrtList.ComboBox1.Items.Add(PrtName)
@@ -529,7 +529,7 @@ Partial Public Class TaltaLix
                         Timer4.Enabled = True 'read in new storage device
                     End If
                 Case &H218 ' power broadcast
-                    If m.WParam = 0 Then 'PBT_APMSUSPEND
+                    If m.WParam.ToInt32 = 4 Then 'PBT_APMSUSPEND
                         ClosedSIDecode = True
                         ' ClosedSIDecode is set first, and GoToSleep is queued with BeginInvoke.
                         ' GoToSleep therefore runs after this message has returned and sees the
@@ -548,7 +548,7 @@ Partial Public Class TaltaLix
                         Else
                             Timer5.Enabled = True
                         End If
-                    ElseIf m.WParam.ToInt32 = 4 Then 'PBT_POWERSTATUSCHANGE
+                    ElseIf m.WParam.ToInt32 = 10 Then 'PBT_APMPOWERSTATUSCHANGE
 
                     End If
                 Case &H7E 'WM_DISPLAYCHANGE for remote screen card options
