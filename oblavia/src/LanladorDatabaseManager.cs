@@ -260,6 +260,11 @@ namespace oblavia
 			m_DBManager.CommitTransaction ();
 		}
 
+		public void RollbackTransaction ()
+		{
+			m_DBManager.RollbackTransaction ();
+		}
+
 		public int GetLastIdentity {
 			get { return m_DBManager.GetLastIdentity (); }
 		}

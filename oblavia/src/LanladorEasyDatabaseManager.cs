@@ -186,6 +186,11 @@ namespace oblavia
             m_DBManager.CommitTransaction();
         }
 
+        public void RollbackTransaction()
+        {
+            m_DBManager.RollbackTransaction();
+        }
+
         #endregion
 
         #region iDatabaseManager Members

@@ -54,7 +54,10 @@ namespace oblavia
                     { 
                         for (int j = 0; j < workbook.FieldCount; j++)
                         {
-                            tbl.Columns.Add(new DataColumn(workbook[j] == null ? string.Empty : workbook[j].ToString()));
+                            // A repeated title gets its column letter appended, as in the CSV and
+                            // XLS readers.
+                            string columnName = workbook[j] == null ? string.Empty : workbook[j].ToString();
+                            tbl.Columns.Add(new DataColumn(tbl.Columns.IndexOf(columnName) < 0 ? columnName : columnName + cCSVReader.convertToAlphabet(j + 1)));
                         }
                     }
                     else

@@ -2049,6 +2049,9 @@ namespace oblavia
         #region Control Events
         protected void cboProjects_SelectedIndexChanged(object sender, EventArgs e)
         {
+            // Clearing the list in setProjectNames leaves no selection; its rebuild selects again.
+            if (cboProjects.SelectedItem == null)
+                return;
             if (cboProjects.SelectedItem.ToString() == Localizable.AllProjectsFilter)
             {
                 mc.ClearProjectSearchResults();

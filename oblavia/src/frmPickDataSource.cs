@@ -2423,7 +2423,13 @@ namespace oblavia
 
         private void bgwCommitRecords_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            if (!e.Cancelled)
+            if (e.Error != null)
+            {
+                // The commit was rolled back, so nothing of the import was written.
+                MessageBox.Show(e.Error.Message, Localizable.DatabaseError, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                base.DialogResult = DialogResult.Cancel;
+            }
+            else if (!e.Cancelled)
             {
                 tsslSteps.Text = Localizable.CommitFinished;
                 tspbConflict.Value = tspbConflict.Maximum;
@@ -2444,7 +2450,16 @@ namespace oblavia
 
         private void bgwCommitRecords_DoWork(object sender, DoWorkEventArgs e)
         {
-            CommitNewRecords();
+            try
+            {
+                CommitNewRecords();
+            }
+            catch
+            {
+                // A failed commit keeps none of its records and leaves no transaction open.
+                m_MainControl.LanladorDataManager.RollbackTransaction();
+                throw;
+            }
         }
 
         /// <summary>

@@ -26,6 +26,7 @@ namespace oblavia
         List<string> GetPPEItemsByCategory(int category = 0);
         void BeginTransaction();
         void CommitTransaction();
+        void RollbackTransaction();
         int GetLastIdentity { get; }
         Hashtable SingleRowQueryHT(string table, string column, string op, object value);
         DataTable MultiRowQueryDT(string query);

@@ -905,7 +905,7 @@ namespace oblavia
                 // A fresh thread object is created here, so the Running and Stopped branches below
                 // are never taken on this path and the final Start runs. Any failure while reading
                 // languages or starting the index clears the stored path and disconnects, and the
-                // exception does not propagate.
+                // exception goes on to the caller, so the path does not enter the history.
                 m_IndexThread = new Thread(indexData);
                 try
                 {
@@ -929,6 +929,7 @@ namespace oblavia
                 {
                     setDbPath(string.Empty);
                     m_LanladorDataManager.Disconnect();
+                    throw;
                 }
                 // The history is updated only after a connection was attempted. When the user
                 // cancelled the file prompt, this point is never reached.
@@ -1047,9 +1048,11 @@ namespace oblavia
                                 // INSERT THE PPE RECORD IF IT EXISTS
                                 m_LanladorDataManager.InsertPPE( lbl );
 
-                                //Update the grid view in memory (generates less database queries)
-                                m_EquipmentIds.DefaultView[m_RecordNumber][m_LanladorDataManager.equipmentid] = lbl.EquipmentID;
-                                m_EquipmentIds.DefaultView[m_RecordNumber][m_LanladorDataManager.project] = (lbl.Project);
+                                //Update the overwritten record's row in memory (generates less database queries);
+                                //the row shown before keeps its own ID.
+                                foreach (DataRow row in m_EquipmentIds.Rows)
+                                    if (row[m_LanladorDataManager.equipmentid].ToString() == lbl.EquipmentID)
+                                        row[m_LanladorDataManager.project] = (lbl.Project);
                             }
                         }
                         else
@@ -1166,9 +1169,8 @@ namespace oblavia
                     setRecordCount(m_EquipmentIds.DefaultView.Count, m_RecordNumber);
                 }
             }
-            // The position is always reset to 0 before returning, even when it was set to the
-            // current record's position above.
-            m_RecordNumber = 0;
+            // The position is that of the record shown, or 0 when the filter left none.
+            m_RecordNumber = Math.Max(0, m_EquipmentIds.DefaultView.Find(m_Form.CurrentLabel.EquipmentID));
             setRecordCount(m_EquipmentIds.DefaultView.Count, m_RecordNumber);
             return stuffToReturn.ToArray();
         }
@@ -1508,7 +1510,7 @@ namespace oblavia
             {
                 //Check the language name for validity. We need default langauges
                 //to be preserved and not overwritten
-                if (isDefaultLanguage(languageName))
+                if (isDefaultLanguage(lf.LangName))
                 {
                     MessageBox.Show((Localizable.CannotOverwriteDefaultLanguages));
                     return lf.LangName;

@@ -350,9 +350,9 @@ namespace oblavia
 
 		~mcNfpa()
 		{
-			// The finalizer assumes m_DataSource was assigned. It is null if openConnection was
-			// cancelled before any data source was created.
-			if (m_DataSource.CheckConnection())
+			// m_DataSource is null if openConnection was cancelled before any data source was
+			// created.
+			if (m_DataSource != null && m_DataSource.CheckConnection())
 				m_DataSource.DisconnectDatabase();
 		}
 

@@ -110,6 +110,12 @@ namespace DraleZo.Tests
             projects.SelectedIndex = 0;
             Shell.Pump(() => false, 300);
             Assert.Equal("Results: 1 / 5", m_Shell.RecordText);
+            // Searched by its project, the label shown keeps its place in the results.
+            while (Shown != "UPS-DC1")
+                Click("btnNextRecord_Click");
+            Assert.Equal(new[] { "Substation East" }, Module.SearchDatabase("Substation", Localizable.LanladorSearchProject));
+            Assert.Equal("UPS-DC1", Shown);
+            Assert.Equal("Results: 2 / 2", m_Shell.RecordText);
         }
 
         [Fact]
@@ -176,6 +182,15 @@ namespace DraleZo.Tests
             Assert.Equal("0|0", Sqlite("", "SELECT (SELECT count(*) FROM languages WHERE language_name = 'German'), (SELECT count(*) FROM strings WHERE language_id = 4)"));
             // The three default languages cannot be deleted.
             Assert.False(Module.DeleteLanguage("English"));
+            // A default language edited and saved under a new name is saved as that language.
+            Shell.Answer<frmLanladorLanguage>(editor =>
+            {
+                ((TextBox)Shell.Field(editor, "txtLanguageName")).Text = "Plant English";
+                ((Button)Shell.Field(editor, "btnOK")).PerformClick();
+            });
+            Module.ChangeLanguage("English", Module.StringTable);
+            Shell.Pump(() => false, 300);
+            Assert.Equal("37", Sqlite("", "SELECT count(*) FROM strings JOIN languages USING (language_id) WHERE language_name = 'Plant English'"));
         }
 
         [Fact]
@@ -204,13 +219,13 @@ namespace DraleZo.Tests
         public void TheImportReadsACsvAnXlsxAndAnXlsFileRowByRow()
         {
             string csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
-            File.WriteAllText(csv, "Equipment,Volts\nMCC-201,480\nPNL-9,208\n");
+            File.WriteAllText(csv, "Equipment,Volts,Volts\nMCC-201,480,480\nPNL-9,208,208\n");
             string xlsx = Path.ChangeExtension(csv, ".xlsx");
-            WriteXlsx(xlsx, new[] { new[] { "Equipment", "Volts" }, new[] { "MCC-201", "480" }, new[] { "PNL-9", "208" } });
+            WriteXlsx(xlsx, new[] { new[] { "Equipment", "Volts", "Volts" }, new[] { "MCC-201", "480", "480" }, new[] { "PNL-9", "208", "208" } });
             string xls = Path.ChangeExtension(csv, ".xls");
             // Debian's python3-xlwt writes the Excel 97-2003 workbook.
             Shell.Run("/usr/bin/python3", "-c \"import sys, xlwt; w = xlwt.Workbook(); s = w.add_sheet('Labels'); "
-                + "[s.write(r, c, v) for r, row in enumerate([['Equipment', 'Volts'], ['MCC-201', '480'], ['PNL-9', '208']]) for c, v in enumerate(row)]; w.save(sys.argv[1])\" \"" + xls + "\"");
+                + "[s.write(r, c, v) for r, row in enumerate([['Equipment', 'Volts', 'Volts'], ['MCC-201', '480', '480'], ['PNL-9', '208', '208']]) for c, v in enumerate(row)]; w.save(sys.argv[1])\" \"" + xls + "\"");
             try
             {
                 foreach (cDataSource source in new cDataSource[] { new cCSVReader(), new XlsxDataSource(), new cXLSReader() })
@@ -218,7 +233,8 @@ namespace DraleZo.Tests
                     typeof(cDataSource).GetProperty("DataSource").SetValue(source, source is cCSVReader ? csv : source is XlsxDataSource ? xlsx : xls);
                     Assert.True(source.loadData(true));
                     DataTable data = source.Data;
-                    Assert.Equal(new[] { "Equipment", "Volts" }, data.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
+                    // A repeated title gets its column letter.
+                    Assert.Equal(new[] { "Equipment", "Volts", "VoltsC" }, data.Columns.Cast<DataColumn>().Select(c => c.ColumnName));
                     Assert.Equal("MCC-201 480|PNL-9 208", string.Join("|", data.Rows.Cast<DataRow>().Select(r => r[0] + " " + r[1])));
                 }
             }
@@ -327,6 +343,22 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void ANewLabelOverwritingAnIdKeepsTheLabelShownBefore()
+        {
+            // A database that holds each ID once refuses the insert, and OK overwrites the label.
+            Sqlite("CREATE UNIQUE INDEX equipment_ids ON equipment (equipmentid);");
+            Find("PNL-2A");
+            Click("btnNewLabel_Click");
+            Control<TextBox>("txtEquipmentid").Text = "MCC-101";
+            Control<ToolStripComboBox>("cboPrj").Text = "Plant South";
+            m_Answer = DialogResult.OK;
+            Click("btnSave_Click");
+            Assert.Equal("Plant South", Sqlite("", "SELECT project FROM equipment WHERE equipmentid = 'MCC-101'"));
+            Module.ClearSearchResults();
+            Assert.Equal(new[] { "PNL-2A" }, Module.SearchDatabase("PNL-2A", Localizable.LanladorSearchEquipmentId));
+        }
+
+        [Fact]
         public void DeletingASearchsOnlyMatchLeavesTheBlankLabel()
         {
             Find("PNL-2A");
@@ -412,22 +444,25 @@ namespace DraleZo.Tests
             }
         }
 
+        /// <summary>Overwrites with the first conflicting row, then Finish writes the import.</summary>
+        private static void OverwriteAndFinish(frmPickDataSource wizard)
+        {
+            // Every imported row needs a hard hat.
+            ((Panel)Shell.Field(wizard, "pPPE")).Controls["txthard_hat"].Text = "x";
+            GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
+            DataGridView imported = (DataGridView)Shell.Field(wizard, "dgvImported");
+            Shell.Pump(() => imported.Rows.Count > 0);
+            imported.Rows[0].Selected = true;
+            GhsModuleTestBase.Press(wizard, "btnOverwrite_Click");
+            ((Button)Shell.Field(wizard, "btnFinish")).PerformClick();
+            Shell.Pump(() => !wizard.Visible);
+        }
+
         [Fact]
         public void ImportOverwriteReplacesOnlyTheLabelWithThatId()
         {
             Sqlite("INSERT INTO equipment (equipmentid) VALUES ('HB19-1A'), ('HB19-1B'), ('HB19-1_');");
-            Import("Equipment\nHB19-1_\n", wizard =>
-            {
-                // Every imported row needs a hard hat.
-                ((Panel)Shell.Field(wizard, "pPPE")).Controls["txthard_hat"].Text = "x";
-                GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
-                DataGridView imported = (DataGridView)Shell.Field(wizard, "dgvImported");
-                Shell.Pump(() => imported.Rows.Count > 0);
-                imported.Rows[0].Selected = true;
-                GhsModuleTestBase.Press(wizard, "btnOverwrite_Click");
-                ((Button)Shell.Field(wizard, "btnFinish")).PerformClick();
-                Shell.Pump(() => !wizard.Visible);
-            });
+            Import("Equipment\nHB19-1_\n", OverwriteAndFinish);
             Assert.Equal("HB19-1A -,HB19-1B -,HB19-1_ hard_hat", Sqlite("", "SELECT group_concat(equipmentid || ' ' || ifnull(ppe_name, '-')) FROM equipment LEFT JOIN equipment_ppe USING (equipment_id) LEFT JOIN ppe USING (ppe_id) WHERE equipmentid LIKE 'HB19-%'"));
         }
 
@@ -445,6 +480,20 @@ namespace DraleZo.Tests
                 Shell.Pump(() => !wizard.Visible);
             });
             Assert.Equal("1", Sqlite("", "SELECT count(*) FROM equipment WHERE equipmentid = 'GEN-9'"));
+        }
+
+        [Fact]
+        public void AnImportTheDatabaseRefusesIsReportedAndRolledBack()
+        {
+            Sqlite("CREATE TRIGGER refuse BEFORE INSERT ON equipment WHEN NEW.equipmentid = 'GEN-10' BEGIN SELECT RAISE(ABORT, 'GEN-10 refused'); END;");
+            Import("Equipment\nMCC-101\nGEN-10\n", OverwriteAndFinish);
+            Assert.Contains("OKDatabase Error", m_Boxes);
+            // The overwritten label is back, and a later save reaches the file.
+            Find("MCC-101");
+            Click("btnEdit_Click");
+            Control<TextBox>("txtRating").Text = "5.9";
+            Click("btnSave_Click");
+            Assert.Equal("5.9|0", Sqlite("", "SELECT incident_energy, (SELECT count(*) FROM equipment WHERE equipmentid = 'GEN-10') FROM equipment WHERE equipmentid = 'MCC-101'"));
         }
 
         [Fact]
