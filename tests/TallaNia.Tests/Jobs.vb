@@ -176,4 +176,14 @@ Public Class Jobs
         Assert.Contains("T Shutdown COM2", CType(Ctl(Form("Debug"), "ListBox1"), ListBox).Items.Cast(Of String))
     End Sub
 
+    <Fact>
+    Sub SuspendRunsTheSleepSteps()
+        Dim b = Bar()
+        b.ClosedSIDecode = False
+        ' WM_POWERBROADCAST with PBT_APMSUSPEND, as Windows sends it before sleeping.
+        Call_(b, "WndProc", Message.Create(b.Handle, &H218, New IntPtr(4), IntPtr.Zero))
+        Application.DoEvents()
+        Assert.True(b.ClosedSIDecode)
+    End Sub
+
 End Class
