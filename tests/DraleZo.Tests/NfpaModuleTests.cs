@@ -83,6 +83,19 @@ namespace DraleZo.Tests
             Assert.Contains("67-64-1", words);
         }
 
+        [Fact]
+        public void AModuleWhoseDatabasePromptIsDeclinedIsFinalizedQuietly()
+        {
+            Type module = m_Nfpa.Module.GetType();
+            object settings = module.Assembly.GetType("oblavia.nfpa6x9.Properties.Settings").GetProperty("Default").GetValue(null);
+            settings.GetType().GetProperty("dbPath").SetValue(settings, m_Nfpa.Db + ".missing");
+            // No to the prompt for another database leaves the module without a data source.
+            try { Activator.CreateInstance(module); } catch (TargetInvocationException) { }
+            Assert.NotEmpty(m_Nfpa.Boxes);
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+        }
+
         public void Dispose()
         {
             m_Nfpa.Dispose();
