@@ -481,6 +481,7 @@ namespace oblavia.Ghs.Core
 						Console.WriteLine(ex.StackTrace);
 						tx.Rollback();
 						label.ProductId = originalProductId;
+						return -1;
 					}
 				}
 			}

@@ -662,7 +662,7 @@ namespace oblavia.Ghs.Core
                 catch (SqlCeException sqlEx)
                 {
                     // Only SqlCeException is caught. It is written to the console, the transaction
-                    // is rolled back and the method still returns label.ProductId. Any other
+                    // is rolled back and the method returns -1, the failed save. Any other
                     // exception leaves through the using block, which disposes the uncommitted
                     // transaction.
                     Console.WriteLine(sqlEx.Message);
@@ -670,6 +670,7 @@ namespace oblavia.Ghs.Core
 
                     tx.Rollback();
                     label.ProductId = originalProductId;
+                    return -1;
                 }
             }
             return label.ProductId;

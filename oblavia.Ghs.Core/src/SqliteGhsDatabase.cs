@@ -577,7 +577,7 @@ namespace oblavia.Ghs.Core
 		{
 			// Runs the product row, its translation and every link row in one transaction. An
 			// SQLiteException rolls all of them back, the message is written to the console, and
-			// the exception is not rethrown.
+			// -1 is returned instead of the exception.
 			int originalProductId = label.ProductId;
 			using (SQLiteTransaction transaction = m_Connection.BeginTransaction(IsolationLevel.Serializable))
 			{
@@ -697,10 +697,11 @@ namespace oblavia.Ghs.Core
 					Console.WriteLine(ex.StackTrace);
 					transaction.Rollback();
 					label.ProductId = originalProductId;
+					return -1;
 				}
 
 				// Returns the id held by the label. For a new label this is the id assigned inside
-				// the transaction, or -1 after a rollback.
+				// the transaction.
 				return label.ProductId;
 			}
 		}

@@ -127,6 +127,13 @@ namespace DraleZo.Tests
             Control<TextBox>("txtUNNumber").Text = "1230";
             Assert.True(Module.SaveRecord());
             Assert.Equal("1230", Sqlite("SELECT UNNumber FROM Product WHERE ProductName = 'Methanol'"));
+            // An update the database refuses is a failed save.
+            Sqlite("CREATE TRIGGER refuse BEFORE UPDATE ON Product BEGIN SELECT RAISE(ABORT, 'refused'); END;");
+            Assert.True(Module.SetMode(DisplayMode.Edit));
+            Control<TextBox>("txtUNNumber").Text = "1231";
+            Assert.False(Module.SaveRecord());
+            Sqlite("DROP TRIGGER refuse;");
+            Assert.True(Module.SaveRecord());
             Assert.True(Module.DeleteRecord());
             Assert.Contains("Delete \"Methanol\"?", m_Boxes);
             Assert.Equal("Acetone", Sqlite("SELECT ProductName FROM Product"));
