@@ -63,15 +63,10 @@ namespace DraleZo.Tests
                 organs.HazardCategories.Add(Db.GetHazardCategory(15, Label.Language));
                 organs.HazardCategories[0].HazardStatement.StatementData = "<optic nerve>";
                 Assert.Equal("Causes damage to organs optic nerve. ", Db.GetGhsLabel(Db.SaveLabel(organs), Label.Language).HazardStatement);
-                // A supplier update the server refuses (a name past its 255 characters) is a failed save.
-                Assert.Equal(-1, Db.SaveSupplier(new GhsSupplier { Id = Label.Supplier.Id, Name = new string('x', 256) }));
-                // Symbols follow the authority: EU adopts the environment symbol, OSHA does not.
-                Assert.DoesNotContain("Environment", Db.GetHazardSymbols().Select(s => s.Name));
-                Db.CompetentAuthority = Db.GetCompetentAuthority("EU");
-                Assert.Contains("Environment", Db.GetHazardSymbols().Select(s => s.Name));
                 // The import wizard's ODBC reader of the same server leaves no connection open. The
-                // count leaves out psql's own sessions, as one may still be closing.
-                string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals' AND application_name <> 'psql'\"";
+                // count leaves out psql's own sessions, as one may still be closing, and the
+                // server's autovacuum workers.
+                string connections = "-X -At -h " + dir + " -U ghs -d chemicals -c \"SELECT count(*) FROM pg_stat_activity WHERE datname = 'chemicals' AND application_name <> 'psql' AND backend_type = 'client backend'\"";
                 string before = Shell.Run("psql", connections);
                 OdbcDataImporter import = new OdbcDataImporter();
                 typeof(cDataSource).GetProperty("DataSource").SetValue(import, cs);
@@ -79,6 +74,12 @@ namespace DraleZo.Tests
                 // A server process leaves the list a moment after its client disconnects.
                 Shell.Pump(() => Shell.Run("psql", connections) == before, 5000);
                 Assert.Equal(before, Shell.Run("psql", connections));
+                // A supplier update the server refuses (a name past its 255 characters) is a failed save.
+                Assert.Equal(-1, Db.SaveSupplier(new GhsSupplier { Id = Label.Supplier.Id, Name = new string('x', 256) }));
+                // Symbols follow the authority: EU adopts the environment symbol, OSHA does not.
+                Assert.DoesNotContain("Environment", Db.GetHazardSymbols().Select(s => s.Name));
+                Db.CompetentAuthority = Db.GetCompetentAuthority("EU");
+                Assert.Contains("Environment", Db.GetHazardSymbols().Select(s => s.Name));
             }
             finally
             {
