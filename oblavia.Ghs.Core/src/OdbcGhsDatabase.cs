@@ -16,8 +16,8 @@ namespace oblavia.Ghs.Core
 	/// <summary>
 	/// Data access over ODBC. DatabasePath serves as the ODBC connection string, and each call
 	/// opens and closes its own connection. Languages, competent authorities and hazard symbols are
-	/// cached until DatabasePath changes, the symbols also until CompetentAuthority changes. Most lookups read m_CompetentAuthority.Id, so
-	/// CompetentAuthority must be set before calling them.
+	/// cached until DatabasePath changes, the symbols also until CompetentAuthority changes. Most
+	/// lookups read m_CompetentAuthority.Id, so CompetentAuthority must be set before calling them.
 	/// </summary>
 	internal class OdbcGhsDatabase : IGhsDatabase, IDisposable
 	{

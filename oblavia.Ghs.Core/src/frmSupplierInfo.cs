@@ -146,9 +146,8 @@ namespace oblavia.Ghs.Core {
 
     private void CreateNewSupplier() {
       // Prompt first, because clearing the boxes would discard the edits shown for the current
-      // record.
-      // After the prompt the edits are saved or, with No, dropped with the boxes, so selecting the
-      // new entry does not prompt again.
+      // record. After the prompt the edits are saved or, with No, dropped with the boxes, so
+      // selecting the new entry does not prompt again.
       if (!m_IsSaved) {
         this.PromptSave(this.lbSuppliers.SelectedIndex);
         m_IsSaved = true;
