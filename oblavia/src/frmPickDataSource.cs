@@ -1706,12 +1706,18 @@ namespace oblavia
         }
 
         /// <summary>
-        /// Finish stays disabled while any conflict pair remains. A cancelled run closes the form.
-        /// The worker is no longer busy by then, so FormClosing does not ask again.
+        /// Finish stays disabled while any conflict pair remains. A cancelled run closes the form,
+        /// and so does a failed one once its error is shown. The worker is no longer busy by then,
+        /// so FormClosing does not ask again.
         /// </summary>
         private void bgwConvertLanlador_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            if (!e.Cancelled)
+            if (e.Error != null)
+            {
+                MessageBox.Show(e.Error.Message, Localizable.DatabaseError, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                Close();
+            }
+            else if (!e.Cancelled)
             {
                 tspbConflict.Value = tspbConflict.Maximum;
                 dgvExisting.DataSource = m_LanladorDatabaseConflicts;
@@ -2338,7 +2344,7 @@ namespace oblavia
                         e.Cancel = true;
                     }
                 }
-                else if (tcLanladorImport.SelectedTab == tpConflicts && m_NewRecords.Rows.Count > 0)
+                else if (tcLanladorImport.SelectedTab == tpConflicts && m_NewRecords != null && m_NewRecords.Rows.Count > 0)
                 {
                     if (MessageBox.Show(Localizable.AbortUnfinishedImportMessage, Localizable.AbortUnfinishedImportTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.No)
                     {

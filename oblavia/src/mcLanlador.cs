@@ -328,6 +328,12 @@ namespace oblavia
         /// <returns></returns>
         public string[] SearchDatabase(string srchStr, string type)
         {
+            // Both searches filter m_EquipmentIds, so they wait for the index thread as getRecord
+            // does.
+            while (m_IndexThread.IsAlive)
+            {
+                Thread.Sleep(10);
+            }
             // The position is reset because a new filter invalidates the old index into the view.
             m_RecordNumber = 0;
             if (type == Localizable.LanladorSearchEquipmentId)

@@ -497,6 +497,37 @@ namespace DraleZo.Tests
         }
 
         [Fact]
+        public void AnImportWhoseStagingFailsShowsTheErrorAndClosesTheWizard()
+        {
+            bool closed = false;
+            Import("Equipment\nGEN-9\n", wizard =>
+            {
+                ((Panel)Shell.Field(wizard, "pPPE")).Controls["txthard_hat"].Text = "x";
+                // The ppe table the wizard read has no hard hat, so staging the row throws.
+                ((DataTable)Shell.Field(wizard, "m_PPE")).Rows.Clear();
+                GhsModuleTestBase.Press(wizard, "btnNextTab_Click");
+                Shell.Pump(() => !wizard.Visible, 3000);
+                closed = !wizard.Visible;
+                if (!closed)
+                {
+                    ((TabControl)Shell.Field(wizard, "tcLanladorImport")).SelectedIndex = 2;
+                    GhsModuleTestBase.Press(wizard, "btnCancel_Click");
+                }
+            });
+            Assert.True(closed);
+            Assert.Contains("OKDatabase Error", m_Boxes);
+        }
+
+        [Fact]
+        public void ASearchWhileTheIndexIsReadWaitsForIt()
+        {
+            // Enough labels that the index thread is still reading them when the search comes.
+            Sqlite("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 20000) INSERT INTO equipment (equipmentid) SELECT 'FILL-' || i FROM n; INSERT INTO equipment (equipmentid) VALUES ('UPS-DC2');");
+            typeof(mcLanlador).GetMethod("openConnection", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Module, new object[] { m_Db });
+            Assert.Equal(new[] { "UPS-DC1", "UPS-DC2" }, Module.SearchDatabase("*DC", Localizable.LanladorSearchEquipmentId));
+        }
+
+        [Fact]
         public void FinishOnTheImportReviewPageLeavesLaterSavesReachingTheFile()
         {
             Import("Equipment\nGEN-9\n", wizard =>
