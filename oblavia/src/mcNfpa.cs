@@ -2028,10 +2028,13 @@ namespace oblavia
 			{
 				string s = "";
 				DataRow[] dr;
-				// In the NFPA schema the value passed is the code stored on the chemical row. No
-				// matching code throws on dr[0].
+				// In the NFPA schema the value passed is the code stored on the chemical row. An
+				// empty code, or one with no signal word row, gets "" as in the other schema.
+				if (Convert.ToString(i, CultureInfo.InvariantCulture) == string.Empty)
+					return s;
 				dr = m_DTSignalWords.Select(m_DataSource.RetrieveString("SignalWordId") + " = " + i);
-				s = dr[0][m_DataSource.RetrieveString("SignalWord")].ToString();
+				if (dr.Length > 0)
+					s = dr[0][m_DataSource.RetrieveString("SignalWord")].ToString();
 				return s;
 			}
 			this.m_QueryBuilder.Clear();

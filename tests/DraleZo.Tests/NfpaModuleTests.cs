@@ -28,6 +28,9 @@ namespace DraleZo.Tests
             m_Nfpa.Click("btnNextRecord_Click");
             Assert.Equal("Ammonia, Anhydrous", m_Nfpa.Module.RecordName);
             Assert.Equal("Results: 2 / 8", m_Nfpa.Shell.RecordText);
+            // A signal word code with no signal word row loads with no word.
+            m_Nfpa.Sqlite("UPDATE chemicals SET signal_word = 9 WHERE chem_name = 'Sulfuric Acid';");
+            m_Nfpa.Find("Sulfuric Acid");
             m_Nfpa.Click("btnEdit_Click");
             Assert.Empty(m_Nfpa.Boxes);
             // Leaving Edit mode without saving asks first.
