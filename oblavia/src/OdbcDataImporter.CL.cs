@@ -173,6 +173,10 @@ namespace oblavia
 				// In the SQLTables result set ordinal 1 is TABLE_SCHEM and 2 is TABLE_NAME.
 				dataTable.Rows.Add(new object[]{reader[1],reader[2]});
 			}
+			// The reader and its statement handle are freed here, not left to the GC, as the
+			// connection's disconnect waits for them.
+			reader.Close();
+			cmd.Dispose();
 			return dataTable;
 		}
 		/// <summary>
@@ -200,6 +204,8 @@ namespace oblavia
 				// COLUMN_NAME.
 				dataTable.Rows.Add(new object[]{reader[2],reader[3],reader[1]});
 			}
+			reader.Close();
+			cmd.Dispose();
 			return dataTable;
 		}
 		/// <summary>
